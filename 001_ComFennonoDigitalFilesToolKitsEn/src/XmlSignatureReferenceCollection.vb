@@ -1,0 +1,58 @@
+Public Class XmlSignatureReferenceCollection
+    Inherits System.Collections.CollectionBase
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    Default Public Property Item(ByVal index As Integer) As XmlSignatureReference
+        Get
+            Return CType(Me.List(index), XmlSignatureReference)
+        End Get
+        Set(ByVal value As XmlSignatureReference)
+            Me.List(index) = value
+        End Set
+    End Property
+
+
+    Public Function Add(ByVal value As XmlSignatureReference) As Integer
+        Return (Me.List.Add(value))
+    End Function
+
+
+    Public Function IndexOf(ByVal value As XmlSignatureReference) As Integer
+        Return (Me.List.IndexOf(value))
+    End Function
+
+
+    Public Sub Insert(ByVal index As Integer, ByVal value As XmlSignatureReference)
+        Me.List.Insert(index, value)
+    End Sub
+
+
+    Public Sub Remove(ByVal value As XmlSignatureReference)
+        Me.List.Remove(value)
+    End Sub
+
+
+    Public Function Contains(ByVal value As XmlSignatureReference) As Boolean
+        Return (Me.List.Contains(value))
+    End Function
+
+    Protected Overrides Sub OnInsert(ByVal index As Integer, ByVal value As [Object])
+        If value.GetType IsNot GetType(XmlSignatureReference) Then Throw New ArgumentException("value must be of type XmlSignatureReference.", "value")
+    End Sub
+
+    Protected Overrides Sub OnRemove(ByVal index As Integer, ByVal value As [Object])
+        If value.GetType IsNot GetType(XmlSignatureReference) Then Throw New ArgumentException("value must be of type XmlSignatureReference.", "value")
+    End Sub
+
+    Protected Overrides Sub OnSet(ByVal index As Integer, ByVal oldValue As [Object], ByVal newValue As [Object])
+        If newValue.GetType IsNot GetType(XmlSignatureReference) Then Throw New ArgumentException("newValue must be of type XmlSignatureReference.", "newValue")
+    End Sub
+
+    Protected Overrides Sub OnValidate(ByVal value As [Object])
+        If value.GetType IsNot GetType(XmlSignatureReference) Then Throw New ArgumentException("value must be of type XmlSignatureReference.")
+    End Sub
+
+End Class

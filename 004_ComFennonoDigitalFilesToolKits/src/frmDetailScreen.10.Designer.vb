@@ -1,0 +1,67 @@
+Partial Class frmDetailScreen
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txCdromFormat As System.Windows.Forms.TextBox
+    Friend WithEvents Label62 As System.Windows.Forms.Label
+    Friend WithEvents txTypeFormat As System.Windows.Forms.TextBox
+    Friend WithEvents Label63 As System.Windows.Forms.Label
+    Friend WithEvents tabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents dg1 As System.Windows.Forms.DataGrid
+    Friend WithEvents Label67 As System.Windows.Forms.Label
+    Friend WithEvents btOutPath As System.Windows.Forms.Button
+    Friend WithEvents txInPath As System.Windows.Forms.TextBox
+    Friend WithEvents btnCreatePlanNo As System.Windows.Forms.Button
+    Friend WithEvents btInPath As System.Windows.Forms.Button
+    Friend WithEvents Label66 As System.Windows.Forms.Label
+    Friend WithEvents txtHistoryRangeE As System.Windows.Forms.TextBox
+    Friend WithEvents txtHistoryRangeS As System.Windows.Forms.TextBox
+    Friend WithEvents Label65 As System.Windows.Forms.Label
+    Friend WithEvents txtHistoryDate As System.Windows.Forms.TextBox
+    Friend WithEvents Label64 As System.Windows.Forms.Label
+    Friend WithEvents cmbHistoryItem As System.Windows.Forms.ComboBox
+    Friend WithEvents txtHistoryPlanNo As System.Windows.Forms.TextBox
+    Friend WithEvents Label71 As System.Windows.Forms.Label
+    Friend WithEvents txtHistoryPaperAmount As System.Windows.Forms.TextBox
+    Friend WithEvents Label70 As System.Windows.Forms.Label
+    Friend WithEvents txtHistoryOnLineAmount As System.Windows.Forms.TextBox
+    Friend WithEvents Label68 As System.Windows.Forms.Label
+    Friend WithEvents btnHistoryDelete As System.Windows.Forms.Button
+    Friend WithEvents btnHistoryAdd As System.Windows.Forms.Button
+    Friend WithEvents lblSubMenu2_5 As System.Windows.Forms.Label
+    Friend WithEvents Label75 As System.Windows.Forms.Label
+    Friend WithEvents btnHistorySave As System.Windows.Forms.Button
+    Friend WithEvents btnViewDigitContent As System.Windows.Forms.Button
+    Friend WithEvents dgSample As System.Windows.Forms.DataGrid
+    Friend WithEvents rbtLimitDate As System.Windows.Forms.RadioButton
+    Friend WithEvents rbtAllDate As System.Windows.Forms.RadioButton
+    Friend WithEvents lblSubMenu3_2 As System.Windows.Forms.Label
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents lblSubMenu3_3 As System.Windows.Forms.Label
+    Friend WithEvents Label74 As System.Windows.Forms.Label
+    Friend WithEvents PanelPDFView As Panel
+
+    Private WithEvents Panel8 As Panel
+    Private WithEvents Label82 As Label
+    Private WithEvents ComboBox1 As ComboBox
+    Private WithEvents Panel9 As Panel
+    Private WithEvents Button1 As Button
+    Private WithEvents Button2 As Button
+    Private WithEvents Button3 As Button
+    Private WithEvents Button4 As Button
+    Private WithEvents Button5 As Button
+    Friend WithEvents Viewer1 As Viewer
+    Friend WithEvents PdfViewer1 As PDFView.PDFViewer
+    Friend WithEvents lblSubMenu3_4 As Label
+    Friend WithEvents Label84 As Label
+    Friend WithEvents PictureBox3 As PictureBox
+    Friend WithEvents lblManual As Label
+    Friend WithEvents lblVersion As Label
+    Friend WithEvents lblSubMenu1_2 As Label
+    Friend WithEvents Label73 As Label
+    Friend WithEvents LinkLabel1 As LinkLabel
+    Friend WithEvents LinkLabel2 As LinkLabel
+    Friend WithEvents lblSubMenu3_6 As Label
+    Friend WithEvents Label12 As Label
+    Friend WithEvents pnlSubMenu1_2Content As Panel
+    Friend WithEvents GroupBox11 As GroupBox
+End Class
