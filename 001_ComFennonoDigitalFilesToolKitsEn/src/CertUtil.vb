@@ -38,6 +38,13 @@ Public Class CertUtil
         MOICA = 2
         MOEACA = 3
         XCA = 4
+        不檢查 = 5
+        簽章憑證 = 6
+        所有憑證因為沒有指定憑證類型 = ANY
+        政府憑證 = GCA
+        自然人憑證 = MOICA
+        工商憑證 = MOEACA
+        檔案交換憑證 = XCA
     End Enum
  
 End Class

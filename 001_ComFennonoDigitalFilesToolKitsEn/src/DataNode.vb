@@ -47,6 +47,26 @@ Public Class DataNode
         End Get
     End Property
 
+    ''' <summary>
+    ''' 產生對應的樹狀節點加入 nodes，節點資料依序加在其下
+    ''' </summary>
+    Public Sub makeTreeView(ByVal nodes As TreeNodeCollection)
+        Dim tn As TreeNode
+        If TypeOf Me Is FlowNodeDataNode Then
+            tn = New FlowNodeTreeNode(_Text, _xMLFile, CType(Me, FlowNodeDataNode).signNode)
+        ElseIf TypeOf Me Is ScanPageGroupDataNode Then
+            tn = New ScanPageGroupTreeNode(_Text, _xMLFile, CType(Me, ScanPageGroupDataNode).scanPageGroupNode)
+        ElseIf TypeOf Me Is AttachmentDataNode Then
+            tn = New AttachmentTreeNode(_Text, _xMLFile)
+        Else
+            tn = New DirTreeNode(_Text, 2, 2)
+        End If
+        nodes.Add(tn)
+        For Each dn As DataNode In _dataNodes
+            dn.makeTreeView(tn.Nodes)
+        Next
+    End Sub
+
 End Class
 
 ''' <summary>

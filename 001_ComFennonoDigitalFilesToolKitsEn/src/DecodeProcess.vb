@@ -7,12 +7,12 @@ Public Class DecodeProcess
         '決定解密憑證
         Dim myCert As System.Security.Cryptography.X509Certificates.X509Certificate2 = Nothing
         Dim myCipherValue As Byte() = Nothing
-        Dim myDoc As New Xml.XmlDocument
+        Dim myDoc As New System.Xml.XmlDocument
         myDoc.XmlResolver = Nothing
         myDoc.Load(mediaFile)
         Try
-            Dim cipherValueNode As Xml.XmlNode = myDoc.DocumentElement.SelectSingleNode("//CipherValue")
-            Dim certNode As Xml.XmlNode = myDoc.DocumentElement.SelectSingleNode("//EncryptedKey/KeyInfo/X509Data/X509Certificate")
+            Dim cipherValueNode As System.Xml.XmlNode = myDoc.DocumentElement.SelectSingleNode("//CipherValue")
+            Dim certNode As System.Xml.XmlNode = myDoc.DocumentElement.SelectSingleNode("//EncryptedKey/KeyInfo/X509Data/X509Certificate")
             myCipherValue = Convert.FromBase64String(cipherValueNode.InnerText)
             Dim decCertString As String = certNode.InnerText
             Dim certInXML As New System.Security.Cryptography.X509Certificates.X509Certificate2(Convert.FromBase64String(decCertString))
@@ -40,13 +40,13 @@ Public Class DecodeProcess
             Dim filePath As String = fInfo.DirectoryName
             Dim directories() As String = filePath.Split("\")
             Dim caseNum As String = directories(directories.Count - 1)
-            Dim doc As Xml.XmlDocument = myDoc
+            Dim doc As System.Xml.XmlDocument = myDoc
             '找出所有加密檔
             Dim roFileList As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetFiles(filePath, Microsoft.VisualBasic.FileIO.SearchOption.SearchTopLevelOnly, New String() {})
 
             Dim encFileList As New ArrayList
-            Dim nl As Xml.XmlNodeList = doc.DocumentElement.SelectNodes("//Reference")
-            For Each node As Xml.XmlNode In nl
+            Dim nl As System.Xml.XmlNodeList = doc.DocumentElement.SelectNodes("//Reference")
+            For Each node As System.Xml.XmlNode In nl
                 Dim fio As FileInfo = New FileInfo(filePath & "\" & node.Attributes("URI").Value)
 
 

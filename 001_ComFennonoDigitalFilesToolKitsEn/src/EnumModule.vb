@@ -18,6 +18,12 @@ Public Module EnumModule
         編碼錯誤 = 16384                '20110818---檢查不符
         檔案路徑錯誤 = 32768
         文書本文檔錯誤 = 65536
+        通過 = 無錯誤
+        通過驗證 = 無錯誤
+        無驗證結果 = 無錯誤
+        執行功能時錯誤 = 其他錯誤
+        外部檔案不符合建議檔案格式 = 外部檔案不符規定
+        實體檔案不存在 = 外部檔案遺失
     End Enum
     Public Structure DocInfo
         Public 年度號, 分類號, 案次號 As String
@@ -42,6 +48,9 @@ Public Module EnumModule
         ENVE_WAITADD                '分類階段
         ENVE_WAITSIGN               '簽核階段
         ENVE_FULL                   '歸檔階段
+        Status_接收後等待新增 = ENVE_WAITADD
+        Status_新增完等待簽章 = ENVE_WAITSIGN
+        Status_完成簽章 = ENVE_FULL
     End Enum
 
     Public Enum EnumEnveFormatType
@@ -54,6 +63,8 @@ Public Module EnumModule
         EnveElecPhoto
         EnveMedia
         EnveTransfer
+        電子檔案 = EnveElecFile
+        電子影音檔案 = EnveElecPhoto
     End Enum
 
     Public Enum ErrName
@@ -78,17 +89,41 @@ Public Module EnumModule
         PrintOk1        '報表已產生
         StatisOk        '統計表已產生
         CodeInUsed
+        系統錯誤訊息 = CustErr
+        您無權限執行本程式 = NoExecPriv
+        資料格式不正確 = InFormatErr2
+        系統管理者權限不符 = 21
+        選擇欲作業的資料
+        請輸入預約日期
+        請輸入辦理狀態
+        請輸入受文機關
+        請輸入部別
+        請輸入發文類型
+        請輸入業務類別
+        請輸入限辦日期
+        請輸入發文時間
+        請輸入來文機關
+        請輸入來文字號
+        請輸入至少擇一資料
+        請輸入公文狀態
+        請輸入公文種類
+        請輸入敏感性
     End Enum
 
     Public Enum DigitFileFolderMappingRule
         FollowDocNo = 1    '依照文號
         FollowFileNo = 2   '依照檔號
         FollowUserDefined = 3 '依照使用者定義
+        使用檔案編號 = FollowDocNo
+        使用案件編號 = FollowFileNo
+        使用者自定 = FollowUserDefined
     End Enum
 
     Public Enum MetaDataFileFormat
         XML = 1
         CSV = 2
+        XML格式 = XML
+        CSV多檔案設計案件_案卷資料分別紀錄在兩個檔案 = CSV
     End Enum
 
     Public Enum MetaDataDTDFormat
@@ -96,6 +131,15 @@ Public Module EnumModule
         Att7_in_1 = 2
         Att7_Separate = 3
         Att3 = 4
+        Att4_Separate = 5
+        清冊總表多案件_內容多案件 = 6
+        清冊總表多案件_內容多案件_相同資料只列一次 = 7
+        清冊總表多案卷複合案件_9_0 = 8
+        清冊2份 = 9
+        附件四 = Att4
+        附件三 = Att3
+        附件七_合併單一檔案 = Att7_Separate
+        附件七_1頁連續編號檔案 = Att7_in_1
     End Enum
 
     Public Enum VerifyState
@@ -104,6 +148,16 @@ Public Module EnumModule
         Step2          '已簽章  //數字6與數字0: CN簽署         
         Step3         '憑證未撤銷
         Finished
+        Init
+        Start
+        Plan
+        Verify
+        Reported
+        NotRunned
+        PackageIsSelected
+        產生鑑定報告
+        調閱件數統計
+        調閱所有電子檔案
     End Enum
 
 End Module

@@ -40,7 +40,7 @@ Partial Public Class XMLFile
     ''' </summary>
     ''' <param name="fileName">XML檔案</param>
     ''' <remarks></remarks>
-    Public Sub New(ByVal fileName As String, ByVal checkOcspFlag As Boolean, ByVal checksign As Boolean, Optional ByVal planNo As String = "")
+    Public Sub New(ByVal fileName As String, ByVal checkOcspFlag As Boolean, Optional ByVal checksign As Boolean = True, Optional ByVal planNo As String = "")
         _imageLimitList.Add("TIF")
         _imageLimitList.Add("TIFF")
         _imageLimitList.Add("PDF")
@@ -95,26 +95,21 @@ Partial Public Class XMLFile
                             Else
                                 For i = 0 To ps.Count - 1
                                     If i = 0 Then
-                                        Dim tmpempMdbFilePath As String = "Provider=microsoft.jet.oledb.4.0;Data Source=" + System.AppDomain.CurrentDomain.BaseDirectory.ToString() + "\Datas\log2.mdb" '案編單位代碼
-                                        Dim tmpequestConnection As New OleDbConnection(tmpempMdbFilePath)
-                                        tmpequestConnection.Open()
+                                        '案編單位代碼
                                         Dim tmpsqlStr6 As String = "SELECT * FROM Orgs"
-                                        Dim tmpmyOleDbCommand6 As New OleDbCommand(tmpsqlStr6, tmpequestConnection)
-                                        Dim tmpempmyOleDbDataReader As OleDbDataReader = tmpmyOleDbCommand6.ExecuteReader()
+                                        Dim tmpdt As DataTable = DataAcess.CommonDB.ExecuteSelectQuery(tmpsqlStr6)
                                         Dim tmplist As New stringCollection
                                         Dim ss As String
-                                        Do While tmpempmyOleDbDataReader.Read()
+                                        For Each tmprow As DataRow In tmpdt.Rows
                                             Try
-                                                If Not IsDBNull(tmpempmyOleDbDataReader("OrgCode")) Then
-                                                    If tmpempmyOleDbDataReader("OrgCode").Length >= 10 Then
-                                                        tmplist.Add(CStr(tmpempmyOleDbDataReader("OrgCode").Substring(0, 10)))
+                                                If Not IsDBNull(tmprow("OrgCode")) Then
+                                                    If tmprow("OrgCode").Length >= 10 Then
+                                                        tmplist.Add(CStr(tmprow("OrgCode").Substring(0, 10)))
                                                     End If
                                                 End If
                                             Catch ex As Exception
                                             End Try
-                                        Loop
-                                        tmpempmyOleDbDataReader.Close()
-                                        tmpequestConnection.Close()
+                                        Next
                                         If ps(0).Length >= 10 Then
                                             ss = ps(0).Substring(0, 10)
                                         End If

@@ -16,6 +16,7 @@ End Class
 Public Class DocValidity
     Public Volume As String = ""
     Public DocNo As String = ""
+    Public FilePath As String = ""
 
     Public KeepYear As String = ""
     Public CreateYear As String = ""

@@ -156,9 +156,10 @@ Partial Public Class frmDetailScreen
             If _dtdPath.Value <> Application.StartupPath & "\DTDS" Then
                 AppSettings.CustomDTDPath = _dtdPath.Value
             End If
-            ' Saving writes back any defaults filled in above. RefreshSection makes later reads
-            ' through ConfigurationManager see the saved file instead of the cached section.
-            config.Save(ConfigurationSaveMode.Modified)
+            ' Saving writes back any defaults filled in above. The whole section is written: Mono
+            ' leaves an unchanged appSettings out of a Modified save. RefreshSection makes later
+            ' reads through ConfigurationManager see the saved file instead of the cached section.
+            config.Save(ConfigurationSaveMode.Full)
             ConfigurationManager.RefreshSection("appSettings")
             ' The resolver is built from the default DTDPath, not from CustomDTDPath.
             Entity.XMLFile._xmlResolver = New myXmlResolver(AppSettings.DTDPath)
@@ -166,10 +167,9 @@ Partial Public Class frmDetailScreen
 
             AppSettings.datasPath = Application.StartupPath + "\Datas"
 
-            DataAcess.configuration.連結方式 = DataAcess.configuration.ConnectionType.OleDb
-            ' The Jet 4.0 OLE DB provider is 32-bit only, so the log database opens only when the
-            ' process runs as 32-bit.
-            DataAcess.configuration.連結字串 = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0};User ID=Admin;Password=", AppSettings.logdb)
+            DataAcess.configuration.連結方式 = DataAcess.configuration.ConnectionType.ODBC
+            ' The log database is SQLite, reached through the ODBC driver SQLite3.
+            DataAcess.configuration.連結字串 = "Driver=SQLite3;Database=" & AppSettings.logdb
 
 
             Dim doc As New XmlDocument

@@ -3,7 +3,7 @@ Imports Com.Fennono.DigitalFilesToolKits.Entity
 Imports Com.Fennono.DigitalFilesToolKits.Entity.EnumModule
 Imports System.IO
 Imports System.Xml
-Imports CertUtil
+Imports Com.Fennono.DigitalFilesToolKits.Entity.CertUtil
 Imports System.Data.SqlClient
 Imports System.Security.Cryptography
 Imports System.Security.Cryptography.X509Certificates

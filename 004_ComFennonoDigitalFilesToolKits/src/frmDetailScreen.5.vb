@@ -10,7 +10,7 @@ Imports System.Text
 Imports SE153CardCert
 Imports System.Security.Cryptography
 Imports System.Security.Cryptography.X509Certificates
-Imports CertUtil
+Imports Com.Fennono.DigitalFilesToolKits.Entity.CertUtil
 
 Partial Public Class frmDetailScreen
     Inherits System.Windows.Forms.Form

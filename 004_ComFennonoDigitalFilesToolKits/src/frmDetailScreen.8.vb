@@ -495,7 +495,7 @@ Partial Public Class frmDetailScreen
         ' ErrFileCollection lists files makeImage could not read. The page is still shown.
         If itn.ErrFileCollection.Count > 0 Then
 
-            Dim strAppend As New Text.StringBuilder("檔案:" + vbLf)
+            Dim strAppend As New System.Text.StringBuilder("檔案:" + vbLf)
             For i As Integer = 0 To itn.ErrFileCollection.Count - 1
                 strAppend.Append(itn.ErrFileCollection(i) + vbLf)
             Next
@@ -661,7 +661,7 @@ Partial Public Class frmDetailScreen
         Try
             If _currImageNode.ErrFileCollection.Count > 0 Then
 
-                Dim strAppend As New Text.StringBuilder("檔案:" + vbLf)
+                Dim strAppend As New System.Text.StringBuilder("檔案:" + vbLf)
                 For i As Integer = 0 To _currImageNode.ErrFileCollection.Count - 1
                     strAppend.Append(_currImageNode.ErrFileCollection(i) + vbLf)
                 Next

@@ -115,7 +115,7 @@ Partial Public Class frmDetailScreen
             ' This is set before the config file is written, so it keeps the new path even if the
             ' save below fails.
             AppSettings.CustomDTDPath = txtDTDPath.Text
-            Dim objConfig As Configuration = System.Configuration.ConfigurationManager.OpenExeConfiguration(System.Configuration.ConfigurationUserLevel.None)
+            Dim objConfig As System.Configuration.Configuration = System.Configuration.ConfigurationManager.OpenExeConfiguration(System.Configuration.ConfigurationUserLevel.None)
 
             ' An absent key returns Nothing here. The .Value access then throws, and that ends in
             ' the failure message.

@@ -1,0 +1,23 @@
+Imports System.IO
+Imports Com.Fennono.DigitalFilesToolKits.DataAcess
+
+''' <summary>002's CommonDB on a SQLite log database through ODBC, as the program sets it up.</summary>
+Public Class CommonDBTests
+    Private Shared Sub UseNewDatabase()
+        Dim db As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".mdb")
+        configuration.連結方式 = configuration.ConnectionType.ODBC
+        configuration.連結字串 = "Driver=SQLite3;Database=" & db
+        Assert.True(CommonDB.ExecuteModifyQuery("CREATE TABLE Orgs (OrgID INTEGER PRIMARY KEY, OrgName TEXT)"))
+    End Sub
+
+    <Fact>
+    Public Sub InsertUpdateSelectDelete()
+        UseNewDatabase()
+        Assert.True(CommonDB.ObjectInsert("OrgID=1,OrgName='檔案管理局'", "Orgs"))
+        Assert.True(CommonDB.ObjectUpdate("OrgName='國家發展委員會'", "OrgID=1", "Orgs"))
+        Dim dt As DataTable = CommonDB.Select("*", "OrgID=1", "Orgs")
+        Assert.Equal("國家發展委員會", dt.Rows(0)("OrgName").ToString)
+        Assert.True(CommonDB.ObjectDelete("OrgID=1", "Orgs"))
+        Assert.Equal(0, CommonDB.Select("*", "", "Orgs").Rows.Count)
+    End Sub
+End Class
