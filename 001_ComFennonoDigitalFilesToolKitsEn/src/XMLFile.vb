@@ -33,21 +33,21 @@ Partial Public Class XMLFile
     Private Shared sha1CSP As New SHA1CryptoServiceProvider
     Private Shared sha2CSP As New SHA256CryptoServiceProvider
 
-    Private _不符規定外部檔案集合 As stringCollection
-    Private _雜湊錯誤外部檔案集合 As stringCollection
-    Private _遺失外部檔案集合 As stringCollection
+    Private _不符規定外部檔案集合 As New stringCollection
+    Private _雜湊錯誤外部檔案集合 As New stringCollection
+    Private _遺失外部檔案集合 As New stringCollection
 
-    Private _違反原則集合 As stringCollection
-    Private _必要欄位未輸入集合 As stringCollection
-    Private _必要欄位輸入錯誤集合 As stringCollection
-    Private _必要欄位未輸入集合暫存 As stringCollection
-    Private _必要屬性未輸入集合 As stringCollection
-    Private _簽章錯誤元素ID集合 As stringCollection
-    Private _檔名錯誤集合 As stringCollection
+    Private _違反原則集合 As New stringCollection
+    Private _必要欄位未輸入集合 As New stringCollection
+    Private _必要欄位輸入錯誤集合 As New stringCollection
+    Private _必要欄位未輸入集合暫存 As New stringCollection
+    Private _必要屬性未輸入集合 As New stringCollection
+    Private _簽章錯誤元素ID集合 As New stringCollection
+    Private _檔名錯誤集合 As New stringCollection
 
 
 
-    Private _DI錯誤集合 As Dictionary(Of String, DIChecker.DICheckResult)
+    Private _DI錯誤集合 As New Dictionary(Of String, DIChecker.DICheckResult)
 
 
     Private _ocspChecked As Boolean
@@ -77,7 +77,7 @@ Partial Public Class XMLFile
     Private _sp As BaseStreamProvider
 
     Public XMLType As String
-    Private _lastDiFileName As stringCollection
+    Private _lastDiFileName As New stringCollection
     Private ex As Boolean
     Private meta As Boolean
 
