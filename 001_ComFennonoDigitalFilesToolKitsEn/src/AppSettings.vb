@@ -51,11 +51,13 @@ Public Class AppSettings
     End Property
 
     ''' <summary>
-    ''' 機關代碼(數字)，未設定為Nothing
+    ''' 機關代碼(數字)，未設定為Nothing。每次由執行檔組態讀取：選擇機關後存入組態即生效
+    ''' (Mono的RefreshSection不會重新載入已讀過的appSettings)
     ''' </summary>
     Public Shared ReadOnly Property OrgID() As String
         Get
-            Return System.Configuration.ConfigurationManager.AppSettings("OrgID")
+            Dim setting = System.Configuration.ConfigurationManager.OpenExeConfiguration(System.Configuration.ConfigurationUserLevel.None).AppSettings.Settings("OrgID")
+            Return If(setting Is Nothing, Nothing, setting.Value)
         End Get
     End Property
 

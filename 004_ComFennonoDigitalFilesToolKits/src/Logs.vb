@@ -26,7 +26,7 @@ Public Class Logs
         For Each file As DataRow In files.Rows
             Dim names As New List(Of String)
             For Each err As DataRow In errors.Select("FileID=" & file("FileID").ToString)
-                names.Add(CType(CInt(err("CategoryID")), EnumModule.XMLFile驗證結果).ToString)
+                names.Add([Enum].GetName(GetType(EnumModule.XMLFile驗證結果), CInt(err("CategoryID"))))
             Next
             file("ErrorLog") = String.Join(",", names)
         Next

@@ -1,13 +1,13 @@
 Imports System.Text
-Imports System.Data.OleDb
 Imports Com.Fennono.DigitalFilesToolKits.DataAcess
 Public Class Query
     Private Sub buttonQuery_Click(sender As Object, e As EventArgs) Handles buttonQuery.Click
         If reportViewer1.LocalReport.DataSources.Count > 0 Then reportViewer1.LocalReport.DataSources.Clear()
         Dim ds As DataSet = New DataSet1()
-        Dim conn As New OleDbConnection(configuration.連結字串)
-        Dim sql As New StringBuilder(String.Format("Select Files.FileName,Files.CheckDate,Files.ErrorMessage FROM Files INNER JOIN Orgs ON Files.OrgID = Orgs.OrgID Where Files.CheckDate >= #{0}# and Files.CheckDate <= #{1}#", dateTimePickerStart.Value.ToShortDateString, dateTimePickerEnd.Value.ToShortDateString))
-        If textBoxOrgan.Text.Equals(String.Empty) = False Then sql.Append("  and Orgs.OrgFullName like ?")
+        ' CheckDate is stored as yyyy/MM/dd text, so the dates are compared in that form.
+        Dim sql As New StringBuilder(String.Format("Select Files.FileName,Files.CheckDate,Files.ErrorMessage FROM Files INNER JOIN Orgs ON Files.OrgID = Orgs.OrgID Where Files.CheckDate >= '{0}' and Files.CheckDate <= '{1}'", dateTimePickerStart.Value.ToString("yyyy/MM/dd"), dateTimePickerEnd.Value.ToString("yyyy/MM/dd")))
+        ' CommonDB takes no parameters: single quotes are doubled to keep the name inside its literal.
+        If textBoxOrgan.Text.Equals(String.Empty) = False Then sql.Append(String.Format("  and Orgs.OrgFullName like '%{0}%'", textBoxOrgan.Text.Replace("'", "''")))
         ' "全部" (all) adds no condition. Passed and failed are told apart only by the exact text
         ' "無錯誤" in ErrorMessage.
         Select Case comboBoxErrCategory.Text
@@ -18,21 +18,14 @@ Public Class Query
         End Select
 
 
-        Dim cmd As New OleDbCommand(sql.ToString, conn)
-        If textBoxOrgan.Text.Equals(String.Empty) = False Then cmd.Parameters.AddWithValue("@OrgFullName", "%" & textBoxOrgan.Text & "%")
-        conn.Open()
-        Dim reader As OleDbDataReader = cmd.ExecuteReader()
-        Do While reader.Read()
+        For Each reader As DataRow In CommonDB.ExecuteSelectQuery(sql.ToString).Rows
             Dim dr As DataRow = ds.Tables(0).NewRow()
             dr("FileName") = reader("FileName").ToString()
             ' Target columns are "Date" and "Result", not the query's names.
             dr("Date") = reader("CheckDate").ToString()
             dr("Result") = reader("ErrorMessage").ToString()
             ds.Tables(0).Rows.Add(dr)
-        Loop
-
-        reader.Close()
-        conn.Close()
+        Next
 
         ' The name must match the data source name the embedded report expects.
         Dim reportDataSource As Microsoft.Reporting.WinForms.ReportDataSource = New Microsoft.Reporting.WinForms.ReportDataSource("DataSet1_DataTable1", ds.Tables(0))

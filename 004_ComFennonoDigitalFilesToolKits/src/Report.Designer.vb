@@ -44,7 +44,7 @@ Partial Class Report
         Me.reportViewer2.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
-        ReportDataSource1.Name = "電子檔案封裝檔檢測及瀏覽器_Statistics"
+        ReportDataSource1.Name = "Com_Fennono_DigitalFilesToolKits_Statistics"
         ReportDataSource1.Value = Me.StatisticsBindingSource
         Me.reportViewer2.LocalReport.DataSources.Add(ReportDataSource1)
         Me.reportViewer2.LocalReport.ReportEmbeddedResource = "Com.Fennono.DigitalFilesToolKits.ReportSessionStatistics.rdlc"
@@ -58,7 +58,7 @@ Partial Class Report
         Me.reportViewer1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
-        ReportDataSource2.Name = "Com_Fennono_DigitalFilesToolKits_Statistics"
+        ReportDataSource2.Name = "Com_Fennono_DigitalFilesToolKits_Entity_XMLFile"
         ReportDataSource2.Value = Me.XMLFileBindingSource
         Me.reportViewer1.LocalReport.DataSources.Add(ReportDataSource2)
         Me.reportViewer1.LocalReport.ReportEmbeddedResource = "Com.Fennono.DigitalFilesToolKits.ReportCheck.rdlc"

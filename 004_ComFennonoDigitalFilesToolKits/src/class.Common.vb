@@ -89,7 +89,24 @@ Partial Public Class frmDetailScreen
     Private Sub PictureBox32_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox32.Click
     End Sub
 
+    ''' <summary>
+    ''' With no OrgID kept, ChooseOrg asks for the agency and its OrgID is kept in the exe.config
+    ''' (appSettings OrgID). False when the choice was cancelled.
+    ''' </summary>
+    Friend Shared Function keepOrgID() As Boolean
+        If AppSettings.OrgID <> "" Then Return True
+        Using chooseOrg As New ChooseOrg("")
+            If chooseOrg.ShowDialog() <> DialogResult.OK Then Return False
+            Dim config As System.Configuration.Configuration = System.Configuration.ConfigurationManager.OpenExeConfiguration(System.Configuration.ConfigurationUserLevel.None)
+            config.AppSettings.Settings("OrgID").Value = chooseOrg.OrgID.ToString
+            config.Save(System.Configuration.ConfigurationSaveMode.Full)
+        End Using
+        Return True
+    End Function
+
     Friend Shared Sub writeLog(ByVal planNo As String, ByRef xmlFile As XMLFile)
+        ' Without an OrgID (the agency was not chosen) the check is not recorded.
+        If Not keepOrgID() Then Exit Sub
         Dim msg As String = ""
         Dim errorMsg As String = ""
         If xmlFile.xMLFile驗證結果 = EnumModule.XMLFile驗證結果.外部檔案不符合建議檔案格式 Then
@@ -109,8 +126,11 @@ Partial Public Class frmDetailScreen
             If xmlFile.containsIllegalSymbol Then
                 msg &= String.Format(",分類號 不可包含特定符號 ")
             End If
+        ElseIf xmlFile.xMLFile驗證結果 = EnumModule.XMLFile驗證結果.無錯誤 Then
+            msg = "無錯誤"
         Else
-            msg = [Enum].Format(GetType(EnumModule.XMLFile驗證結果), xmlFile.xMLFile驗證結果, "g")
+            ' The names of the value-0 aliases (無驗證結果, 通過驗證, 通過) are left out of the list.
+            msg = String.Join(", ", [Enum].Format(GetType(EnumModule.XMLFile驗證結果), xmlFile.xMLFile驗證結果, "g").Split(New String() {", "}, StringSplitOptions.None).Where(Function(n) CInt([Enum].Parse(GetType(EnumModule.XMLFile驗證結果), n)) <> 0))
         End If
 
         ' An empty planNo leaves PlanNo out of the insert.
@@ -136,7 +156,8 @@ Partial Public Class frmDetailScreen
 
             ' The result is read as bit flags. If the result is 6 and the enum has members 2 and
             ' 4, both become ErrorLog rows.
-            If (item And xmlFile.xMLFile驗證結果) = item Then
+            ' An alias shares its member's value and gives no second row.
+            If (item And xmlFile.xMLFile驗證結果) = item AndAlso Not errorList.Contains(item) Then
                 errorList.Add(item)
             End If
 

@@ -140,6 +140,7 @@ Partial Public Class frmDetailScreen
             MessageBox.Show(err)
         End If
 
+        If Not keepOrgID() Then Exit Sub
         ' Single quotes are doubled so the values stay inside their SQL string literals; OrgID is
         ' written without quotes, so it goes in as a bare value. The date is stored as text in
         ' yyyy/MM/dd form.

@@ -19,5 +19,3 @@ CREATE TABLE DataMate (PlanNo TEXT, DocNo TEXT, FileNo TEXT, FilePath TEXT, Crea
                        EnvelomentAlg TEXT, OrgSignAlog TEXT, PerSignAlog TEXT, TdesAlog TEXT, HashAlog TEXT);
 CREATE TABLE FileInfo (PlanNo TEXT, FileName TEXT, Type TEXT, Version TEXT, CreateYear TEXT, KeepYear TEXT, DocNo TEXT, FilePath TEXT, DocYear TEXT);
 CREATE TABLE FileInfoList (PlanNo TEXT, FileName TEXT, Type TEXT, DocNo TEXT, FilePath TEXT);
-
-INSERT INTO Orgs (OrgID, OrgCode, OrgFullName) VALUES (1, 'A000000000', '本機關');
