@@ -2,6 +2,7 @@ Imports System.IO
 Imports Com.Fennono.DigitalFilesToolKits.DataAcess
 
 ''' <summary>002's CommonDB on a SQLite log database through ODBC, as the program sets it up.</summary>
+<Collection("log database")>
 Public Class CommonDBTests
     Private Shared Sub UseNewDatabase()
         Dim db As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".mdb")
