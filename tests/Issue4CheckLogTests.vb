@@ -10,7 +10,6 @@ Imports Com.Fennono.DigitalFilesToolKits.Entity
 ''' </summary>
 <Collection("log database")>
 Public Class Issue4CheckLogTests
-    Implements IDisposable
 
     Private Const Head As String = "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbLf & "<!DOCTYPE 電子封裝檔 SYSTEM ""104_erencaps_utf8.dtd"">" & vbLf
     ' Passes every check (無錯誤): a 電子影音檔案 envelope with one 電子影音檔案資訊 and nothing to sign.
@@ -59,33 +58,12 @@ Public Class Issue4CheckLogTests
         Return db
     End Function
 
-    Private xvfb As Process
-    Private display As String
-
-    ''' <summary>
-    ''' Mode 1 of a fresh install on the given envelopes, on an X display of its own: Mono sets no _NET_WM_PID, so
-    ''' xdotool would also find the windows of programs that other tests start. The list and output folder are made here.
-    ''' </summary>
+    ''' <summary>Mode 1 of a fresh install on the given envelopes; the list and output folder are made here.</summary>
     Private Function StartMode1(install As String, files As String()) As Process
         Dim list As String = Path.Combine(NewFolder(), "list.txt")
         File.WriteAllText(list, String.Join(vbCrLf, files), Text.Encoding.ASCII)
-        Dim x As New ProcessStartInfo("Xvfb", "-displayfd 1 -screen 0 1280x1024x24")
-        x.UseShellExecute = False
-        x.RedirectStandardOutput = True
-        xvfb = Process.Start(x)
-        display = ":" & xvfb.StandardOutput.ReadLine.Trim
-        Dim psi As New ProcessStartInfo("mono", String.Format("""{0}"" 1 ""{1}"" ""{2}"" Y", Path.Combine(install, "ComFennonoDigitalFilesToolKits.exe"), list, NewFolder()))
-        psi.UseShellExecute = False
-        psi.WorkingDirectory = install
-        psi.EnvironmentVariables("LANG") = "zh_TW.UTF-8"
-        psi.EnvironmentVariables("MONO_IOMAP") = "all"
-        psi.EnvironmentVariables("DISPLAY") = display
-        Return Process.Start(psi)
+        Return ProgramRunner.Start(install, "1", list, NewFolder(), "Y")
     End Function
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If xvfb IsNot Nothing Then ProgramRunner.Stop(xvfb)
-    End Sub
 
     Private Shared Function ConfigOrgID(install As String) As String
         Dim doc As New Xml.XmlDocument
@@ -97,36 +75,24 @@ Public Class Issue4CheckLogTests
     Private Function WindowId(p As Process, title As String) As String
         Dim until As Date = Date.Now.AddSeconds(60)
         Do While Date.Now < until AndAlso Not p.HasExited
-            For Each id As String In Xdotool("search --onlyvisible --name """"").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                If Xdotool("getwindowname " & id).Trim = title Then Return id
+            For Each id As String In ProgramRunner.Xdotool(p, "search --onlyvisible --name """"").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                If ProgramRunner.Xdotool(p, "getwindowname " & id).Trim = title Then Return id
             Next
             Threading.Thread.Sleep(500)
         Loop
         Return ""
     End Function
 
-    Private Function Xdotool(args As String) As String
-        Dim psi As New ProcessStartInfo("xdotool", args)
-        psi.UseShellExecute = False
-        psi.RedirectStandardOutput = True
-        psi.EnvironmentVariables("DISPLAY") = display
-        Using x As Process = Process.Start(psi)
-            Dim output As String = x.StandardOutput.ReadToEnd
-            x.WaitForExit()
-            Return output
-        End Using
-    End Function
-
     ''' <summary>Clicks into ChooseOrg's 機關全銜 box; with a name, types it and presses Enter (確定).</summary>
-    Private Sub ChooseAgency(id As String, name As String)
-        Dim geometry As String() = Xdotool("getwindowgeometry --shell " & id).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+    Private Sub ChooseAgency(p As Process, id As String, name As String)
+        Dim geometry As String() = ProgramRunner.Xdotool(p, "getwindowgeometry --shell " & id).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
         Dim x As Integer = CInt(geometry.First(Function(l) l.StartsWith("X=")).Substring(2))
         Dim y As Integer = CInt(geometry.First(Function(l) l.StartsWith("Y=")).Substring(2))
-        Xdotool(String.Format("mousemove {0} {1} click 1", x + 150, y + 20))
+        ProgramRunner.Xdotool(p, String.Format("mousemove {0} {1} click 1", x + 150, y + 20))
         Threading.Thread.Sleep(300)
         If name = "" Then Return
-        Xdotool("type --delay 50 """ & name & """")
-        Xdotool("key Return")
+        ProgramRunner.Xdotool(p, "type --delay 50 """ & name & """")
+        ProgramRunner.Xdotool(p, "key Return")
     End Sub
 
     Private Shared Function Field(o As Object, name As String) As Object
@@ -183,10 +149,10 @@ Public Class Issue4CheckLogTests
         Try
             Dim first As String = WindowId(p, "選擇檔案來源機關")
             Assert.NotEqual("", first)
-            ChooseAgency(first, "")
-            Xdotool("key Escape")
+            ChooseAgency(p, first, "")
+            ProgramRunner.Xdotool(p, "key Escape")
             Threading.Thread.Sleep(3000)
-            ChooseAgency(WindowId(p, "選擇檔案來源機關"), "Test Agency")
+            ChooseAgency(p, WindowId(p, "選擇檔案來源機關"), "Test Agency")
             Assert.True(p.WaitForExit(120000))
         Finally
             ProgramRunner.Stop(p)

@@ -24,35 +24,52 @@ Public Module ProgramRunner
         Return target
     End Function
 
-    ''' <summary>Starts the program under Mono in the zh-TW culture with the given arguments.</summary>
+    ''' <summary>The X server and display each started program runs on: Mono sets no _NET_WM_PID, so each gets a display of its own.</summary>
+    Private ReadOnly displays As New Dictionary(Of Integer, KeyValuePair(Of Process, String))
+
+    ''' <summary>Starts the program under Mono in the zh-TW culture with the given arguments, on an X display of its own.</summary>
     Public Function Start(install As String, ParamArray args As String()) As Process
+        Dim x As New ProcessStartInfo("Xvfb", "-displayfd 1 -screen 0 1280x1024x24")
+        x.UseShellExecute = False
+        x.RedirectStandardOutput = True
+        Dim xvfb As Process = Process.Start(x)
+        Dim display As String = ":" & xvfb.StandardOutput.ReadLine.Trim
         Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(install, "ComFennonoDigitalFilesToolKits.exe") & """ " &
                                         String.Join(" ", args.Select(Function(a) """" & a & """")))
         psi.UseShellExecute = False
         psi.WorkingDirectory = install
         psi.EnvironmentVariables("LANG") = "zh_TW.UTF-8"
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
-        Return Process.Start(psi)
+        psi.EnvironmentVariables("DISPLAY") = display
+        Dim p As Process = Process.Start(psi)
+        SyncLock displays
+            displays(p.Id) = New KeyValuePair(Of Process, String)(xvfb, display)
+        End SyncLock
+        Return p
     End Function
 
-    ''' <summary>Names of the visible top-level windows of a process (xdotool), empty names left out.</summary>
-    Public Function WindowNames(p As Process) As List(Of String)
-        Dim names As New List(Of String)
-        Dim psi As New ProcessStartInfo("xdotool", "search --pid " & p.Id & " --maxdepth 1 --onlyvisible --name """"")
+    ''' <summary>Runs xdotool on the program's display and returns what it prints.</summary>
+    Public Function Xdotool(p As Process, args As String) As String
+        Dim psi As New ProcessStartInfo("xdotool", args)
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
+        SyncLock displays
+            psi.EnvironmentVariables("DISPLAY") = displays(p.Id).Value
+        End SyncLock
         Using x As Process = Process.Start(psi)
-            For Each id As String In x.StandardOutput.ReadToEnd.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                Dim g As New ProcessStartInfo("xdotool", "getwindowname " & id)
-                g.UseShellExecute = False
-                g.RedirectStandardOutput = True
-                Using n As Process = Process.Start(g)
-                    Dim name As String = n.StandardOutput.ReadToEnd.Trim
-                    If name <> "" Then names.Add(name)
-                End Using
-            Next
+            Dim output As String = x.StandardOutput.ReadToEnd
             x.WaitForExit()
+            Return output
         End Using
+    End Function
+
+    ''' <summary>Names of the visible top-level windows on the program's display, empty names left out.</summary>
+    Public Function WindowNames(p As Process) As List(Of String)
+        Dim names As New List(Of String)
+        For Each id As String In Xdotool(p, "search --maxdepth 1 --onlyvisible --name """"").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Dim name As String = Xdotool(p, "getwindowname " & id).Trim
+            If name <> "" Then names.Add(name)
+        Next
         Return names
     End Function
 
@@ -68,8 +85,17 @@ Public Module ProgramRunner
         Return names
     End Function
 
+    ''' <summary>Ends the program (if still running) and its X server.</summary>
     Public Sub [Stop](p As Process)
         If Not p.HasExited Then p.Kill()
         p.WaitForExit()
+        SyncLock displays
+            If displays.ContainsKey(p.Id) Then
+                Dim xvfb As Process = displays(p.Id).Key
+                If Not xvfb.HasExited Then xvfb.Kill()
+                xvfb.WaitForExit()
+                displays.Remove(p.Id)
+            End If
+        End SyncLock
     End Sub
 End Module

@@ -48,11 +48,12 @@ Public Class CommonDB
     '''   執行資料庫單一查詢
     ''' </summary>
     ''' <param name="SQLString">   資料庫查詢指令. </param>
+    ''' <param name="parameters">   依序代入查詢指令參數(?)的值. </param>
     ''' <returns>   查詢結果 DataTable. </returns>
     ''' -------------------------------------------------------------------------------------------------
-    Public Shared Function ExecuteSelectQuery(ByVal SQLString As String) As DataTable
+    Public Shared Function ExecuteSelectQuery(ByVal SQLString As String, ByVal ParamArray parameters As Object()) As DataTable
         Dim myDBAccess As BaseDBAccess = IniDBAccess()
-        Return myDBAccess.select(SQLString)
+        Return myDBAccess.select(SQLString, parameters)
     End Function
 
     ''' -------------------------------------------------------------------------------------------------

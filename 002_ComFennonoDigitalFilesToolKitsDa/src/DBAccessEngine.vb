@@ -21,9 +21,10 @@ Public MustInherit Class BaseDBAccess
     '''   資料庫查詢介面
     ''' </summary>
     ''' <param name="SqlString">   資料庫查詢指令. </param>
+    ''' <param name="parameters">   依序代入查詢指令參數(?)的值. </param>
     ''' <returns>   查詢結果 DataTable. </returns>
     ''' -------------------------------------------------------------------------------------------------
-    Public MustOverride Function [select](ByVal SqlString As String) As DataTable
+    Public MustOverride Function [select](ByVal SqlString As String, ByVal ParamArray parameters As Object()) As DataTable
 
     ''' -------------------------------------------------------------------------------------------------
     ''' <summary>
@@ -67,9 +68,12 @@ Public Class SQLDBAccess
         myConnection = New SqlConnection(dsn)
     End Sub
 
-    Public Overrides Function [select](ByVal SqlString As String) As DataTable
+    Public Overrides Function [select](ByVal SqlString As String, ByVal ParamArray parameters As Object()) As DataTable
         '開始查詢
         Dim myCommand As New SqlDataAdapter(SqlString, myConnection)
+        For Each value As Object In parameters
+            myCommand.SelectCommand.Parameters.AddWithValue("@p" & myCommand.SelectCommand.Parameters.Count, value)
+        Next
         '建立DataSet
         Dim myDataSet As New DataSet
         Try
@@ -149,9 +153,12 @@ Public Class OLEDBAccess
     ''' </summary>
     ''' <returns>Result Table</returns>
     ''' <remarks>Datatable</remarks>
-    Public Overrides Function [select](ByVal SqlString As String) As DataTable
+    Public Overrides Function [select](ByVal SqlString As String, ByVal ParamArray parameters As Object()) As DataTable
         '開始查詢
         Dim myCommand As New OleDbDataAdapter(SqlString, myConnection)
+        For Each value As Object In parameters
+            myCommand.SelectCommand.Parameters.AddWithValue("@p" & myCommand.SelectCommand.Parameters.Count, value)
+        Next
         '建立DataSet
         Dim myDataSet As New DataSet
         Try
@@ -235,9 +242,12 @@ Public Class ODBCDBAccess
     ''' </summary>
     ''' <returns>Result Table</returns>
     ''' <remarks>Datatable</remarks>
-    Public Overrides Function [select](ByVal SqlString As String) As DataTable
+    Public Overrides Function [select](ByVal SqlString As String, ByVal ParamArray parameters As Object()) As DataTable
         '開始查詢
         Dim myCommand As New OdbcDataAdapter(SqlString, myConnection)
+        For Each value As Object In parameters
+            myCommand.SelectCommand.Parameters.AddWithValue("@p" & myCommand.SelectCommand.Parameters.Count, value)
+        Next
         '建立DataSet
         Dim myDataSet As New DataSet
         Try

@@ -6,8 +6,7 @@ Public Class Query
         Dim ds As DataSet = New DataSet1()
         ' CheckDate is stored as yyyy/MM/dd text, so the dates are compared in that form.
         Dim sql As New StringBuilder(String.Format("Select Files.FileName,Files.CheckDate,Files.ErrorMessage FROM Files INNER JOIN Orgs ON Files.OrgID = Orgs.OrgID Where Files.CheckDate >= '{0}' and Files.CheckDate <= '{1}'", dateTimePickerStart.Value.ToString("yyyy/MM/dd"), dateTimePickerEnd.Value.ToString("yyyy/MM/dd")))
-        ' CommonDB takes no parameters: single quotes are doubled to keep the name inside its literal.
-        If textBoxOrgan.Text.Equals(String.Empty) = False Then sql.Append(String.Format("  and Orgs.OrgFullName like '%{0}%'", textBoxOrgan.Text.Replace("'", "''")))
+        If textBoxOrgan.Text.Equals(String.Empty) = False Then sql.Append("  and Orgs.OrgFullName like ?")
         ' "全部" (all) adds no condition. Passed and failed are told apart only by the exact text
         ' "無錯誤" in ErrorMessage.
         Select Case comboBoxErrCategory.Text
@@ -18,7 +17,9 @@ Public Class Query
         End Select
 
 
-        For Each reader As DataRow In CommonDB.ExecuteSelectQuery(sql.ToString).Rows
+        Dim parameters As New List(Of Object)
+        If textBoxOrgan.Text.Equals(String.Empty) = False Then parameters.Add("%" & textBoxOrgan.Text & "%")
+        For Each reader As DataRow In CommonDB.ExecuteSelectQuery(sql.ToString, parameters.ToArray).Rows
             Dim dr As DataRow = ds.Tables(0).NewRow()
             dr("FileName") = reader("FileName").ToString()
             ' Target columns are "Date" and "Result", not the query's names.
