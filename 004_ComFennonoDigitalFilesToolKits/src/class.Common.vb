@@ -220,6 +220,8 @@ Public Class MediaEnvelope
                     ' end this constructor.
                     XMLFile.mediaEnveFiles.Add(referencePath, organEnvelope)
                 End If
+                ' MetaData.XML is the volume's metadata file, not an electronic file envelope.
+                If references(i).Attributes("URI").Value.ToLower.Contains("metadata") Then Continue For
                 Dim filePath As String = CheckTransferEnvelope.RelativePathTo(envelopeFilePath, references(i).Attributes("URI").Value)
                 If File.Exists(filePath) Then
                     Dim envelopeFile As New XMLFile(filePath, False)

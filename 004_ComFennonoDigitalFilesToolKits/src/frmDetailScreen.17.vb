@@ -563,7 +563,7 @@ Partial Public Class frmDetailScreen
 
         pBarEnve.Minimum = 1
 
-        pBarEnve.Maximum = cntAll
+        pBarEnve.Maximum = Math.Max(cntAll, 1)
         pBarEnve.Value = 1
         pBarEnve.Step = 1
 
@@ -673,7 +673,7 @@ Partial Public Class frmDetailScreen
             sum += countFiles(diArr(i).FullName)
         Next
 
-        Dim ff As FileInfo() = di.GetFiles("*.xml")
+        Dim ff As FileInfo() = Array.FindAll(di.GetFiles(), Function(f) f.Extension.ToLower = ".xml")
         sum += ff.Length
 
         Return sum
@@ -684,9 +684,10 @@ Partial Public Class frmDetailScreen
         Dim diArr As DirectoryInfo() = di.GetDirectories()
         For i As Integer = 0 To diArr.Length - 1
             countFiles1(diArr(i).FullName)
+            If _break Then Exit Sub
         Next
 
-        Dim ff As FileInfo() = di.GetFiles("*.xml")
+        Dim ff As FileInfo() = Array.FindAll(di.GetFiles(), Function(f) f.Extension.ToLower = ".xml")
         For i As Integer = 0 To ff.Length - 1
             Application.DoEvents()
 
@@ -701,7 +702,6 @@ Partial Public Class frmDetailScreen
             End If
 
             If _break Then
-                ResetEnveCheck()
                 Exit Sub
             End If
         Next
