@@ -239,7 +239,7 @@ Public Class Issue9MenuThreeTests
     End Function
 
     <Fact>
-    Public Sub TransferTreeChecksWithRightCountsAndStops()
+    Public Sub TransferTreeChecksWithRightCountsStopsAndEmptyFolderGivesZero()
         Dim pki As String = TempFolder()
         Openssl(pki, "req -x509 -newkey rsa:2048 -nodes -keyout ca.key -out ca.pem -days 3650 -subj ""/CN=Issue9 Test CA"" " &
                 "-addext basicConstraints=critical,CA:TRUE -addext keyUsage=critical,keyCertSign,cRLSign")
@@ -278,12 +278,11 @@ Public Class Issue9MenuThreeTests
             Dim runner As Issue9EnveCheckRunner = CType(domain.CreateInstanceAndUnwrap(GetType(Issue9EnveCheckRunner).Assembly.FullName,
                                                                                       GetType(Issue9EnveCheckRunner).FullName), Issue9EnveCheckRunner)
             runner.Setup(install)
+            ' Each check is recorded: one Files row per envelope (MetaData.XML is not an electronic file envelope).
             Dim goodCounts As String() = runner.Check(good, False)
             Assert.Equal({"TRANSFER_ENVE.XML=無錯誤", "MEDIA_ENVE.XML=無錯誤", "1130101001001001O.XML=無錯誤", "1130101001001002O.XML=無錯誤"},
                          runner.Logged())
             Assert.Equal({"受檢數量：1，錯誤數量：0", "受檢數量：1，錯誤數量：0(應檢數量：1)", "受檢數量：2，錯誤數量：0(應檢數量：2)"}, goodCounts)
-            Assert.Equal({"TRANSFER_ENVE.XML=無錯誤", "MEDIA_ENVE.XML=無錯誤", "1130101001001001O.XML=無錯誤", "1130101001001002O.XML=無錯誤"},
-                         runner.Logged())
             ' The tampered item fails its own signature, and the media envelope's digest of it no longer matches.
             Dim tamperedCounts As String() = {"受檢數量：1，錯誤數量：0", "受檢數量：1，錯誤數量：1(應檢數量：1)", "受檢數量：2，錯誤數量：1(應檢數量：2)"}
             Assert.Equal(tamperedCounts, runner.Check(tampered, False))
