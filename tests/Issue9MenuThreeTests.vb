@@ -251,6 +251,7 @@ Public Class Issue9MenuThreeTests
         Dim signer As New X509Certificate2(Path.Combine(pki, "s.pfx"), "test", X509KeyStorageFlags.Exportable)
 
         Dim install As String = ProgramRunner.NewInstall()
+        ProgramRunner.KeepAgency(install)
         Dim list As String = Path.Combine(install, "Datas", "CAWhiteList.xml")
         File.WriteAllText(list, "<?xml version=""1.0"" encoding=""utf-8""?><CAWhiteList><CA><thumbprint>" & ca.Thumbprint.ToLower & "</thumbprint></CA></CAWhiteList>")
         File.WriteAllText(Path.Combine(install, "Datas", "CA_Hash.txt"), BitConverter.ToString(SHA1.Create.ComputeHash(File.ReadAllBytes(list))).Replace("-", ""))

@@ -24,6 +24,15 @@ Public Module ProgramRunner
         Return target
     End Function
 
+    ''' <summary>Keeps agency 1 (an Orgs row and OrgID in the exe.config) in an install, so that checks are recorded without ChooseOrg.</summary>
+    Public Sub KeepAgency(install As String)
+        Dim psi As New ProcessStartInfo("sqlite3", """" & Path.Combine(install, "Datas", "log2.mdb") & """ ""INSERT INTO Orgs (OrgID, OrgCode, OrgFullName) VALUES (1, 'A123456789', 'Test Agency');""")
+        psi.UseShellExecute = False
+        Process.Start(psi).WaitForExit()
+        Dim config As String = Path.Combine(install, "ComFennonoDigitalFilesToolKits.exe.config")
+        File.WriteAllText(config, File.ReadAllText(config).Replace("key=""OrgID"" value=""""", "key=""OrgID"" value=""1"""))
+    End Sub
+
     ''' <summary>The X server and display each started program runs on: Mono sets no _NET_WM_PID, so each gets a display of its own.</summary>
     Private ReadOnly displays As New Dictionary(Of Integer, KeyValuePair(Of Process, String))
 
