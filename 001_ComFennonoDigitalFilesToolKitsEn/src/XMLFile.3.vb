@@ -192,14 +192,16 @@ Partial Public Class XMLFile
     End Sub
 
     Public Sub checkOCSP()
-        ' Runs once per instance. It only flags entries whose certificate is missing and makes
-        ' no OCSP query.
+        ' Runs once per instance. It flags entries whose certificate is missing and asks the
+        ' OCSP responder for the status of the others (certStatus).
         If Not Me._ocspChecked Then
             If Me._crs IsNot Nothing Then
                 For i = 0 To Me._crs.Length - 1
                     If Me._crs(i).X509Certificate Is Nothing Then
                         Me._xMLFile驗證結果 = Me._xMLFile驗證結果 Or EnumModule.XMLFile驗證結果.憑證錯誤
                         Me._crs(i).Message = "憑證不存在"
+                    Else
+                        certStatus(Me._crs(i))
                     End If
                 Next
             End If

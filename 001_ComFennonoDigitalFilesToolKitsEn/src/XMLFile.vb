@@ -78,7 +78,7 @@ Partial Public Class XMLFile
 
     Public XMLType As String
     Private _lastDiFileName As New stringCollection
-    Private ex As Boolean
+    Private ex As Boolean = True
     Private meta As Boolean
 
 End Class

@@ -696,10 +696,10 @@ Partial Public Class XMLFile
     Private Function IsInsidePackageFolder(uriValue As String) As Boolean
         Dim baseDir As String = Path.GetFullPath(Path.GetDirectoryName(New Uri(xmlDocument.BaseURI).LocalPath))
         Dim fullPath As String = Path.GetFullPath(baseDir & "\" & uriValue)
-        ' The trailing backslash stops a sibling folder from passing as inside. With base
+        ' The trailing separator stops a sibling folder from passing as inside. With base
         ' "C:\pkg", "C:\pkg2\a.pdf" would match a bare prefix but does not match "C:\pkg\".
         ' The comparison ignores case, as Windows paths do.
-        If Not baseDir.EndsWith("\") Then baseDir &= "\"
+        If Not baseDir.EndsWith(Path.DirectorySeparatorChar) Then baseDir &= Path.DirectorySeparatorChar
         Return fullPath.StartsWith(baseDir, StringComparison.OrdinalIgnoreCase)
     End Function
 

@@ -327,7 +327,7 @@ Partial Public Class frmDetailScreen
                         If (pathVeried(sPackageFolder) = False) Then
                             msg &= "目的資料夾不存在" & vbLf
                         End If
-                        If (My.Application.CommandLineArgs(2) = "") Then
+                        If (My.Application.CommandLineArgs(3) = "") Then
                             msg &= "是否要關閉介面視窗參數未填寫" & vbLf
                         End If
                     End If
@@ -468,6 +468,8 @@ Partial Public Class frmDetailScreen
 
     Private Sub Menu1_Init()
         Cert.certUtil = cutl
+        RemoveHandler rbtOCSP_True.CheckedChanged, AddressOf rbtOCSP_True_CheckedChanged
+        RemoveHandler rbtCheckSignature_True.CheckedChanged, AddressOf rbtCheckSignature_True_CheckedChanged
         AddHandler rbtOCSP_True.CheckedChanged, AddressOf rbtOCSP_True_CheckedChanged
         AddHandler rbtCheckSignature_True.CheckedChanged, AddressOf rbtCheckSignature_True_CheckedChanged
         ' With no sign steps to show, the splitter moves to the full height so the lower pane is

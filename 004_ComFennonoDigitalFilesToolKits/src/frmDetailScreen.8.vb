@@ -233,7 +233,7 @@ Partial Public Class frmDetailScreen
                 _XMLFileCollection.Clear()
                 checkDirectory(dirPath, Me.treeViewFiles.Nodes)
             Else
-                checkFile(Me.treeViewFiles.Nodes.Item(0).Text)
+                checkFile(TryCast(Me.treeViewFiles.Nodes.Item(0), Entity.XMLFileTreeNode).xmlFile.fileName)
             End If
             Me.pnlSubMenu1_1Content.Visible = True
             Me.pnlSubMenu1_2Content.Visible = False

@@ -133,9 +133,9 @@ Partial Public Class frmDetailScreen
                 objConfig.AppSettings.Settings("rbtCheckSignature").Value = "False"
             End If
 
-            ' Modified mode writes only changed settings. RefreshSection makes later AppSettings
-            ' reads see the new values without a restart.
-            objConfig.Save(System.Configuration.ConfigurationSaveMode.Modified)
+            ' The whole section is written: Mono leaves appSettings out of a Modified save.
+            ' RefreshSection makes later AppSettings reads see the new values without a restart.
+            objConfig.Save(System.Configuration.ConfigurationSaveMode.Full)
             System.Configuration.ConfigurationManager.RefreshSection("appSettings")
             ShowWarnMsg("儲存成功")
         Catch ex As Exception
