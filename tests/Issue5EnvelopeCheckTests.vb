@@ -180,45 +180,143 @@ Public Class Issue5Pki
     End Sub
 End Class
 
-''' <summary>Issue 5: 檢測封裝檔 (check an envelope or a folder, results, settings, CA white list, OCSP, mode 1).</summary>
-Public Class Issue5EnvelopeCheckTests
-    ''' <summary>Starts the program of a fresh install with the test CAs in its certificate store.</summary>
-    Private Shared Function StartProgram(pki As Issue5Pki, install As String, ParamArray args As String()) As Process
-        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(install, "ComFennonoDigitalFilesToolKits.exe") & """ " &
+''' <summary>
+''' The program of a fresh install on an X display of its own (Xvfb), with the test CAs in its certificate store;
+''' controls are found by their text (each is an X window named by it) and clicked and typed into with xdotool.
+''' </summary>
+Public Class Issue5Screen
+    Implements IDisposable
+
+    Public ReadOnly Install As String = ProgramRunner.NewInstall()
+    Private ReadOnly _display As String
+    Private ReadOnly _xvfb As Process
+    Private ReadOnly _pki As Issue5Pki
+    Private _program As Process
+
+    Public Sub New(pki As Issue5Pki)
+        _pki = pki
+        Dim n As Integer = New Random().Next(150, 400)
+        Do While File.Exists("/tmp/.X" & n & "-lock")
+            n += 1
+        Loop
+        _display = ":" & n
+        Dim psi As New ProcessStartInfo("Xvfb", _display & " -screen 0 1280x1024x24")
+        psi.UseShellExecute = False
+        psi.RedirectStandardError = True
+        _xvfb = Process.Start(psi)
+        Dim until As Date = Date.Now.AddSeconds(20)
+        Do Until File.Exists("/tmp/.X11-unix/X" & n) OrElse Date.Now > until
+            Threading.Thread.Sleep(100)
+        Loop
+    End Sub
+
+    Public Function Start(ParamArray args As String()) As Process
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(Install, "ComFennonoDigitalFilesToolKits.exe") & """ " &
                                         String.Join(" ", args.Select(Function(a) """" & a & """")))
         psi.UseShellExecute = False
-        psi.WorkingDirectory = install
+        psi.WorkingDirectory = Install
         psi.EnvironmentVariables("LANG") = "zh_TW.UTF-8"
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
-        psi.EnvironmentVariables("XDG_CONFIG_HOME") = pki.CertStoreHome()
-        Return Process.Start(psi)
+        psi.EnvironmentVariables("DISPLAY") = _display
+        psi.EnvironmentVariables("XDG_CONFIG_HOME") = _pki.CertStoreHome()
+        _program = Process.Start(psi)
+        Return _program
     End Function
 
-    ''' <summary>Rows of the install's log database: file name → ErrorMessage.</summary>
-    Private Shared Function LoggedResults(install As String) As Dictionary(Of String, String)
-        Dim psi As New ProcessStartInfo("sqlite3", """" & Path.Combine(install, "Datas", "log2.mdb") & """ ""select FileName || '|' || ErrorMessage from Files""")
+    Public Sub [Stop]()
+        If _program IsNot Nothing AndAlso Not _program.HasExited Then _program.Kill()
+        If _program IsNot Nothing Then _program.WaitForExit()
+    End Sub
+
+    Private Function Xdotool(args As String) As String
+        Dim psi As New ProcessStartInfo("bash", "-c """ & args.Replace("""", "\""") & """")
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
         psi.StandardOutputEncoding = Text.Encoding.UTF8
-        Dim d As New Dictionary(Of String, String)
+        psi.EnvironmentVariables("DISPLAY") = _display
         Using p As Process = Process.Start(psi)
-            For Each line As String In p.StandardOutput.ReadToEnd.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                Dim parts As String() = line.Split("|"c)
-                d(parts(0)) = parts(1)
-            Next
+            Dim o As String = p.StandardOutput.ReadToEnd
             p.WaitForExit()
+            Return o
         End Using
-        Return d
     End Function
 
+    ''' <summary>Window ids and names (control texts), in xdotool's order; only shown ones unless all.</summary>
+    Public Function Windows(Optional all As Boolean = False) As List(Of KeyValuePair(Of String, String))
+        Dim l As New List(Of KeyValuePair(Of String, String))
+        For Each line As String In Xdotool("for w in $(xdotool search " & If(all, "", "--onlyvisible ") &
+                                           "--name .); do echo ""$w|$(xdotool getwindowname $w)""; done").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Dim bar As Integer = line.IndexOf("|"c)
+            l.Add(New KeyValuePair(Of String, String)(line.Substring(0, bar), line.Substring(bar + 1)))
+        Next
+        Return l
+    End Function
+
+    ''' <summary>Waits until a shown control has that text.</summary>
+    Public Function WaitFor(name As String, seconds As Integer) As Boolean
+        Dim until As Date = Date.Now.AddSeconds(seconds)
+        Do
+            If Windows().Any(Function(w) w.Value = name) Then Return True
+            Threading.Thread.Sleep(500)
+        Loop While Date.Now < until
+        Return False
+    End Function
+
+    ''' <summary>Clicks the index-th shown control with that text, at (dx, dy) from its top left corner.</summary>
+    Public Sub Click(name As String, Optional index As Integer = 0, Optional dx As Integer = 5, Optional dy As Integer = 5)
+        Dim id As String = Windows().Where(Function(w) w.Value = name).ElementAt(index).Key
+        Xdotool("xdotool mousemove --window " & id & " " & dx & " " & dy & " click 1")
+        Threading.Thread.Sleep(1000)
+    End Sub
+
+    Public Sub Type(text As String)
+        Xdotool("xdotool type --delay 10 '" & text & "'")
+    End Sub
+
+    ''' <summary>Closes the message box the program shows (its OK button).</summary>
+    Public Sub CloseMessage()
+        Assert.True(WaitFor("OK", 60))
+        Xdotool("xdotool key Return")
+        Threading.Thread.Sleep(1000)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        [Stop]()
+        If Not _xvfb.HasExited Then _xvfb.Kill()
+    End Sub
+End Class
+
+''' <summary>Issue 5: 檢測封裝檔 (check an envelope or a folder, results, settings, CA white list, OCSP, mode 1).</summary>
+Public Class Issue5EnvelopeCheckTests
+    ''' <summary>Rows of the install's log database, in order: file name and ErrorMessage.</summary>
+    Private Shared Function Logged(install As String) As List(Of String())
+        Dim psi As New ProcessStartInfo("sqlite3", """" & Path.Combine(install, "Datas", "log2.mdb") & """ ""select FileName || '|' || ErrorMessage from Files order by FileID""")
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        psi.StandardOutputEncoding = Text.Encoding.UTF8
+        Using p As Process = Process.Start(psi)
+            Dim rows = p.StandardOutput.ReadToEnd.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.Split("|"c)).ToList
+            p.WaitForExit()
+            Return rows
+        End Using
+    End Function
+
+    Private Shared Function Waited(f As Func(Of Boolean), seconds As Integer) As Boolean
+        Dim until As Date = Date.Now.AddSeconds(seconds)
+        Do Until f() OrElse Date.Now > until
+            Threading.Thread.Sleep(500)
+        Loop
+        Return f()
+    End Function
+
+    ''' <summary>Mode 1 over a folder of the envelope and its one-change variants: the result file and the log tell each finding.</summary>
     <Fact>
-    Public Sub Mode1WritesResultsOfEachVariant()
-        Using pki As New Issue5Pki
+    Public Sub Mode1WritesTheResultOfEachEnvelope()
+        Using pki As New Issue5Pki, screen As New Issue5Screen(pki)
             pki.StartResponder()
-            Dim install As String = ProgramRunner.NewInstall()
-            pki.WriteWhiteList(Path.Combine(install, "Datas"))
+            pki.WriteWhiteList(Path.Combine(screen.Install, "Datas"))
             Dim root As String = Path.Combine(pki.Folder, "envs")
-            Dim good As String = pki.Envelope(Path.Combine(root, "good"), pki.Good)
+            pki.Envelope(Path.Combine(root, "good"), pki.Good)
             pki.Envelope(Path.Combine(root, "dtd"), pki.Good, "<未宣告元素/>")
             File.Delete(Path.Combine(Path.GetDirectoryName(pki.Envelope(Path.Combine(root, "missing"), pki.Good)), "page1.png"))
             File.AppendAllText(Path.Combine(Path.GetDirectoryName(pki.Envelope(Path.Combine(root, "changed"), pki.Good)), "page1.png"), "x")
@@ -232,13 +330,111 @@ Public Class Issue5EnvelopeCheckTests
             File.WriteAllText(list, root & vbLf)
             Dim outDir As String = Path.Combine(pki.Folder, "out")
             Directory.CreateDirectory(outDir)
-            Dim p As Process = StartProgram(pki, install, "1", list, outDir, "Y")
-            Assert.True(p.WaitForExit(120000))
-            Dim results As String() = Directory.GetFiles(outDir, "檢測結果*.xml")
-            Assert.Single(results)
-            Dim text As String = File.ReadAllText(results(0))
-            Dim logged = LoggedResults(install)
-            File.WriteAllText("/tmp/i5dbg.txt", text & String.Join(vbLf, logged.Select(Function(kv) kv.Key & "=" & kv.Value)))
+
+            Assert.True(screen.Start("1", list, outDir, "Y").WaitForExit(120000))
+
+            Dim doc As XDocument = XDocument.Load(Directory.GetFiles(outDir, "檢測結果*.xml").Single)
+            Dim result = Function(name As String) doc.Root.Elements("檔案").Single(Function(f) f.Attribute("檔名").Value.Contains("/" & name & "/"))
+            Dim errors = Function(name As String, part As String) String.Join(";", result(name).Element(part).Elements("檢測錯誤").Select(Function(e) e.Value))
+            Assert.Empty(result("good").Descendants("檢測錯誤"))
+            Assert.Equal(6, result("good").Descendants("檢測正確").Count)
+            Assert.Contains("狀態 : 未廢止", result("good").Element("憑證資訊").Value)
+            Assert.Contains("未宣告元素", errors("dtd", "格式檢測"))
+            Assert.Equal("page1.png;page1.png", errors("missing", "遺失外部檔案檢測"))
+            Assert.Equal("page1.png;page1.png", errors("changed", "外部檔案雜湊值檢測"))
+            Assert.StartsWith("Signature Id:PKG  驗簽失敗", errors("badsig", "簽章檢測"))
+            Assert.Contains("狀態 : 已廢止", result("revoked").Element("憑證資訊").Value)
+            Dim byFolder = Logged(screen.Install).ToDictionary(Function(r) Path.GetFileName(Path.GetDirectoryName(r(0))), Function(r) r(1))
+            Assert.Equal("無錯誤", byFolder("good"))
+            Assert.Equal("無錯誤", byFolder("revoked"))
+            Assert.EndsWith(", 憑證錯誤", byFolder("untrusted"))
+            Assert.EndsWith(", 格式錯誤", byFolder("dtd"))
+        End Using
+    End Sub
+
+    ''' <summary>Mode 1 without the close flag (fourth argument) is refused with a message, and nothing is written.</summary>
+    <Fact>
+    Public Sub Mode1WithoutCloseFlagIsRefused()
+        Using pki As New Issue5Pki, screen As New Issue5Screen(pki)
+            Dim list As String = Path.Combine(pki.Folder, "list.txt")
+            File.WriteAllText(list, pki.Envelope(Path.Combine(pki.Folder, "good"), pki.Good) & vbLf)
+            screen.Start("1", list, pki.Folder, "")
+            Assert.True(screen.WaitFor("OK", 90))
+            Assert.Empty(Directory.GetFiles(pki.Folder, "檢測結果*.xml"))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' From the window: 執行檢測 on one envelope typed into the path box gives a green (無錯誤) result; the OCSP
+    ''' option turned on in 設定, after 電子檔案檢測與瀏覽工具 was opened again, re-checks that file once and shows
+    ''' its certificates as 未廢止.
+    ''' </summary>
+    <Fact>
+    Public Sub CheckOneEnvelopeAndRecheckWithOcsp()
+        Using pki As New Issue5Pki, screen As New Issue5Screen(pki)
+            pki.StartResponder()
+            pki.WriteWhiteList(Path.Combine(screen.Install, "Datas"))
+            Dim good As String = pki.Envelope(Path.Combine(pki.Folder, "good"), pki.Good)
+            screen.Start()
+            Assert.True(screen.WaitFor("執行檢測", 90))
+            screen.Click("開啟檔案")
+            screen.Click("開啟檔案", dx:=260, dy:=12)
+            screen.Type(good)
+            screen.Click("執行檢測")
+            Assert.True(Waited(Function() Logged(screen.Install).Count = 1, 60))
+            Assert.Equal({good, "無錯誤"}, Logged(screen.Install)(0))
+
+            screen.Click("電子檔案檢測與瀏覽工具")
+            screen.Click("電子檔案檢測與瀏覽工具")
+            screen.Click("設定")
+            screen.Click("是", 0)
+            Assert.True(Waited(Function() Logged(screen.Install).Count > 1, 60))
+            Threading.Thread.Sleep(3000)
+            Dim rows = Logged(screen.Install)
+            Assert.Equal(2, rows.Count)
+            Assert.Equal({good, "無錯誤"}, rows(1))
+            screen.Click("檢測結果", dx:=532, dy:=32)
+            Assert.Contains(screen.Windows(), Function(w) w.Value.Contains("狀態 : 未廢止"))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' 設定: 更新 puts a chosen CAWhiteList.xml and its hash into Datas; 憑證檢測 是 + 儲存設定 is kept in the exe.config
+    ''' over a restart; a changed white list is restored from lib at the next 執行檢測.
+    ''' </summary>
+    <Fact>
+    Public Sub SettingsAndWhiteListUpdate()
+        Using pki As New Issue5Pki, screen As New Issue5Screen(pki)
+            Dim chosen As String = Path.Combine(pki.Folder, "chosen")
+            Directory.CreateDirectory(chosen)
+            pki.WriteWhiteList(chosen)
+            screen.Start()
+            Assert.True(screen.WaitFor("執行檢測", 90))
+            screen.Click("設定")
+            screen.Click("標準版CA白名單路徑", dx:=200, dy:=8)
+            screen.Type(Path.Combine(chosen, "CAWhiteList.xml"))
+            screen.Click("更新白名單")
+            screen.CloseMessage()
+            Dim datas As String = Path.Combine(screen.Install, "Datas")
+            Assert.Equal(File.ReadAllText(Path.Combine(chosen, "CAWhiteList.xml")), File.ReadAllText(Path.Combine(datas, "CAWhiteList.xml")))
+            Assert.Equal(File.ReadAllText(Path.Combine(chosen, "CA_Hash.txt")), File.ReadAllText(Path.Combine(datas, "CA_Hash.txt")))
+            screen.Click("是", 0)
+            screen.Click("儲存設定")
+            screen.CloseMessage()
+            screen.Stop()
+
+            screen.Start()
+            Assert.True(screen.WaitFor("執行檢測", 90))
+            Threading.Thread.Sleep(2000)
+            Dim config As New XmlDocument
+            config.Load(Path.Combine(screen.Install, "ComFennonoDigitalFilesToolKits.exe.config"))
+            Assert.Equal("True", config.SelectSingleNode("//appSettings/add[@key='rbtOCSP']/@value").Value)
+
+            File.AppendAllText(Path.Combine(datas, "CAWhiteList.xml"), " ")
+            screen.Click("執行檢測")
+            Assert.True(screen.WaitFor("Yes", 30))
+            screen.Click("Yes")
+            Assert.Equal(File.ReadAllText(Path.Combine(screen.Install, "lib", "CAWhiteList.xml")), File.ReadAllText(Path.Combine(datas, "CAWhiteList.xml")))
         End Using
     End Sub
 End Class
