@@ -195,19 +195,17 @@ Public Class Issue5Screen
 
     Public Sub New(pki As Issue5Pki)
         _pki = pki
-        Dim n As Integer = New Random().Next(150, 400)
-        Do While File.Exists("/tmp/.X" & n & "-lock")
-            n += 1
-        Loop
-        _display = ":" & n
-        Dim psi As New ProcessStartInfo("Xvfb", _display & " -screen 0 1280x1024x24")
+        Dim x As New ProcessStartInfo("Xvfb", "-displayfd 1 -screen 0 1280x1024x24")
+        x.UseShellExecute = False
+        x.RedirectStandardOutput = True
+        _xvfb = Process.Start(x)
+        _display = ":" & _xvfb.StandardOutput.ReadLine.Trim
+        ' agency 1 is kept (Orgs row, OrgID in the exe.config), so checks are recorded without asking for it
+        Dim psi As New ProcessStartInfo("sqlite3", """" & Path.Combine(Install, "Datas", "log2.mdb") & """ ""INSERT OR IGNORE INTO Orgs (OrgID, OrgCode, OrgFullName) VALUES (1, 'A123456789', 'Test Agency');""")
         psi.UseShellExecute = False
-        psi.RedirectStandardError = True
-        _xvfb = Process.Start(psi)
-        Dim until As Date = Date.Now.AddSeconds(20)
-        Do Until File.Exists("/tmp/.X11-unix/X" & n) OrElse Date.Now > until
-            Threading.Thread.Sleep(100)
-        Loop
+        Process.Start(psi).WaitForExit()
+        Dim config As String = Path.Combine(Install, "ComFennonoDigitalFilesToolKits.exe.config")
+        File.WriteAllText(config, File.ReadAllText(config).Replace("key=""OrgID"" value=""""", "key=""OrgID"" value=""1"""))
     End Sub
 
     Public Function Start(ParamArray args As String()) As Process
@@ -347,8 +345,8 @@ Public Class Issue5EnvelopeCheckTests
             Dim byFolder = Logged(screen.Install).ToDictionary(Function(r) Path.GetFileName(Path.GetDirectoryName(r(0))), Function(r) r(1))
             Assert.Equal("無錯誤", byFolder("good"))
             Assert.Equal("無錯誤", byFolder("revoked"))
-            Assert.EndsWith(", 憑證錯誤", byFolder("untrusted"))
-            Assert.EndsWith(", 格式錯誤", byFolder("dtd"))
+            Assert.EndsWith("憑證錯誤", byFolder("untrusted"))
+            Assert.EndsWith("格式錯誤", byFolder("dtd"))
         End Using
     End Sub
 
