@@ -53,7 +53,11 @@ Public Class Issue5Pki
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If _responder IsNot Nothing AndAlso Not _responder.HasExited Then _responder.Kill()
+        If _responder IsNot Nothing AndAlso Not _responder.HasExited Then
+            _responder.Kill()
+            _responder.WaitForExit()
+        End If
+        Directory.Delete(Folder, True)
     End Sub
 
     Private Sub Openssl(args As String)
@@ -281,6 +285,7 @@ Public Class Issue5Screen
     Public Sub Dispose() Implements IDisposable.Dispose
         [Stop]()
         If Not _xvfb.HasExited Then _xvfb.Kill()
+        Directory.Delete(Install, True)
     End Sub
 End Class
 
