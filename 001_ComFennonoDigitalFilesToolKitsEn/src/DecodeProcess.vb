@@ -16,7 +16,7 @@ Public Class DecodeProcess
             myCipherValue = Convert.FromBase64String(cipherValueNode.InnerText)
             Dim decCertString As String = certNode.InnerText
             Dim certInXML As New System.Security.Cryptography.X509Certificates.X509Certificate2(Convert.FromBase64String(decCertString))
-            Dim store As New System.Security.Cryptography.X509Certificates.X509Store(System.Security.Cryptography.X509Certificates.StoreLocation.CurrentUser)
+            Dim store As New System.Security.Cryptography.X509Certificates.X509Store(System.Security.Cryptography.X509Certificates.StoreName.My, System.Security.Cryptography.X509Certificates.StoreLocation.CurrentUser)
             'hsm可以直接找憑證
             store.Open(System.Security.Cryptography.X509Certificates.OpenFlags.ReadOnly)
             For Each cert As System.Security.Cryptography.X509Certificates.X509Certificate2 In store.Certificates
@@ -38,7 +38,7 @@ Public Class DecodeProcess
             'mediaFile 是加密檔，取出檔名
             Dim fInfo As FileInfo = New FileInfo(mediaFile)
             Dim filePath As String = fInfo.DirectoryName
-            Dim directories() As String = filePath.Split("\")
+            Dim directories() As String = filePath.Split(Path.DirectorySeparatorChar)
             Dim caseNum As String = directories(directories.Count - 1)
             Dim doc As System.Xml.XmlDocument = myDoc
             '找出所有加密檔
@@ -47,7 +47,7 @@ Public Class DecodeProcess
             Dim encFileList As New ArrayList
             Dim nl As System.Xml.XmlNodeList = doc.DocumentElement.SelectNodes("//Reference")
             For Each node As System.Xml.XmlNode In nl
-                Dim fio As FileInfo = New FileInfo(filePath & "\" & node.Attributes("URI").Value)
+                Dim fio As FileInfo = New FileInfo(Path.Combine(filePath, node.Attributes("URI").Value))
 
 
                 encFileList.Add(fio.FullName)
@@ -67,9 +67,9 @@ Public Class DecodeProcess
                     Dim fsInput As FileStream = New FileStream(OutFile.FullName, FileMode.Open)
 
                     Dim tmpfilePath As String = OutFile.FullName.Replace(filePath, "")
-                    Dim createDirPath As FileInfo = New FileInfo(decPath & "\" & caseNum & tmpfilePath)
+                    Dim createDirPath As FileInfo = New FileInfo(decPath & Path.DirectorySeparatorChar & caseNum & tmpfilePath)
                     My.Computer.FileSystem.CreateDirectory(createDirPath.DirectoryName)
-                    Dim fsOutput1 As FileStream = New FileStream(decPath & "\" & caseNum & "\" & OutFile.Name, FileMode.Create)
+                    Dim fsOutput1 As FileStream = New FileStream(Path.Combine(decPath, caseNum, OutFile.Name), FileMode.Create)
                     Dim cStream As CryptoStream = New CryptoStream(fsInput, DES.CreateDecryptor, CryptoStreamMode.Read)
 
                     Do
@@ -84,7 +84,7 @@ Public Class DecodeProcess
                     fsOutput1.Close()
                 Else
                     Dim OutFile As FileInfo = New FileInfo(file)
-                    My.Computer.FileSystem.CopyFile(file, decPath & "\" & caseNum & "\" & OutFile.Name, True)
+                    My.Computer.FileSystem.CopyFile(file, Path.Combine(decPath, caseNum, OutFile.Name), True)
                 End If
             Next
 
@@ -110,9 +110,9 @@ Public Class DecodeProcess
                 Dim fsInput As FileStream = New FileStream(OutFile.FullName, FileMode.Open)
 
                 Dim tmpfilePath As String = OutFile.FullName.Replace(filePath, "")
-                Dim createDirPath As FileInfo = New FileInfo(decPath & "\" & caseNum & tmpfilePath)
+                Dim createDirPath As FileInfo = New FileInfo(decPath & Path.DirectorySeparatorChar & caseNum & tmpfilePath)
                 My.Computer.FileSystem.CreateDirectory(createDirPath.DirectoryName)
-                Dim fsOutput1 As FileStream = New FileStream(decPath & "\" & caseNum & tmpfilePath, FileMode.Create)
+                Dim fsOutput1 As FileStream = New FileStream(decPath & Path.DirectorySeparatorChar & caseNum & tmpfilePath, FileMode.Create)
                 Dim cStream As CryptoStream = New CryptoStream(fsInput, DES.CreateDecryptor, CryptoStreamMode.Read)
 
                 Do

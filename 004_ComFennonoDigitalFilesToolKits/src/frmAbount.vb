@@ -9,12 +9,12 @@ Public Class frmAbount
 
     Private Sub LinkLabel1_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
         ' Looks for the notes file beside the running assembly.
-        Dim FILE_NAME As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\\電子封裝檔版本資訊.txt"
+        Dim FILE_NAME As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location), "電子封裝檔版本資訊.txt")
 
 
         If System.IO.File.Exists(FILE_NAME) = True Then
             ' Opens the file with the program associated with its type.
-            Process.Start(FILE_NAME)
+            If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & FILE_NAME & """") Else Process.Start(FILE_NAME)
         Else
             MessageBox.Show("目前無版本資訊檔可檢視")
         End If

@@ -632,7 +632,7 @@ Partial Public Class frmDetailScreen
                     Dim sourceFile As New FileInfo(filepath2)
                     ' Keeps the relative path. With source C:\a\pkg, the file C:\a\pkg\sub\x.bin
                     ' goes to decPath\pkg\sub\x.bin.
-                    Dim targetFile As String = Path.Combine(decPath, sourceDirName, sourceFile.FullName.Substring(sourceDir.Length).TrimStart("\"c))
+                    Dim targetFile As String = Path.Combine(decPath, sourceDirName, sourceFile.FullName.Substring(sourceDir.Length).TrimStart(Path.DirectorySeparatorChar))
                     My.Computer.FileSystem.CreateDirectory(Path.GetDirectoryName(targetFile))
                     DecryptFile(sourceFile.FullName, targetFile, symmetricKey)
                     i += 1
