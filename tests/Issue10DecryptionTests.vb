@@ -281,8 +281,9 @@ Public Class Issue10DecryptionTests
     Private Shared Sub ClickWindow(p As Process, name As String)
         Dim until As Date = Date.Now.AddSeconds(30)
         Do
-            For Each id As String In Run("xdotool", "search --pid " & p.Id & " --onlyvisible --name """"", Nothing).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                If Run("xdotool", "getwindowname " & id, Nothing).Trim = name Then
+            For Each id As String In Run("xdotool", "search --pid " & p.Id & " --onlyvisible --name """"", Nothing, False).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                ' A window may go away between the search and this look-up.
+                If Run("xdotool", "getwindowname " & id, Nothing, False).Trim = name Then
                     Run("xdotool", "mousemove --window " & id & " 4 4 click 1", Nothing)
                     Threading.Thread.Sleep(1000)
                     Return
@@ -306,18 +307,19 @@ Public Class Issue10DecryptionTests
         Return d
     End Function
 
-    ''' <summary>Runs a program to its end and returns its output; a non-zero exit fails the test.</summary>
-    Private Shared Function Run(exe As String, args As String, dir As String) As String
+    ''' <summary>Runs a program (without MONO_IOMAP, so certmgr writes the exact store folder) to its end and returns its output; a non-zero exit fails the test when checked.</summary>
+    Private Shared Function Run(exe As String, args As String, dir As String, Optional check As Boolean = True) As String
         Dim psi As New ProcessStartInfo(exe, args)
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
         psi.RedirectStandardError = True
         If dir IsNot Nothing Then psi.WorkingDirectory = dir
+        psi.EnvironmentVariables.Remove("MONO_IOMAP")
         Using p As Process = Process.Start(psi)
             Dim errTask = p.StandardError.ReadToEndAsync()
             Dim out As String = p.StandardOutput.ReadToEnd
             p.WaitForExit()
-            Assert.True(p.ExitCode = 0, exe & " " & args & ": " & errTask.Result)
+            Assert.True(p.ExitCode = 0 OrElse Not check, exe & " " & args & ": " & errTask.Result)
             Return out
         End Using
     End Function
