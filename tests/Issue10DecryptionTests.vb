@@ -150,7 +150,10 @@ Public Class Issue10DecryptionTests
             Dim before As List(Of String) = StoreFiles()
             Run("certmgr", "-add -c My cert.cer", Folder)
             Run("certmgr", "-importKey -c -p 1234 My cert.pfx", Folder)
-            added.AddRange(StoreFiles().Except(before))
+            ' Only this certificate's files (others may import theirs meanwhile): the certificate itself and its key pair.
+            Dim mine As Byte() = File.ReadAllBytes(CerFile)
+            Dim modulus As String = Convert.ToBase64String(DirectCast(New X509Certificates.X509Certificate2(mine).PublicKey.Key, RSA).ExportParameters(False).Modulus)
+            added.AddRange(StoreFiles().Except(before).Where(Function(f) File.ReadAllBytes(f).SequenceEqual(mine) OrElse File.ReadAllText(f).Contains(modulus)))
         End Sub
 
         Private Shared Function StoreFiles() As List(Of String)
