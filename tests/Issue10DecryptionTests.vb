@@ -9,6 +9,7 @@ Imports Com.Fennono.DigitalFilesToolKits.Entity
 ''' Issue 10: 電子檔案解密工具 (menu 4) and the library call DecodeProcess.ExeDecode on a package made with 加密 by the
 ''' packaging engine; 關於本程式, 操作手冊 and 離開; 003 SetMdbPermission under Mono.
 ''' </summary>
+<Collection("Issue10")>
 Public Class Issue10DecryptionTests
 
     <Fact>
@@ -327,4 +328,12 @@ Public Class Issue10DecryptionTests
         End Using
     End Function
 #End Region
+End Class
+
+''' <summary>
+''' Runs these tests alone: they put certificates into the shared CurrentUser\My store and click into a program window
+''' on the shared display, which other tests in the same run would disturb (and be disturbed by).
+''' </summary>
+<CollectionDefinition("Issue10", DisableParallelization:=True)>
+Public Class Issue10Collection
 End Class
