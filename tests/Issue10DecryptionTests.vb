@@ -83,13 +83,11 @@ Public Class Issue10DecryptionTests
         Dim opened As String = Path.Combine(bin, "opened.txt")
         File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" >> '" & opened & "'" & vbLf)
         Run("chmod", "+x xdg-open", bin)
-        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(install, "ComFennonoDigitalFilesToolKits.exe") & """")
-        psi.UseShellExecute = False
-        psi.WorkingDirectory = install
-        psi.EnvironmentVariables("LANG") = "zh_TW.UTF-8"
-        psi.EnvironmentVariables("MONO_IOMAP") = "all"
-        psi.EnvironmentVariables("PATH") = bin & ":" & Environment.GetEnvironmentVariable("PATH")
-        Dim p As Process = Process.Start(psi)
+        ' The program inherits the stand-in xdg-open through PATH (this class runs alone).
+        Dim path0 As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & path0)
+        Dim p As Process = ProgramRunner.Start(install)
+        Environment.SetEnvironmentVariable("PATH", path0)
         Try
             ProgramRunner.WaitForWindow(p, "電子封裝檔工具箱", 90)
             ClickWindow(p, "關於本程式")
@@ -285,10 +283,10 @@ Public Class Issue10DecryptionTests
     Private Shared Sub ClickWindow(p As Process, name As String)
         Dim until As Date = Date.Now.AddSeconds(30)
         Do
-            For Each id As String In Run("xdotool", "search --pid " & p.Id & " --onlyvisible --name """"", Nothing, False).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            For Each id As String In ProgramRunner.Xdotool(p, "search --onlyvisible --name """"").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
                 ' A window may go away between the search and this look-up.
-                If Run("xdotool", "getwindowname " & id, Nothing, False).Trim = name Then
-                    Run("xdotool", "mousemove --window " & id & " 4 4 click 1", Nothing)
+                If ProgramRunner.Xdotool(p, "getwindowname " & id).Trim = name Then
+                    ProgramRunner.Xdotool(p, "mousemove --window " & id & " 4 4 click 1")
                     Threading.Thread.Sleep(1000)
                     Return
                 End If
