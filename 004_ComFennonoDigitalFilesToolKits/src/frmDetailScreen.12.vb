@@ -91,9 +91,9 @@ Partial Public Class frmDetailScreen
                                 '電子檔案路徑
                                 Dim folderPath As String
                                 Dim last As Integer
-                                ' argFilePath must contain a backslash; with none, last is -1 and
+                                ' argFilePath must contain a directory separator; with none, last is -1 and
                                 ' Substring throws.
-                                last = argFilePath.LastIndexOf("\")
+                                last = argFilePath.LastIndexOf(Path.DirectorySeparatorChar)
                                 folderPath = argFilePath.Substring(0, last)
                                 ' Substring drops the separator, so it is added back:
                                 ' "D:\pkg\a.xml" gives "D:\pkg\".
@@ -127,7 +127,7 @@ Partial Public Class frmDetailScreen
         Else
             Dim folderPath As String
             Dim last As Integer
-            last = argFilePath.LastIndexOf("\")
+            last = argFilePath.LastIndexOf(Path.DirectorySeparatorChar)
             folderPath = argFilePath.Substring(0, last)
             If folderPath.EndsWith("\") = False Then
                 folderPath = folderPath + "\"
@@ -213,7 +213,7 @@ Partial Public Class frmDetailScreen
                 '附件
                 Dim folderPath As String
                 Dim last As Integer
-                last = argFilePath.LastIndexOf("\")
+                last = argFilePath.LastIndexOf(Path.DirectorySeparatorChar)
                 folderPath = argFilePath.Substring(0, last)
                 If folderPath.EndsWith("\") = False Then
                     folderPath = folderPath + "\"
@@ -243,7 +243,7 @@ Partial Public Class frmDetailScreen
 
             Dim folderPath As String
             Dim last As Integer
-            last = argFilePath.LastIndexOf("\")
+            last = argFilePath.LastIndexOf(Path.DirectorySeparatorChar)
             folderPath = argFilePath.Substring(0, last)
             ' Open the directory.
             Dim dirInfo As DirectoryInfo = New DirectoryInfo(folderPath)
