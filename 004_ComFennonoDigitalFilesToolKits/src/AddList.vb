@@ -17,8 +17,8 @@ Public Class AddList
     End Sub
     Private Sub InitDdl()
         ddlSystemList.Items.Add("作業系統")
-        ddlSystemList.Items.Add("WebServer版本")
-        ddlSystemList.Items.Add("程式語言版本")
+        ddlSystemList.Items.Add("IIS版本")
+        ddlSystemList.Items.Add("NET版本")
         ddlSystemList.Items.Add("資料庫")
     End Sub
 

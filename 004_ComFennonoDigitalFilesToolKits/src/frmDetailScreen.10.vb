@@ -47,11 +47,12 @@ Partial Public Class frmDetailScreen
 
         '篩選全部，因為會受上面Rtype 10~12影響比數
         EnvelopeDT.DefaultView.RowFilter = strFilter
-        EnvelopeDT.DefaultView.Sort = "DocNo"
+        EnvelopeDT.DefaultView.Sort = "CreateYear, DocNo"
 
         If EnvelopeDT.DefaultView.Count = 0 Then
             '如果篩選結果為0筆，就比對年份
             strFilter = IIf(strYear.Length = 0, "", strYear)
+            EnvelopeDT.DefaultView.RowFilter = strFilter
         End If
 
         If rbAll1.Checked Then
@@ -92,9 +93,8 @@ Partial Public Class frmDetailScreen
             End If
         Else
 
-            ' Per-year mode groups consecutive rows of the view, which is sorted by DocNo rather
-            ' than CreateYear. A year that appears in separate runs therefore forms several
-            ' groups, and each group is sampled on its own.
+            ' Per-year mode groups consecutive rows of the view, which is sorted by CreateYear, so
+            ' each year forms one group, sampled on its own.
             Dim arrByYear As New ArrayList
 
             Dim i_YEAR1 As String = ""
@@ -246,7 +246,7 @@ Partial Public Class frmDetailScreen
         Dim dt As New DataTable
         Dim dtc As DataColumn
         For Each columnname As String In {"DocNo", "FileNo", "FilePath", "CreateDate", "CreateYear", "KeepYear", "DestYear", "EnveFileType", "EnveVer", "EnvelomentLen", "OrgSignLen", _
-                                          "PerSignLen", "TdesLen", "EnvelomentAlg", "OrgSignAlog", "PerSignAlog", "TdesAlog", "HashAlog", "EnveFormatType", "DocNoInfo"}
+                                          "PerSignLen", "TdesLen", "EnvelomentAlg", "OrgSignAlog", "PerSignAlog", "TdesAlog", "HashAlog", "EnveFormatType", "DocNoInfo", "PlanNo"}
             dtc = New DataColumn(columnname, System.Type.GetType("System.String"))
             dtc.AllowDBNull = True
             dt.Columns.Add(dtc)
@@ -462,8 +462,7 @@ Partial Public Class frmDetailScreen
 #Region "檢查結果紀錄"
 
     ''' <summary>
-    ''' Renumbers NUM from 1, shows HistoryDT in dg1 and inserts every row currently in HistoryDT
-    ''' into HistoryInfo. Calling it again inserts those rows again.
+    ''' Renumbers NUM from 1 and shows HistoryDT in dg1.
     ''' </summary>
     Private Sub GetHistory()
         If Me.HistoryDT.DT.Rows.Count > 0 Then
@@ -480,16 +479,6 @@ Partial Public Class frmDetailScreen
         Me.SetDgColume(dg1, Me.HistoryDT.DT, dgAttribData)
         Me.dg1.TableStyles.Clear()
         Me.dg1.TableStyles.Add(dgAttribData)
-        For k As Integer = 0 To Me.HistoryDT.DT.Rows.Count - 1
-            CommonDB.ExecuteModifyQuery(String.Format("Insert Into HistoryInfo(HistoryItem,HistoryPlanNo,HistoryRangeS,HistoryRangeE,HistoryDate,HistoryOnLineAmount,HistoryPaperAmount) Values('{0}','{1}','{2}','{3}','{4}','{5}','{6}')", _
-                                                        Me.HistoryDT.DT.Rows(k)("HistoryItem").ToString.Replace("'", "''"), _
-                                                        Me.HistoryDT.DT.Rows(k)("HistoryPlanNo").ToString.Replace("'", "''"), _
-                                                        Me.HistoryDT.DT.Rows(k)("HistoryRangeS").ToString.Replace("'", "''"), _
-                                                        Me.HistoryDT.DT.Rows(k)("HistoryRangeE").ToString.Replace("'", "''"), _
-                                                        Me.HistoryDT.DT.Rows(k)("HistoryDate").ToString.Replace("'", "''"), _
-                                                        Me.HistoryDT.DT.Rows(k)("HistoryOnLineAmount").ToString.Replace("'", "''"), _
-                                                        Me.HistoryDT.DT.Rows(k)("HistoryPaperAmount").ToString.Replace("'", "''")))
-        Next
     End Sub
 
     ''' <summary>

@@ -133,8 +133,8 @@ Partial Public Class frmDetailScreen
             panelMessage.Visible = True
             AddHandler Me.labelMessage1.LostFocus, AddressOf Me.labelMessage_LostFocus
             buttonBreak.Visible = False
-            ' arrFileInfo, arrFileInfoList and arrFileYear are not cleared here, so they keep
-            ' entries from earlier calls on this form.
+            ' arrFileInfo, arrFileInfoList and arrFileYear are not cleared here; processReprot
+            ' clears them before each run.
             arrDocs.Clear()
             arrFileNos.Clear()
             arrFiles.Clear()

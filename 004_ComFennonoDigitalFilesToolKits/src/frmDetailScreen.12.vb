@@ -314,7 +314,7 @@ Partial Public Class frmDetailScreen
 
 #Region "Step6.進行抽樣作業"
     '抽樣
-    Private Sub btnSampling_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSampling_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSampling.Click
         Dim sampleCnt As Integer = 0
 
         Dim condition As String

@@ -40,15 +40,17 @@ Partial Public Class frmDetailScreen
             node.SelectSingleNode(".//SPAN[@itemprop='每月平均成長資料量']").InnerText = txAppHdAvg.Text
             node.SelectSingleNode(".//SPAN[@itemprop='預估達警戒容量時間']").InnerText = CalcWarningTime(txAppHdWarn.Text, txAppHdAvg.Text, txAppHdTotal.Text, txAppHdUsed.Text)
 
+            Dim xmlSet As New XmlDocument
+            If File.Exists(Application.StartupPath + "\ddlSet.xml") Then xmlSet.Load(Application.StartupPath + "\ddlSet.xml")
             Dim arrAppSug As New ArrayList(3)
-            arrAppSug.Add("作業系統" & GetDdlSelected(ddlAppOs))
-            arrAppSug.Add("IIS版本" & GetDdlSelected(ddlAppIis))
-            arrAppSug.Add("NET版本" & GetDdlSelected(ddlAppNet))
+            arrAppSug.Add(GetElementValueByAttribute("作業系統", GetDdlSelected(ddlAppOs), xmlSet))
+            arrAppSug.Add(GetElementValueByAttribute("IIS版本", GetDdlSelected(ddlAppIis), xmlSet))
+            arrAppSug.Add(GetElementValueByAttribute("NET版本", GetDdlSelected(ddlAppNet), xmlSet))
             Dim iStart As Integer = 1
             Dim strSug As String = ""
             For Each strItem As String In arrAppSug
                 ' Entries are numbered with 、 and only non-blank ones advance the number. For
-                ' example, the first gives "1、作業系統…".
+                ' example, the first gives "1、" and the first suggestion.
                 If strItem.Trim <> "" Then
                     strSug = strSug & iStart.ToString & "、" & strItem & vbCrLf
                     iStart = iStart + 1
@@ -69,8 +71,8 @@ Partial Public Class frmDetailScreen
             node.SelectSingleNode(".//SPAN[@itemprop='預估達警戒容量時間']").InnerText = CalcWarningTime(txDbHdWarn.Text, txDbHdAvg.Text, txDbHdTotal.Text, txDbHdUsed.Text)
 
             Dim arrDbSug As New ArrayList(2)
-            arrDbSug.Add("作業系統" & GetDdlSelected(ddlDbOs))
-            arrDbSug.Add("資料庫" & GetDdlSelected(ddlDbDataBase))
+            arrDbSug.Add(GetElementValueByAttribute("作業系統", GetDdlSelected(ddlDbOs), xmlSet))
+            arrDbSug.Add(GetElementValueByAttribute("資料庫", GetDdlSelected(ddlDbDataBase), xmlSet))
 
             iStart = 1
             strSug = ""
@@ -287,8 +289,8 @@ Partial Public Class frmDetailScreen
 
 
                 Next
-                table.RemoveChild(row)
             End If
+            table.RemoveChild(row)
 
             m_Ds.Tables.Add(dt)
             ' Clears the DocNo filter left by the loop above so later code sees the whole view.
@@ -347,7 +349,8 @@ Partial Public Class frmDetailScreen
                 firstNode.SelectSingleNode(".//SPAN[@itemprop='檔案類別']").InnerText = m_Ds.Tables("Att1").Rows(i).Item("SIGN_TYPE")
                 dr.Item("ENVE_FORMAT") = m_Ds.Tables("Att1").Rows(i).Item("ENVE_FORMAT").ToString
                 firstNode.SelectSingleNode(".//SPAN[@itemprop='封裝檔格式']").InnerText = dr.Item("ENVE_FORMAT")
-                firstNode.SelectSingleNode(".//SPAN[@itemprop='封裝檔版別']").InnerText = dr.Item("SIGN_TYPE")
+                dr.Item("ENVE_VER") = m_Ds.Tables("Att1").Rows(i).Item("ENVE_VER").ToString
+                firstNode.SelectSingleNode(".//SPAN[@itemprop='封裝檔版別']").InnerText = dr.Item("ENVE_VER")
                 dr.Item("NUM") = m_Ds.Tables("Att1").Rows(i).Item("CNT")
                 firstNode.SelectSingleNode(".//SPAN[@itemprop='公文數量']").InnerText = dr.Item("NUM")
                 SamplingDT.DefaultView.RowFilter = "EnveFileType='" & IIf(dr.Item("SIGN_TYPE") = "電子檔案", "EnveElecFile", "EnveElecPhoto") & "'"
@@ -358,6 +361,7 @@ Partial Public Class frmDetailScreen
                 dr.Item("SAM_NUM") = SamplingDT.DefaultView.Table.Select("EnveFileType='" & IIf(dr.Item("SIGN_TYPE") = "電子檔案", "EnveElecFile", "EnveElecPhoto") & "' and EnveFormatType='" + IIf(dr.Item("ENVE_FORMAT") = "電子檔案格式", "EnveElecFile", "EnveElecPhoto") & "' and EnveVer='" & strVer & "'").Count
                 firstNode.SelectSingleNode(".//SPAN[@itemprop='抽樣數']").InnerText = dr.Item("SAM_NUM")
 
+                iTable4 = 0
                 For t = 0 To SamplingDT.DefaultView.Count - 1
                     Dim strError As String
                     Try
@@ -366,8 +370,6 @@ Partial Public Class frmDetailScreen
                         strError = ""
                     End Try
                     If strError <> "" And SamplingDT.DefaultView.Item(t).Item("EnveVer").ToString = strVer Then
-                        ' iTable4 is declared before the loop and never reset, so each row shows
-                        ' the error count accumulated over all rows up to and including it.
                         iTable4 = iTable4 + 1
                     End If
                 Next
@@ -453,6 +455,7 @@ Partial Public Class frmDetailScreen
             Dim arrOther As New ArrayList
             Dim arrOther2 As New ArrayList
             If QueryHistoryDT.DT.Count > 0 Then
+                arrFileInfo.Clear()
                 For i = 0 To QueryHistoryDT.DT.Rows.Count - 1
                     dtD = CommonDB.ExecuteSelectQuery("Select FileName,Type,Version,CreateYear,KeepYear,DocYear From FileInfo where PlanNo='" & QueryHistoryDT.DT.Rows(i).Item("HistoryPlanNo").ToString.Replace("'", "''") & "'")
                     For ifi As Integer = 0 To dtD.Rows.Count - 1
@@ -467,9 +470,22 @@ Partial Public Class frmDetailScreen
                         objFileInfo.CreateYear = dtD.Rows(ifi).Item("CreateYear")
                         objFileInfo.KeepYear = dtD.Rows(ifi).Item("KeepYear")
                         objFileInfo.DocYear = dtD.Rows(ifi).Item("DocYear")
-                        ' Appends to arrFileInfo without clearing it in this method.
                         arrFileInfo.Add(objFileInfo)
 
+                    Next
+                Next
+                ' The files listed in each package of the selected plans, by the package's year.
+                arrFileInfoList.Clear()
+                arrFileYear.Clear()
+                For i = 0 To EnvelopeDT.Rows.Count - 1
+                    dtD = CommonDB.ExecuteSelectQuery("Select * From FileInfoList where DocNo='" & EnvelopeDT.Rows(i).Item("DocNo").ToString.Replace("'", "''") & "'and PlanNo='" & EnvelopeDT.Rows(i).Item("PlanNo").ToString.Replace("'", "''") & "'")
+                    Dim strDocYear As String = EnvelopeDT.Rows(i).Item("FileNo").ToString.Split("-"c)(0)
+                    If Not arrFileYear.Contains(strDocYear) Then arrFileYear.Add(strDocYear)
+                    For ifi As Integer = 0 To dtD.Rows.Count - 1
+                        Dim objFileInfo As New FileDetail
+                        objFileInfo.Type = dtD.Rows(ifi).Item("Type")
+                        objFileInfo.DocYear = strDocYear
+                        arrFileInfoList.Add(objFileInfo)
                     Next
                 Next
             End If
@@ -630,9 +646,9 @@ Partial Public Class frmDetailScreen
 
                     If iB <> 0 Then
                         If dt.Rows(iB).Item("PAGE").ToString <> dt.Rows(iB - 1).Item("PAGE").ToString Then
-                            secCate.AppendChild(tbCate)
+                            secBooks.AppendChild(tbCate)
                             np = doc.CreateElement("p")
-                            secCate.AppendChild(np)
+                            secBooks.AppendChild(np)
                             tbCate = doc.CreateElement("TABLE")
                             tbCate.SetAttribute("WIDTH", "643")
                             tbCate.SetAttribute("CELLPADDING", "2")
@@ -658,13 +674,11 @@ Partial Public Class frmDetailScreen
                         End If
                         trAt6.AppendChild(tdFirst)
                     Next
+                    tbCate.AppendChild(trAt6)
 
                 Catch ex As Exception
 
                 End Try
-                ' The row is appended outside the Try. A row that throws while being filled is
-                ' still added, with whatever cells were built before the exception.
-                tbCate.AppendChild(trAt6)
             Next
             np = doc.CreateElement("p")
             secBooks.AppendChild(np)
@@ -680,11 +694,11 @@ Partial Public Class frmDetailScreen
             For i = 0 To arrType.Count - 1
                 If arrType.Item(i).ToString = "EnveElecFile" Then
                     For j = 0 To arrFormatType.Count - 1
-                        Dim newTrSchedule As XmlNode = trSchedule.CloneNode(True)
                         For k = 0 To arrVersion.Count - 1
+                            Dim newTrSchedule As XmlNode = trSchedule.CloneNode(True)
                             If arrType(i).ToString = "EnveElecFile" Then
                                 newTrSchedule.SelectSingleNode(".//SPAN[@itemprop='檔案類別']").InnerText = "電子檔案"
-                                newTrSchedule.SelectSingleNode(".//SPAN[@itemprop='封裝檔格式']").InnerText = "電子檔案格式"
+                                newTrSchedule.SelectSingleNode(".//SPAN[@itemprop='封裝檔格式']").InnerText = IIf(arrFormatType(j).ToString = "EnveElecFile", "電子檔案格式", "電子影音檔案格式")
                                 Dim strVerText As String = ""
                                 If arrVersion(k).ToString = "" Then
                                     strVerText = "無法判定版本"
@@ -791,8 +805,8 @@ Partial Public Class frmDetailScreen
                 nodeCustom.InnerText = "未使用自訂DTD。"
             End If
 
-            ' Types come from arrNumber5, which was built from the history FileInfo rows above. A
-            ' type that appears only in arrFileInfoList is not counted in this table.
+            ' Types come from arrNumber5, which was built from arrFileInfo above. A type that
+            ' appears only in arrFileInfoList is not counted in this table.
             If arrFileYear.Count > 0 Then
                 dtAtt5 = CreateAtt5DT()
                 For a As Integer = 0 To arrNumber5.Count - 1
@@ -925,9 +939,9 @@ Partial Public Class frmDetailScreen
 
                 End If
                 Dim Num As Integer = 1
-                ' Lists files recorded under this document number for the current plan only, not
-                ' for the history plans.
-                dtDocs = CommonDB.ExecuteSelectQuery("Select * From FileInfoList where DocNo='" & DocNO.Replace("'", "''") & "'and PlanNo='" & txPlanNo.Text.Replace("'", "''") & "'")
+                ' Lists files recorded under this document number for the package's own plan (the
+                ' history plans), else for the current plan.
+                dtDocs = CommonDB.ExecuteSelectQuery("Select * From FileInfoList where DocNo='" & DocNO.Replace("'", "''") & "'and PlanNo='" & IIf(EnvelopeDT.Rows(i).Item("PlanNo").ToString = "", txPlanNo.Text, EnvelopeDT.Rows(i).Item("PlanNo").ToString).Replace("'", "''") & "'")
                 For j = 0 To dtDocs.Rows.Count - 1
                     If IsDBNull(dtDocs.Rows(j).Item(0)) Then Continue For
                     ' The package file itself is skipped, so only the files it contains are

@@ -774,10 +774,6 @@ Partial Public Class frmDetailScreen
 #End Region
 
 
-    Private Sub btnSampling_Click_1(sender As Object, e As EventArgs) Handles btnSampling.Click
-
-    End Sub
-
     Private Sub lblSubMenu2_6_Click(sender As Object, e As EventArgs) Handles lblSubMenu2_6.Click
         pnlSubMenu2_0Content.Visible = False
         pnlSubMenu2_1Content.Visible = False

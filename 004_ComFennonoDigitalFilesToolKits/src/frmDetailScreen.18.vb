@@ -21,11 +21,11 @@ Partial Public Class frmDetailScreen
         Dim Str1 As String = ""
         Dim HistoryPlanNoDT As DataTable
         If rbQueryDate.Checked = True Then
-            Dim strDateS As String = dtQueryDate.Value.Year.ToString + "/" + dtQueryDate.Value.Month.ToString + "/" + dtQueryDate.Value.Day.ToString
-            Dim strDateE As String = dtQueryDateE.Value.Year.ToString + "/" + dtQueryDateE.Value.Month.ToString + "/" + dtQueryDateE.Value.Day.ToString
-            ' # delimits the date literals. The dates use year/month/day with no zero padding.
-            ' BETWEEN includes both ends.
-            Str1 = "Select DISTINCT PlanNo,RunDate From DataMate Where RunDate BETWEEN #" + strDateS + "# AND #" + strDateE + "#"
+            Dim strDateS As String = dtQueryDate.Value.ToString("yyyy/MM/dd")
+            Dim strDateE As String = dtQueryDateE.Value.ToString("yyyy/MM/dd")
+            ' The dates are text in the format the DataMate insert stores RunDate in. BETWEEN
+            ' includes both ends.
+            Str1 = "Select DISTINCT PlanNo,RunDate From DataMate Where RunDate BETWEEN '" + strDateS + "' AND '" + strDateE + "'"
         Else
             ' Single quotes are doubled so the plan number stays inside the string literal.
             Str1 = "Select DISTINCT PlanNo,RunDate From DataMate Where PlanNO='" + txtQueryPlanNo.Text.Replace("'", "''") + "'"

@@ -205,7 +205,7 @@ Partial Public Class frmDetailScreen
             Next
         End If
 
-        nodes = xml.GetElementsByTagName("WebServer版本")
+        nodes = xml.GetElementsByTagName("IIS版本")
         If nodes.Count > 0 Then
             For Each node As XmlNode In nodes
                 If Not node.Attributes("Name") Is Nothing Then
@@ -214,7 +214,7 @@ Partial Public Class frmDetailScreen
             Next
         End If
 
-        nodes = xml.GetElementsByTagName("程式語言版本")
+        nodes = xml.GetElementsByTagName("NET版本")
         If nodes.Count > 0 Then
             For Each node As XmlNode In nodes
                 If Not node.Attributes("Name") Is Nothing Then
@@ -413,6 +413,7 @@ Partial Public Class frmDetailScreen
 
         arrFileInfo.Clear()
         arrFileInfoList.Clear()
+        arrFileYear.Clear()
         If Not IsNothing(SamplingDT) Then
             SamplingDT.Rows.Clear()
         End If
@@ -453,6 +454,16 @@ Partial Public Class frmDetailScreen
 
 
             GetHistory()
+            For k As Integer = 0 To Me.HistoryDT.DT.Rows.Count - 1
+                CommonDB.ExecuteModifyQuery(String.Format("Insert Into HistoryInfo(HistoryItem,HistoryPlanNo,HistoryRangeS,HistoryRangeE,HistoryDate,HistoryOnLineAmount,HistoryPaperAmount) Values('{0}','{1}','{2}','{3}','{4}','{5}','{6}')", _
+                                                            Me.HistoryDT.DT.Rows(k)("HistoryItem").ToString.Replace("'", "''"), _
+                                                            Me.HistoryDT.DT.Rows(k)("HistoryPlanNo").ToString.Replace("'", "''"), _
+                                                            Me.HistoryDT.DT.Rows(k)("HistoryRangeS").ToString.Replace("'", "''"), _
+                                                            Me.HistoryDT.DT.Rows(k)("HistoryRangeE").ToString.Replace("'", "''"), _
+                                                            Me.HistoryDT.DT.Rows(k)("HistoryDate").ToString.Replace("'", "''"), _
+                                                            Me.HistoryDT.DT.Rows(k)("HistoryOnLineAmount").ToString.Replace("'", "''"), _
+                                                            Me.HistoryDT.DT.Rows(k)("HistoryPaperAmount").ToString.Replace("'", "''")))
+            Next
 
             If rbtLimitDate.Checked = True Then
                 ' This walks backwards because RemoveAt shifts the rows after it. Both ends of the
