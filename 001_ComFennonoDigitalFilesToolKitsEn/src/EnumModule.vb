@@ -149,7 +149,7 @@ Public Module EnumModule
         Step3         '憑證未撤銷
         Finished
         Init
-        Start
+        Start = Init
         Plan
         Verify
         Reported

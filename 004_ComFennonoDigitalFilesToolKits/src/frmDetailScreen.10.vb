@@ -277,6 +277,8 @@ Partial Public Class frmDetailScreen
             dtc.AllowDBNull = True
             dt.Columns.Add(dtc)
         Next
+        ' The tick box column is bound to CHECK with Boolean True and False values.
+        dt.Columns("CHECK").DataType = GetType(Boolean)
         Return dt
     End Function
 

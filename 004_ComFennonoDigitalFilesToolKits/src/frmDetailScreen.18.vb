@@ -39,7 +39,9 @@ Partial Public Class frmDetailScreen
         If HistoryPlanNoDT.Rows.Count > 0 Then
             For i As Integer = 0 To HistoryPlanNoDT.Rows.Count - 1
                 ' Rows are appended to QueryHistoryDT without clearing it, so repeated queries add
-                ' to the list. NUM continues from the current row count.
+                ' to the list; a plan already listed is not added again. NUM continues from the
+                ' current row count.
+                If DirectCast(QueryHistoryDT.DT, DataTable).Select("HistoryPlanNo='" & HistoryPlanNoDT.Rows(i).Item("PlanNo").ToString.Replace("'", "''") & "'").Length > 0 Then Continue For
                 Dim row As DataRow = DirectCast(QueryHistoryDT.DT, DataTable).NewRow()
                 row("NUM") = DirectCast(QueryHistoryDT.DT, DataTable).Rows.Count + 1
                 row("HistoryPlanNo") = HistoryPlanNoDT.Rows(i).Item("PlanNo")
@@ -538,15 +540,10 @@ Partial Public Class frmDetailScreen
                         chechboo = False
                         Dim argy() As String = My.Application.CommandLineArgs.Item(1).Split("="c)
                         Dim argx() As String = {Util.GetYear(fileInfo.FullName), Util.GetClass(fileInfo.FullName)}
-                        ' The flag is overwritten on each pair, so the last compared pair decides.
-                        ' At most two parts are allowed; a third would index past argx.
+                        ' Every compared pair must match. At most two parts are allowed; a third
+                        ' would index past argx.
                         For k As Integer = 0 To argy.Length - 1
-                            If argy(k).Equals(argx(k)) Then
-                                chechboo = True
-                            Else
-                                chechboo = False
-
-                            End If
+                            chechboo = argy(k).Equals(argx(k)) AndAlso (k = 0 OrElse chechboo)
                         Next
                     End If
                 End If
@@ -573,6 +570,10 @@ Partial Public Class frmDetailScreen
       , ByVal dt As DataTable _
       , ByVal ts As DataGridTableStyle)
         Dim width As Integer = dg.Width
+        ' The columns are built here for each listing, so none are generated from the table.
+        dgvXMLPathList.AutoGenerateColumns = False
+        dgvXMLPathList.AllowUserToAddRows = False
+        dgvXMLPathList.Columns.Clear()
         Dim DataGridViewCheckBoxColumn As New DataGridViewCheckBoxColumn()
         DataGridViewCheckBoxColumn.HeaderText = "選取"
         ' The check column is bound to the Boolean CHECK field through True and False values.

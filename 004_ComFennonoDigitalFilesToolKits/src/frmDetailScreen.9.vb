@@ -375,7 +375,7 @@ Partial Public Class frmDetailScreen
 
         Dim isConfirmNeedToProcess As Boolean
         ' A first run proceeds directly. Any later run needs a Yes to the re-run prompt.
-        If RunningState = Entity.EnumModule.VerifyState.NotRunned Then
+        If RunningState = Entity.EnumModule.VerifyState.Start Then
             isConfirmNeedToProcess = True
         Else
             If MsgBox("是否重新進行技術鑑定作業？", CType(MsgBoxStyle.Question + MsgBoxStyle.YesNo, MsgBoxStyle)) = MsgBoxResult.Yes Then
