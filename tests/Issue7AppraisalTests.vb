@@ -1,0 +1,181 @@
+Imports System.Data.Odbc
+Imports System.IO
+Imports System.Xml
+
+''' <summary>
+''' 電子檔案技術鑑定工具 (menu 2) run as a user runs it: the command-line modes 2A, 2 and 2AB of the program, and the
+''' consolidated report (2_6) through its window. Envelopes are written here; those without a signature pass the
+''' check, those with an unverifiable signature fail it.
+''' </summary>
+Public Class Issue7AppraisalTests
+
+    ''' <summary>Writes folder\docNo.xml (annex-3 envelope, 104 DTD) with p1.pdf beside it.</summary>
+    Private Shared Sub Envelope(folder As String, docNo As String, year As String, cls As String, info As String,
+                                keep As String, signed As Boolean, Optional digest As String = "sha256")
+        Directory.CreateDirectory(folder)
+        Dim sig As String = ""
+        If signed Then
+            sig = "<封裝檔電子簽章><Signature><SignedInfo>" &
+                  "<CanonicalizationMethod Algorithm=""http://www.w3.org/TR/2001/REC-xml-c14n-20010315""/>" &
+                  "<SignatureMethod Algorithm=""http://www.w3.org/2001/04/xmldsig-more#rsa-sha256""/>" &
+                  "<Reference URI=""p1.pdf""><DigestMethod Algorithm=""http://www.w3.org/2001/04/xmlenc#" & digest & """/>" &
+                  "<DigestValue>AAAA</DigestValue></Reference></SignedInfo><SignatureValue>AAAA</SignatureValue></Signature></封裝檔電子簽章>"
+        End If
+        File.WriteAllText(Path.Combine(folder, docNo & ".xml"),
+            "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbLf &
+            "<!DOCTYPE 電子封裝檔 SYSTEM ""104_erencaps_utf8.dtd"">" & vbLf &
+            "<電子封裝檔><封裝檔內容><封裝檔資訊>" & info & "</封裝檔資訊><詮釋資料><案件>" &
+            "<年度號>" & year & "</年度號><分類號>" & cls & "</分類號><案次號>1</案次號><卷次號>1</卷次號><目次號>1</目次號>" &
+            "<收文字號>" & docNo & "</收文字號><案名>測試案名</案名><案由>測試主旨</案由>" &
+            "<文件產生日期>" & year & "0315</文件產生日期><保存年限>" & keep & "</保存年限></案件></詮釋資料>" &
+            "<歸檔掃描影像><頁面群組><電子影音檔案資訊><檔案名稱>p1.pdf</檔案名稱></電子影音檔案資訊></頁面群組></歸檔掃描影像>" &
+            "</封裝檔內容>" & sig & "</電子封裝檔>", New Text.UTF8Encoding(False))
+        File.WriteAllText(Path.Combine(folder, "p1.pdf"), "%PDF-1.4" & vbLf & "%%EOF" & vbLf)
+    End Sub
+
+    Private Shared Function NewFolder(name As String) As String
+        Dim d As String = Path.Combine(Path.GetTempPath(), "i7_" & name & "_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(d)
+        Return d
+    End Function
+
+    ''' <summary>Runs the program with the arguments and waits for it to close by itself.</summary>
+    Private Shared Sub Run(install As String, ParamArray args As String())
+        Dim p As Process = ProgramRunner.Start(install, args)
+        Dim closed As Boolean = p.WaitForExit(180000)
+        If Not closed Then
+            Dim names As List(Of String) = ProgramRunner.WindowNames(p)
+            ProgramRunner.Stop(p)
+            Assert.Fail("the program did not close; windows: " & String.Join(", ", names))
+        End If
+    End Sub
+
+    Private Shared Function Html(folder As String, prefix As String) As XmlDocument
+        Dim files As String() = Directory.GetFiles(folder, prefix & "*.html")
+        Assert.Single(files)
+        Dim doc As New XmlDocument
+        doc.Load(files(0))
+        Return doc
+    End Function
+
+    Private Shared Function Text(doc As XmlNode, xpath As String) As String
+        Return doc.SelectSingleNode(xpath).InnerText.Trim
+    End Function
+
+    ''' <summary>The rows (cell texts joined with |) of the report table in the SPAN with that ID.</summary>
+    Private Shared Function Rows(doc As XmlDocument, spanId As String) As List(Of String)
+        Dim list As New List(Of String)
+        For Each tr As XmlNode In doc.SelectNodes("//SPAN[@ID='" & spanId & "']//TR")
+            list.Add(String.Join("|", tr.SelectNodes("TD").Cast(Of XmlNode).Select(Function(td) td.InnerText.Trim)))
+        Next
+        Return list
+    End Function
+
+    ''' <summary>年度|format|count of each year section of fileClearStatistics, in year order.</summary>
+    Private Shared Function FileYears(doc As XmlDocument) As String()
+        Return doc.SelectNodes("//SPAN[@ID='fileClearStatistics']/SECTION").Cast(Of XmlNode).Select(
+            Function(sec) Text(sec, ".//SPAN[@itemprop='年度']") & "|" &
+                String.Join(",", sec.SelectNodes(".//TR[@ID='CONTENTS']").Cast(Of XmlNode).Select(Function(tr) String.Join("|", tr.SelectNodes("TD").Cast(Of XmlNode).Select(Function(td) td.InnerText.Trim))))).
+            OrderBy(Function(s) s, StringComparer.Ordinal).ToArray
+    End Function
+
+    Private Shared Function Query(install As String, sql As String) As List(Of String)
+        Dim list As New List(Of String)
+        Using c As New OdbcConnection("Driver=SQLite3;Database=" & Path.Combine(install, "Datas", "log2.mdb"))
+            c.Open()
+            Using cmd As New OdbcCommand(sql, c)
+                Using r As OdbcDataReader = cmd.ExecuteReader
+                    While r.Read
+                        Dim cells As New List(Of String)
+                        For i As Integer = 0 To r.FieldCount - 1
+                            cells.Add(Convert.ToString(r(i)))
+                        Next
+                        list.Add(String.Join("|", cells))
+                    End While
+                End Using
+            End Using
+        End Using
+        Return list
+    End Function
+
+    ''' <summary>src holds C (paper images, passes) and D (fails); src\one holds A (passes) and B (fails).</summary>
+    Private Shared Function TwoFolders() As String
+        Dim src As String = NewFolder("src")
+        Envelope(Path.Combine(src, "one"), "1120000001", "112", "0101", "電子影音檔案", "10", False)
+        Envelope(Path.Combine(src, "one"), "1130000002", "113", "0202", "電子影音檔案", "99", True)
+        Envelope(src, "1120000003", "112", "0202", "正版影像檔", "10", False)
+        Envelope(src, "1130000004", "113", "0303", "正版影像檔", "05", True)
+        Return src
+    End Function
+
+    <Fact>
+    Public Sub PathListOfTheEnvelopesOfAFolder()
+        Dim install As String = ProgramRunner.NewInstall()
+        Dim src As String = TwoFolders()
+        Dim out As String = NewFolder("list")
+        Run(install, "2A", src, out)
+        Dim list As New XmlDocument
+        list.Load(Directory.GetFiles(out, "待鑑定電子檔案封裝檔路徑清冊*.xml").Single)
+        Dim paths As String() = list.SelectNodes("/ROWSET/電子檔案封裝檔路徑").Cast(Of XmlNode).Select(Function(n) Path.GetFileName(n.InnerText)).OrderBy(Function(s) s).ToArray
+        Assert.Equal({"1120000001.xml", "1120000003.xml", "1130000002.xml", "1130000004.xml"}, paths)
+    End Sub
+
+    ''' <summary>年度號=分類號: both parts must match (the last part alone decided).</summary>
+    <Fact>
+    Public Sub PathListFilterNeedsYearAndClass()
+        Dim install As String = ProgramRunner.NewInstall()
+        Dim src As String = TwoFolders()
+        Dim out As String = NewFolder("list")
+        Run(install, "2A", "113=0202", src, out)
+        Dim list As New XmlDocument
+        list.Load(Directory.GetFiles(out, "*.xml").Single)
+        Dim paths As String() = list.SelectNodes("/ROWSET/電子檔案封裝檔路徑").Cast(Of XmlNode).Select(Function(n) Path.GetFileName(n.InnerText)).ToArray
+        Assert.Equal({"1130000002.xml"}, paths)
+    End Sub
+
+    <Fact>
+    Public Sub AppraisalOfTwoFoldersWritesItsReports()
+        Dim install As String = ProgramRunner.NewInstall()
+        Dim src As String = TwoFolders()
+        Dim out As String = NewFolder("out")
+        Run(install, "2", src, out)
+        Dim doc As XmlDocument = Html(out, "技術鑑定報告")
+
+        ' counts per type / format / version
+        Dim amounts As List(Of String) = Rows(doc, "fileAmountStatistics")
+        Assert.Contains("電子檔案|電子影音檔案格式|電子檔案封裝檔(104)|2", amounts)
+        Assert.Contains("紙本檔案|電子影音檔案格式|電子檔案封裝檔(104)|2", amounts)
+        Assert.Equal("4", Text(doc, "//SPAN[@itemprop='合計']"))
+        ' validity: two pass, B and D fail
+        Assert.StartsWith("此次鑑定報告中清查的封裝檔共有4個，2個正常、2個異常。", Text(doc, "//SPAN[@itemprop='說明文字']"))
+        Dim failed As String() = Rows(doc, "validityCheck").Skip(1).Select(Function(r) r.Split("|"c)(1)).Distinct.OrderBy(Function(s) s).ToArray
+        Assert.Equal({"1130000002", "1130000004"}, failed)
+        ' sampling (command line: 電子檔案 type, 5 筆 = all of them): per row, its own sample and error counts and version
+        Dim sample As List(Of String) = Rows(doc, "sampleResult")
+        Assert.Contains("電子檔案|電子影音檔案格式|電子檔案封裝檔(104)|2|2|1", sample)
+        Assert.Contains("紙本檔案|電子影音檔案格式|電子檔案封裝檔(104)|2|0|0", sample)
+        Assert.Contains("合計|4|2|1", sample)
+        Dim listed As String = Text(doc, "//SPAN[@itemprop='文號抽樣清單']")
+        Assert.Contains("1120000001--->正常", listed)
+        Assert.Contains("1130000002--->異常", listed)
+        ' file formats: the XML of every envelope, the PDF referenced by the two signed ones
+        Dim formats As List(Of String) = Rows(doc, "fileFomat")
+        Assert.StartsWith("檔案格式|", formats(0))
+        Dim total As String = formats.Single(Function(r) r.StartsWith("合計|"))
+        Dim heads As String() = formats(0).Split("|"c)
+        Dim sums As String() = total.Split("|"c)
+        Assert.Equal("1 / 1", sums(Array.IndexOf(heads, "PDF")))
+        Assert.Equal("3 / 1", sums(Array.IndexOf(heads, "XML")))
+        ' retention of the 電子檔案 type: one 10-year, one permanent, in its own format
+        Assert.Contains("電子檔案|電子影音檔案格式|電子檔案封裝檔(104)|1|1|0|0|0|2", Rows(doc, "recordsSchedules"))
+        ' file-year statistics and the detail list: p1.pdf in each of the four envelopes
+        Assert.Equal({"112|PDF|2", "113|PDF|2"}, FileYears(doc))
+        Dim detail As XmlDocument = Html(out, "檔案類型清查詳細清單")
+        Assert.Equal(4, detail.SelectNodes("//SECTION").Count)
+        Assert.Equal(4, detail.SelectNodes("//TR[@ID='CONTENTS']").Cast(Of XmlNode).Count(Function(n) n.InnerText.Contains("p1.pdf") AndAlso n.InnerText.Contains("是")))
+
+        Assert.Equal(4, Query(install, "SELECT DocNo FROM DataMate WHERE PlanNo='" & (Date.Now.Year - 1911).ToString & "00001'").Count)
+        Assert.Equal(2, Query(install, "SELECT DocNo FROM SamplingData").Count)
+        Assert.Equal(2, Query(install, "SELECT DISTINCT DocNo FROM CheckResult").Count)
+    End Sub
+End Class
