@@ -178,4 +178,54 @@ Public Class Issue7AppraisalTests
         Assert.Equal(2, Query(install, "SELECT DocNo FROM SamplingData").Count)
         Assert.Equal(2, Query(install, "SELECT DISTINCT DocNo FROM CheckResult").Count)
     End Sub
+
+    ''' <summary>
+    ''' 系統軟硬體環境: the drop-downs come from ddlSet.xml (the element names SetForm and AddList edit), the values
+    ''' from Environment.ini; the report shows them with each selection's suggestion text. Run as 2B over a path list.
+    ''' </summary>
+    <Fact>
+    Public Sub EnvironmentFromDdlSetAndEnvironmentIniInTheReport()
+        Dim install As String = ProgramRunner.NewInstall()
+        File.WriteAllText(Path.Combine(install, "ddlSet.xml"), "<?xml version=""1.0"" encoding=""utf-8""?><系統環境>" &
+            "<作業系統 Name=""OS A"">更新作業系統</作業系統><IIS版本 Name=""IIS 11"">更新IIS</IIS版本>" &
+            "<NET版本 Name=""NET 9"">更新NET</NET版本><資料庫 Name=""DB X"">備份資料庫</資料庫></系統環境>")
+        File.WriteAllText(Path.Combine(install, "Environment.ini"), "[Startup]" & vbLf & "App1=OS A" & vbLf & "App2=IIS 11" & vbLf &
+            "App3=NET 9" & vbLf & "App4=Xeon" & vbLf & "DB1=OS A" & vbLf & "DB2=DB X" & vbLf)
+        Dim src As String = NewFolder("src")
+        Envelope(src, "1120000001", "112", "0101", "電子影音檔案", "10", False)
+        Dim list As String = Path.Combine(src, "list.xml")
+        File.WriteAllText(list, "<ROWSET><電子檔案封裝檔路徑>" & Path.Combine(src, "1120000001.xml") & "</電子檔案封裝檔路徑></ROWSET>")
+        Dim out As String = NewFolder("out")
+        Run(install, "2B", list, out)
+        Dim doc As XmlDocument = Html(out, "技術鑑定報告")
+        Dim app As XmlNode = doc.SelectSingleNode("//SPAN[@ID='應用程式伺服機']")
+        Assert.Equal({"OS A", "IIS 11", "NET 9", "Xeon"}, {"作業系統", "IIS", "程式語言版本", "CPU"}.Select(Function(n) Text(app, ".//SPAN[@itemprop='" & n & "']")).ToArray)
+        Assert.Equal("1、更新作業系統" & vbCrLf & "2、更新IIS" & vbCrLf & "3、更新NET", Text(app, ".//SPAN[@itemprop='建議事項']"))
+        Assert.Equal("1、更新作業系統" & vbCrLf & "2、備份資料庫", Text(doc, "//SPAN[@ID='資料庫伺服機']//SPAN[@itemprop='建議事項']"))
+        Assert.StartsWith("此次鑑定報告中清查的封裝檔共有1個，1個正常、0個異常。", Text(doc, "//SPAN[@itemprop='說明文字']"))
+        Assert.Contains("App2=IIS 11", File.ReadAllText(Path.Combine(install, "Environment.ini")))
+    End Sub
+
+    ''' <summary>More than five algorithms make a second fileSafe table: it stays in fileSafe, with no empty row. Run as 2AB.</summary>
+    <Fact>
+    Public Sub SecurityTablesStayInTheirSection()
+        Dim install As String = ProgramRunner.NewInstall()
+        Dim src As String = NewFolder("src")
+        Dim algs As String() = {"sha1", "sha224", "sha256", "sha384", "sha512", "md5"}
+        For i As Integer = 0 To algs.Length - 1
+            Envelope(Path.Combine(src, algs(i)), "11200000" & i.ToString("00"), "112", "0101", "電子影音檔案", "10", True, algs(i))
+        Next
+        Dim out As String = NewFolder("out")
+        Run(install, "2AB", src, out)
+        Assert.Single(Directory.GetFiles(out, "待鑑定電子檔案封裝檔路徑清冊*.xml"))
+        Dim doc As XmlDocument = Html(out, "技術鑑定報告")
+        Dim safe As XmlNode = doc.SelectSingleNode("//SPAN[@ID='fileSafe']")
+        Dim format As XmlNode = doc.SelectSingleNode("//SPAN[@ID='fileFomat']")
+        Assert.Equal(2, safe.SelectNodes(".//TABLE").Count)
+        For Each a As String In algs
+            Assert.Contains(a.ToUpper, safe.InnerText)
+            Assert.DoesNotContain(a.ToUpper, format.InnerText)
+        Next
+        Assert.Empty(safe.SelectNodes(".//TR[not(TD)]").Cast(Of XmlNode))
+    End Sub
 End Class
