@@ -228,4 +228,122 @@ Public Class Issue7AppraisalTests
         Next
         Assert.Empty(safe.SelectNodes(".//TR[not(TD)]").Cast(Of XmlNode))
     End Sub
+
+    ''' <summary>xdotool on the given display; returns its output.</summary>
+    Private Shared Function Xdo(display As String, args As String) As String
+        Dim psi As New ProcessStartInfo("xdotool", args)
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        psi.EnvironmentVariables("DISPLAY") = display
+        Using x As Process = Process.Start(psi)
+            Dim o As String = x.StandardOutput.ReadToEnd
+            x.WaitForExit()
+            Return o.Trim
+        End Using
+    End Function
+
+    ''' <summary>The id of the visible window of that name of the process, or "".</summary>
+    Private Shared Function WindowOf(display As String, p As Process, name As String) As String
+        For Each id As String In Xdo(display, "search --pid " & p.Id & " --onlyvisible --name """"").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            If Xdo(display, "getwindowname " & id) = name Then Return id
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>
+    ''' 清查歷程設定 and 批次彙整技術鑑定報告 through the window (on an X display of its own, large enough for the
+    ''' form): a history row is added, the runs of two earlier appraisals (command line 2) are found by today's
+    ''' date (queried twice), and the consolidated report combines both plans.
+    ''' </summary>
+    <Fact>
+    Public Sub ConsolidatedReportOverTwoPlans()
+        Dim install As String = ProgramRunner.NewInstall()
+        Run(install, "2", TwoFolders(), NewFolder("out1"))
+        Dim src2 As String = NewFolder("src2")
+        Envelope(src2, "1140000005", "114", "0101", "電子影音檔案", "10", False)
+        Envelope(src2, "1140000006", "114", "0202", "電子影音檔案", "10", True)
+        Run(install, "2", src2, NewFolder("out2"))
+        Dim out As String = NewFolder("out")
+
+        Dim n As Integer = 150
+        Do While File.Exists("/tmp/.X" & n & "-lock") OrElse File.Exists("/tmp/.X11-unix/X" & n)
+            n += 1
+        Loop
+        Dim display As String = ":" & n
+        Dim xvfb As Process = Process.Start(New ProcessStartInfo("Xvfb", display & " -screen 0 1280x1024x24 -nolisten tcp") With {.UseShellExecute = False})
+        Dim p As Process = Nothing
+        Try
+            Dim until As Date = Date.Now.AddSeconds(20)
+            Do Until File.Exists("/tmp/.X11-unix/X" & n) OrElse Date.Now > until
+                Threading.Thread.Sleep(200)
+            Loop
+            Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(install, "ComFennonoDigitalFilesToolKits.exe") & """")
+            psi.UseShellExecute = False
+            psi.WorkingDirectory = install
+            psi.EnvironmentVariables("LANG") = "zh_TW.UTF-8"
+            psi.EnvironmentVariables("MONO_IOMAP") = "all"
+            psi.EnvironmentVariables("DISPLAY") = display
+            p = Process.Start(psi)
+            Dim win As String = ""
+            until = Date.Now.AddSeconds(90)
+            Do While win = "" AndAlso Date.Now < until AndAlso Not p.HasExited
+                Threading.Thread.Sleep(500)
+                win = WindowOf(display, p, "電子封裝檔工具箱")
+            Loop
+            Assert.NotEqual("", win)
+            Threading.Thread.Sleep(2000)
+            Dim click = Sub(x As Integer, y As Integer)
+                            Xdo(display, "mousemove --window " & win & " " & x & " " & y & " click 1")
+                            Threading.Thread.Sleep(700)
+                        End Sub
+            Dim type = Sub(x As Integer, y As Integer, s As String)
+                           click(x, y)
+                           Xdo(display, "type --delay 30 " & s)
+                           Threading.Thread.Sleep(300)
+                       End Sub
+            click(252, 86)                      ' 電子檔案技術鑑定工具
+            click(132, 233)                     ' tab 清查歷程設定
+            click(153, 269)                     ' 項目
+            Xdo(display, "key Down")
+            type(343, 269, "11400009")          ' 執行批號
+            type(578, 269, "1120101")           ' 資料範圍
+            type(712, 269, "1131231")
+            type(155, 295, "1140101")           ' 執行日期
+            type(415, 295, "12")                ' 線上簽核電子檔案數量
+            type(713, 295, "3")                 ' 紙本掃瞄電子檔案數量
+            click(166, 335)                     ' 新增
+            click(383, 109)                     ' 批次彙整技術鑑定報告
+            click(292, 166)                     ' 執行日期 (today .. today)
+            click(730, 163)                     ' 查詢
+            click(730, 163)                     ' 查詢 again
+            type(287, 213, out)                 ' 技術鑑定報告產出路徑
+            click(554, 215)                     ' 產生技術鑑定報告
+            For Each m As String In {"已讀取", "完成"}
+                until = Date.Now.AddSeconds(60)
+                Do While WindowOf(display, p, "訊息") = "" AndAlso Date.Now < until
+                    Threading.Thread.Sleep(500)
+                Loop
+                Assert.NotEqual("", WindowOf(display, p, "訊息"))
+                Xdo(display, "key Return")
+                Threading.Thread.Sleep(1000)
+            Next
+        Finally
+            If p IsNot Nothing Then ProgramRunner.Stop(p)
+            If Not xvfb.HasExited Then xvfb.Kill()
+            xvfb.WaitForExit()
+        End Try
+
+        Dim doc As XmlDocument = Html(out, "技術鑑定報告")
+        Assert.Equal("6", Text(doc, "//SPAN[@itemprop='合計']"))
+        Assert.StartsWith("此次鑑定報告中清查的封裝檔共有6個，3個正常、3個異常。", Text(doc, "//SPAN[@itemprop='說明文字']"))
+        Dim failed As List(Of String) = Rows(doc, "validityCheck").Skip(1).ToList
+        Assert.All(failed, Sub(r) Assert.NotEqual("", r.Split("|"c)(0)))
+        Assert.Equal({"1130000002", "1130000004", "1140000006"}, failed.Select(Function(r) r.Split("|"c)(1)).Distinct.OrderBy(Function(s) s).ToArray)
+        Assert.Contains("合計|6|4|2", Rows(doc, "sampleResult"))
+        Assert.Equal({"112|PDF|2", "113|PDF|2", "114|PDF|2"}, FileYears(doc))
+        Assert.Contains("檔案清查|1140101|112/01/01~113/12/31|12|3|11400009|", Rows(doc, "record"))
+        Dim detail As XmlDocument = Html(out, "檔案類型清查詳細清單")
+        Assert.Equal(6, detail.SelectNodes("//SECTION").Count)
+        Assert.Equal(6, detail.SelectNodes("//TR[@ID='CONTENTS']").Cast(Of XmlNode).Count(Function(r) r.InnerText.Contains("p1.pdf")))
+    End Sub
 End Class
