@@ -7,6 +7,7 @@ Imports System.Xml
 ''' consolidated report (2_6) through its window. Envelopes are written here; those without a signature pass the
 ''' check, those with an unverifiable signature fail it.
 ''' </summary>
+<Collection("Issue7 program runs")>
 Public Class Issue7AppraisalTests
 
     ''' <summary>Writes folder\docNo.xml (annex-3 envelope, 104 DTD) with p1.pdf beside it.</summary>
@@ -346,4 +347,9 @@ Public Class Issue7AppraisalTests
         Assert.Equal(6, detail.SelectNodes("//SECTION").Count)
         Assert.Equal(6, detail.SelectNodes("//TR[@ID='CONTENTS']").Cast(Of XmlNode).Count(Function(r) r.InnerText.Contains("p1.pdf")))
     End Sub
+End Class
+
+''' <summary>The appraisal runs start several programs and an X server: they run alone, after the parallel tests.</summary>
+<CollectionDefinition("Issue7 program runs", DisableParallelization:=True)>
+Public Class Issue7ProgramRuns
 End Class
