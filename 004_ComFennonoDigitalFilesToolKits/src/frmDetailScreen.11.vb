@@ -116,7 +116,7 @@ Partial Public Class frmDetailScreen
 
     Private Sub btnHistoryDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHistoryDelete.Click
         Dim Tdtable As DataTable = dg1.DataSource
-        If Not Tdtable Is Nothing Then
+        If Not Tdtable Is Nothing AndAlso dg1.CurrentRowIndex >= 0 AndAlso dg1.CurrentRowIndex < Tdtable.Rows.Count Then
             ' This removes the grid's current row, then renumbers NUM from 1 so the sequence has
             ' no gaps.
             Tdtable.Rows.RemoveAt(dg1.CurrentRowIndex)

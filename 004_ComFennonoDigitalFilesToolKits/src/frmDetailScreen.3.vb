@@ -498,8 +498,10 @@ Partial Public Class frmDetailScreen
         pnlSubMenu1_1Content.Visible = False 'lblSubMenu1_1
         pnlSubMenu1_2Content.Visible = False 'lblSubMenu1_2
         pnlSubMenu1_3Content.Visible = False  'lblSubMenu1_3
+        pnlSubMenu2_0Content.Visible = False
         pnlSubMenu2_1Content.Visible = True 'lblSubMenu2_1
         pnlSubMenu2_3Content.Visible = False 'lblSubMenu2_3
+        pnlSubMenu2_6Content.Visible = False
 
         pnlSubMenu3_1Content.Visible = False
         pnlSubMenu3_2Content.Visible = False
