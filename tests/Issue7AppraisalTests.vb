@@ -330,7 +330,8 @@ Public Class Issue7AppraisalTests
             Next
         Finally
             If p IsNot Nothing Then ProgramRunner.Stop(p)
-            If Not xvfb.HasExited Then xvfb.Kill()
+            ' SIGTERM, so that the X server removes its lock and socket
+            If Not xvfb.HasExited Then Process.Start(New ProcessStartInfo("kill", xvfb.Id.ToString) With {.UseShellExecute = False}).WaitForExit()
             xvfb.WaitForExit()
         End Try
 
