@@ -112,6 +112,7 @@ Public Class Issue7AppraisalTests
     <Fact>
     Public Sub PathListOfTheEnvelopesOfAFolder()
         Dim install As String = ProgramRunner.NewInstall()
+        ProgramRunner.KeepAgency(install)
         Dim src As String = TwoFolders()
         Dim out As String = NewFolder("list")
         Run(install, "2A", src, out)
@@ -125,6 +126,7 @@ Public Class Issue7AppraisalTests
     <Fact>
     Public Sub PathListFilterNeedsYearAndClass()
         Dim install As String = ProgramRunner.NewInstall()
+        ProgramRunner.KeepAgency(install)
         Dim src As String = TwoFolders()
         Dim out As String = NewFolder("list")
         Run(install, "2A", "113=0202", src, out)
@@ -137,6 +139,7 @@ Public Class Issue7AppraisalTests
     <Fact>
     Public Sub AppraisalOfTwoFoldersWritesItsReports()
         Dim install As String = ProgramRunner.NewInstall()
+        ProgramRunner.KeepAgency(install)
         Dim src As String = TwoFolders()
         Dim out As String = NewFolder("out")
         Run(install, "2", src, out)
@@ -187,6 +190,7 @@ Public Class Issue7AppraisalTests
     <Fact>
     Public Sub EnvironmentFromDdlSetAndEnvironmentIniInTheReport()
         Dim install As String = ProgramRunner.NewInstall()
+        ProgramRunner.KeepAgency(install)
         File.WriteAllText(Path.Combine(install, "ddlSet.xml"), "<?xml version=""1.0"" encoding=""utf-8""?><系統環境>" &
             "<作業系統 Name=""OS A"">更新作業系統</作業系統><IIS版本 Name=""IIS 11"">更新IIS</IIS版本>" &
             "<NET版本 Name=""NET 9"">更新NET</NET版本><資料庫 Name=""DB X"">備份資料庫</資料庫></系統環境>")
@@ -211,6 +215,7 @@ Public Class Issue7AppraisalTests
     <Fact>
     Public Sub SecurityTablesStayInTheirSection()
         Dim install As String = ProgramRunner.NewInstall()
+        ProgramRunner.KeepAgency(install)
         Dim src As String = NewFolder("src")
         Dim algs As String() = {"sha1", "sha224", "sha256", "sha384", "sha512", "md5"}
         For i As Integer = 0 To algs.Length - 1
@@ -230,23 +235,10 @@ Public Class Issue7AppraisalTests
         Assert.Empty(safe.SelectNodes(".//TR[not(TD)]").Cast(Of XmlNode))
     End Sub
 
-    ''' <summary>xdotool on the given display; returns its output.</summary>
-    Private Shared Function Xdo(display As String, args As String) As String
-        Dim psi As New ProcessStartInfo("xdotool", args)
-        psi.UseShellExecute = False
-        psi.RedirectStandardOutput = True
-        psi.EnvironmentVariables("DISPLAY") = display
-        Using x As Process = Process.Start(psi)
-            Dim o As String = x.StandardOutput.ReadToEnd
-            x.WaitForExit()
-            Return o.Trim
-        End Using
-    End Function
-
-    ''' <summary>The id of the visible window of that name of the process, or "".</summary>
-    Private Shared Function WindowOf(display As String, p As Process, name As String) As String
-        For Each id As String In Xdo(display, "search --pid " & p.Id & " --onlyvisible --name """"").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-            If Xdo(display, "getwindowname " & id) = name Then Return id
+    ''' <summary>The id of the visible window of that name of the program, or "".</summary>
+    Private Shared Function WindowOf(p As Process, name As String) As String
+        For Each id As String In ProgramRunner.Xdotool(p, "search --onlyvisible --name """"").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            If ProgramRunner.Xdotool(p, "getwindowname " & id).Trim = name Then Return id
         Next
         Return ""
     End Function
@@ -259,6 +251,7 @@ Public Class Issue7AppraisalTests
     <Fact>
     Public Sub ConsolidatedReportOverTwoPlans()
         Dim install As String = ProgramRunner.NewInstall()
+        ProgramRunner.KeepAgency(install)
         Run(install, "2", TwoFolders(), NewFolder("out1"))
         Dim src2 As String = NewFolder("src2")
         Envelope(src2, "1140000005", "114", "0101", "電子影音檔案", "10", False)
@@ -266,46 +259,30 @@ Public Class Issue7AppraisalTests
         Run(install, "2", src2, NewFolder("out2"))
         Dim out As String = NewFolder("out")
 
-        Dim n As Integer = 150
-        Do While File.Exists("/tmp/.X" & n & "-lock") OrElse File.Exists("/tmp/.X11-unix/X" & n)
-            n += 1
-        Loop
-        Dim display As String = ":" & n
-        Dim xvfb As Process = Process.Start(New ProcessStartInfo("Xvfb", display & " -screen 0 1280x1024x24 -nolisten tcp") With {.UseShellExecute = False})
-        Dim p As Process = Nothing
+        Dim p As Process = ProgramRunner.Start(install)
         Try
-            Dim until As Date = Date.Now.AddSeconds(20)
-            Do Until File.Exists("/tmp/.X11-unix/X" & n) OrElse Date.Now > until
-                Threading.Thread.Sleep(200)
-            Loop
-            Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(install, "ComFennonoDigitalFilesToolKits.exe") & """")
-            psi.UseShellExecute = False
-            psi.WorkingDirectory = install
-            psi.EnvironmentVariables("LANG") = "zh_TW.UTF-8"
-            psi.EnvironmentVariables("MONO_IOMAP") = "all"
-            psi.EnvironmentVariables("DISPLAY") = display
-            p = Process.Start(psi)
+            Dim until As Date
             Dim win As String = ""
             until = Date.Now.AddSeconds(90)
             Do While win = "" AndAlso Date.Now < until AndAlso Not p.HasExited
                 Threading.Thread.Sleep(500)
-                win = WindowOf(display, p, "電子封裝檔工具箱")
+                win = WindowOf(p, "電子封裝檔工具箱")
             Loop
             Assert.NotEqual("", win)
             Threading.Thread.Sleep(2000)
             Dim click = Sub(x As Integer, y As Integer)
-                            Xdo(display, "mousemove --window " & win & " " & x & " " & y & " click 1")
+                            ProgramRunner.Xdotool(p, "mousemove --window " & win & " " & x & " " & y & " click 1")
                             Threading.Thread.Sleep(700)
                         End Sub
             Dim type = Sub(x As Integer, y As Integer, s As String)
                            click(x, y)
-                           Xdo(display, "type --delay 30 " & s)
+                           ProgramRunner.Xdotool(p, "type --delay 30 " & s)
                            Threading.Thread.Sleep(300)
                        End Sub
             click(252, 86)                      ' 電子檔案技術鑑定工具
             click(132, 233)                     ' tab 清查歷程設定
             click(153, 269)                     ' 項目
-            Xdo(display, "key Down")
+            ProgramRunner.Xdotool(p, "key Down")
             type(343, 269, "11400009")          ' 執行批號
             type(578, 269, "1120101")           ' 資料範圍
             type(712, 269, "1131231")
@@ -321,18 +298,15 @@ Public Class Issue7AppraisalTests
             click(554, 215)                     ' 產生技術鑑定報告
             For Each m As String In {"已讀取", "完成"}
                 until = Date.Now.AddSeconds(60)
-                Do While WindowOf(display, p, "訊息") = "" AndAlso Date.Now < until
+                Do While WindowOf(p, "訊息") = "" AndAlso Date.Now < until
                     Threading.Thread.Sleep(500)
                 Loop
-                Assert.NotEqual("", WindowOf(display, p, "訊息"))
-                Xdo(display, "key Return")
+                Assert.NotEqual("", WindowOf(p, "訊息"))
+                ProgramRunner.Xdotool(p, "key Return")
                 Threading.Thread.Sleep(1000)
             Next
         Finally
-            If p IsNot Nothing Then ProgramRunner.Stop(p)
-            ' SIGTERM, so that the X server removes its lock and socket
-            If Not xvfb.HasExited Then Process.Start(New ProcessStartInfo("kill", xvfb.Id.ToString) With {.UseShellExecute = False}).WaitForExit()
-            xvfb.WaitForExit()
+            ProgramRunner.Stop(p)
         End Try
 
         Dim doc As XmlDocument = Html(out, "技術鑑定報告")

@@ -101,7 +101,8 @@ Public Module ProgramRunner
         SyncLock displays
             If displays.ContainsKey(p.Id) Then
                 Dim xvfb As Process = displays(p.Id).Key
-                If Not xvfb.HasExited Then xvfb.Kill()
+                ' SIGTERM, so that the X server removes its lock and socket.
+                If Not xvfb.HasExited Then Process.Start(New ProcessStartInfo("kill", xvfb.Id.ToString) With {.UseShellExecute = False}).WaitForExit()
                 xvfb.WaitForExit()
                 displays.Remove(p.Id)
             End If
