@@ -382,7 +382,7 @@ Public Class PageTreeNode
         _imagePath = imagePath
         Dim info As FileInfo = New FileInfo(imagePath)
         If info.Extension.ToString.ToLower.Equals(".tif") Then
-            Dim img As Image = Image.FromFile(imagePath)
+            Dim img As Image = Image.FromFile(imagePath.Replace("\"c, Path.DirectorySeparatorChar))
             Dim dimensionId As Guid = img.FrameDimensionsList(0)
             Dim fd As FrameDimension = New FrameDimension(dimensionId)
             ' number of pages
@@ -637,7 +637,7 @@ Public Class ImageTreeNode
 
             Dim info As New FileInfo(filePath)
             If info.Extension.ToString.ToLower.Equals(".tif") AndAlso File.Exists(filePath) Then
-                Dim img As Image = Image.FromFile(filePath)
+                Dim img As Image = Image.FromFile(filePath.Replace("\"c, Path.DirectorySeparatorChar))
                 Dim dimensionId As Guid = img.FrameDimensionsList(0)
                 Dim fd As FrameDimension = New FrameDimension(dimensionId)
                 ' number of pages

@@ -88,6 +88,8 @@ Partial Public Class XMLFile
       ' from a stream.
       image.Save(stream, Imaging.ImageFormat.Bmp)
       specificPage = System.Drawing.Image.FromStream(stream)
+      ' Mono's libgdiplus reads no resolution back from a BMP, so the source's is kept.
+      CType(specificPage, Bitmap).SetResolution(image.HorizontalResolution, image.VerticalResolution)
       Return specificPage
     Catch ex As Exception
       stream.Close()
@@ -234,7 +236,7 @@ Partial Public Class XMLFile
             Return Nothing
           Else
             If Not imgTreeNode.isOneFileOnePage Then
-              Dim bggrImage As Image = Image.FromFile(imgPath)
+              Dim bggrImage As Image = Image.FromFile(imgPath.Replace("\"c, Path.DirectorySeparatorChar))
               targetbmp = TryCast(GetSpecificPage(bggrImage, pageNumber - 1), Bitmap)
             Else
               targetbmp = TryCast(Image.FromStream(_sp.getStream(imgPath)), Bitmap)

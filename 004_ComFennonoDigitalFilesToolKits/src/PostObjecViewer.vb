@@ -50,7 +50,7 @@ Public Class PostObjecViewer
                     m.Dispose()
                     g.Dispose()
                 Else
-                    tmp = TryCast(Image.FromFile(t.imageFile), Bitmap)
+                    tmp = TryCast(Image.FromFile(t.imageFile.Replace("\"c, IO.Path.DirectorySeparatorChar)), Bitmap)
                     ' White becomes transparent only for ordinary image files, not for converted
                     ' handwriting.
                     tmp.MakeTransparent(Color.White)

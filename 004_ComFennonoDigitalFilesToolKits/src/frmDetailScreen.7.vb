@@ -144,6 +144,52 @@ Partial Class frmDetailScreen
         MessageBox.Show(xf.viewPrompt, "提示", MessageBoxButtons.OK)
     End Sub
 
+    Private Sub treeViewSignSteps_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles treeViewSignSteps.AfterSelect
+        If e.Node.GetType().Equals(GetType(FlowNodeTreeNode)) Then
+            generateImageNodes(DirectCast(e.Node, FlowNodeTreeNode))
+            e.Node.Expand()
+            Return
+        End If
+        If e.Node.GetType().Equals(GetType(ScanPageGroupTreeNode)) Then
+            generateScanImageNodes(DirectCast(e.Node, ScanPageGroupTreeNode))
+            e.Node.Expand()
+            Return
+        End If
+        If e.Node.GetType().Equals(GetType(FileTreeNode)) Then
+            openExtFile(DirectCast(e.Node, FileTreeNode).filePath)
+            Return
+        End If
+        If e.Node.GetType().Equals(GetType(AttachmentTreeNode)) Then
+            openExtFile(DirectCast(e.Node, AttachmentTreeNode).xmlFile.filePath & "\" & e.Node.Text)
+            Return
+        End If
+        If TypeOf e.Node Is BaseImageTreeNode Then
+            panelValidateResult.Visible = False
+            showDocumentImage(DirectCast(e.Node, BaseImageTreeNode))
+            Return
+        End If
+        If e.Node.GetType().Equals(GetType(PageTreeNode)) Then
+            panelValidateResult.Visible = False
+            showPageImage(DirectCast(e.Node, PageTreeNode))
+            Return
+        End If
+        If e.Node.GetType().Equals(GetType(DiTreeNode)) Then
+            panelValidateResult.Visible = False
+            panelViewer.Visible = False
+            PanelComments.Visible = False
+            PanelPDFView.Visible = True
+            showDi(DirectCast(e.Node, DiTreeNode))
+            Return
+        End If
+        If e.Node.GetType().Equals(GetType(CommentTreeNode)) Then
+            panelValidateResult.Visible = False
+            panelViewer.Visible = False
+            PanelPDFView.Visible = False
+            PanelComments.Visible = True
+            DataGridView1.DataSource = DirectCast(e.Node, CommentTreeNode).table
+        End If
+    End Sub
+
     Private Sub showValidationResult(tn As XMLFileTreeNode)
         Console.Write(tn.xmlFile.ToString())
         Dim xf As XMLFile = tn.xmlFile

@@ -397,6 +397,8 @@ Partial Public Class frmDetailScreen
         prePDFSDK = xmlPath
     End Function
     Private Sub showPageImage(ByVal itn As PageTreeNode)
+        _currImageNode = Nothing
+        _currPage = 1
         ' PDF pages go to the PDF viewer and skip all image handling below.
         If Path.GetExtension(itn.imagePath).ToUpper = ".PDF" Then
             'set viewmode
@@ -418,7 +420,7 @@ Partial Public Class frmDetailScreen
         Try
 
             _currPageNode = itn
-            _currImage = System.Drawing.Image.FromFile(itn.imagePath)
+            _currImage = System.Drawing.Image.FromFile(itn.imagePath.Replace("\"c, Path.DirectorySeparatorChar))
             ' The page is copied onto a 32bpp ARGB bitmap, and _currImage then refers to the copy.
             Dim bmp As New System.Drawing.Bitmap(_currImage.Width, _currImage.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
             bmp.SetResolution(_currImage.HorizontalResolution, _currImage.VerticalResolution)
@@ -461,6 +463,7 @@ Partial Public Class frmDetailScreen
         _currImageNode = itn
         ' Page numbers here count from 1.
         _currPage = 1
+        _currPageNode = Nothing
 
         If Path.GetExtension(itn.Text).ToUpper = ".PDF" Then
             'set viewmode
@@ -641,7 +644,7 @@ Partial Public Class frmDetailScreen
             Dim d1 As DateTime = System.DateTime.Now
 
             If _currPageNode IsNot Nothing Then
-                Dim img As Image = Image.FromFile(_currPageNode.imagePath)
+                Dim img As Image = Image.FromFile(_currPageNode.imagePath.Replace("\"c, Path.DirectorySeparatorChar))
 
                 _currPage += 1
 

@@ -11,7 +11,7 @@ Partial Public Class frmDetailScreen
     Private Sub buttonPrevPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonPrevPage.Click
         Try
             If Not _currPageNode Is Nothing Then
-                Dim pageImage As Image = Image.FromFile(_currPageNode.imagePath)
+                Dim pageImage As Image = Image.FromFile(_currPageNode.imagePath.Replace("\"c, Path.DirectorySeparatorChar))
                 _currPage -= 1
                 ' The page number is decremented first, and the frame index passed is one less
                 ' than it. For example, on page 3 this shows frame 1, which is page 2.
