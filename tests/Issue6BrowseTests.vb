@@ -190,6 +190,27 @@ Public Class Issue6BrowseTests
         End Using
     End Sub
 
+    ''' <summary>Without signing steps the scan page groups are listed; a multi-page scan TIF turns its pages.</summary>
+    <Fact>
+    Public Sub BrowseScanPageGroup()
+        NewSetup()
+        Dim folder As String = Path.GetDirectoryName(NewPackage())
+        Dim file As String = Path.Combine(folder, "scan.xml")
+        IO.File.WriteAllText(file, "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbLf &
+            "<!DOCTYPE 電子封裝檔 SYSTEM ""104_erencaps_utf8.dtd"">" & vbLf &
+            "<電子封裝檔><封裝檔內容><封裝檔資訊>電子影音檔案</封裝檔資訊><電子檔案><歸檔掃描影像><頁面群組 群組型別=""公文"">" &
+            "<電子影音檔案資訊><檔案名稱>page.tif</檔案名稱></電子影音檔案資訊></頁面群組></歸檔掃描影像></電子檔案></封裝檔內容></電子封裝檔>")
+        Using f As New Com.Fennono.DigitalFilesToolKits.frmDetailScreen
+            Dim tv As TreeView = Browse(f, file)
+            SelectNode(f, tv.Nodes(0))
+            SelectNode(f, Child(tv.Nodes(0), "page.tif"))
+            Assert.True(CType(Member(f, "buttonNextPage"), Button).Enabled)
+            Run(f, "buttonNextPage_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(2, Member(f, "_currPage"))
+            Assert.NotNull(Member(f, "picViewer").Image)
+        End Using
+    End Sub
+
     ''' <summary>1_2: a DI checked against its DTD, previewed as PDF and recorded; a DTD error listed with its line.</summary>
     <Fact>
     Public Sub CheckDiPreviewAndDtdError()

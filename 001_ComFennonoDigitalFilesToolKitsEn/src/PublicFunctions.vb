@@ -568,7 +568,7 @@ Public Class ScanImageTreeNode
         End If
     End Sub
     Public Function pageNumber(ByVal filePath As String) As Integer
-        Dim img As Image = Image.FromFile(filePath)
+        Dim img As Image = Image.FromFile(filePath.Replace("\"c, Path.DirectorySeparatorChar))
         Return getPageNumber(img)
     End Function
     Public Function pageNumber(ByVal image As Image) As Integer
