@@ -25,7 +25,7 @@ Public Class Issue6BrowseTests
         Return n.Nodes.Cast(Of TreeNode).First(Function(c) c.Text = text)
     End Function
 
-    ''' <summary>A fresh install copy, its DTDs and log database in use, previews written to a temp folder.</summary>
+    ''' <summary>A fresh install copy, its DTDs and log database in use.</summary>
     Private Shared Function NewSetup() As String
         Dim install As String = ProgramRunner.NewInstall()
         XMLFile._xmlResolver = New myXmlResolver(Path.Combine(install, "DTDS"))
@@ -33,9 +33,6 @@ Public Class Issue6BrowseTests
         XMLFile.rules = New DataRuleCollection(Path.Combine(install, "Datas", "rules.xml"))
         configuration.連結方式 = configuration.ConnectionType.ODBC
         configuration.連結字串 = "Driver=SQLite3;Database=" & Path.Combine(install, "Datas", "log2.mdb")
-        Dim temp As String = Path.Combine(Path.GetTempPath(), "i6pdf_" & Guid.NewGuid.ToString("N"))
-        Directory.CreateDirectory(temp)
-        Environment.SetEnvironmentVariable("temp", temp)
         Return install
     End Function
 

@@ -64,7 +64,7 @@ Partial Public Class frmDetailScreen
         If RadioDI.Checked = True Then
             ' The preview PDF goes to the temp folder under the DI file's name; any earlier copy
             ' is deleted so a stale file cannot pass the existence and length check below.
-            Dim pdf As String = Environment.GetEnvironmentVariable("temp") & "\" & Path.GetFileNameWithoutExtension(filename) & "_di.pdf"
+            Dim pdf As String = IO.Path.GetTempPath() & "\" & Path.GetFileNameWithoutExtension(filename) & "_di.pdf"
             If File.Exists(pdf) Then File.Delete(pdf)
 
             Try
@@ -424,7 +424,7 @@ Partial Public Class frmDetailScreen
 
                 Dim Report_pdf = ""
                 If RadioDI.Checked = True Then
-                    Dim pdf As String = Environment.GetEnvironmentVariable("temp") & "\" & Path.GetFileNameWithoutExtension(filename) & "_di.pdf"
+                    Dim pdf As String = IO.Path.GetTempPath() & "\" & Path.GetFileNameWithoutExtension(filename) & "_di.pdf"
                     If File.Exists(pdf) Then File.Delete(pdf)
 
                     ' Conversion errors are not reported here; the empty-file check below shows

@@ -286,7 +286,7 @@ Partial Public Class frmDetailScreen
     End Sub
 
     Private Sub showDi(ByVal dtn As Entity.DiTreeNode)
-        Dim strTempPath As String = System.Environment.GetEnvironmentVariable("temp")
+        Dim strTempPath As String = System.IO.Path.GetTempPath()
         If File.Exists(dtn.diPath) Then
 
             Try
@@ -362,7 +362,7 @@ Partial Public Class frmDetailScreen
     ''' internal subset declares entity h. Returns the copy's path.
     ''' </summary>
     Private Function prePDFSDK(ByVal origDi As String) As String
-        Dim strTempPath As String = System.Environment.GetEnvironmentVariable("temp")
+        Dim strTempPath As String = System.IO.Path.GetTempPath()
 
         Dim xmlPath As String = ""
         xmlPath = strTempPath & "\" & Path.GetFileName(origDi)
