@@ -132,10 +132,10 @@ Public Module EnumModule
         Att7_Separate = 3
         Att3 = 4
         Att4_Separate = 5
-        清冊總表多案件_內容多案件 = 6
-        清冊總表多案件_內容多案件_相同資料只列一次 = 7
-        清冊總表多案卷複合案件_9_0 = 8
-        清冊2份 = 9
+        清冊總表多案件_內容多案件 = Att7_in_1
+        清冊總表多案件_內容多案件_相同資料只列一次 = Att3
+        清冊總表多案卷複合案件_9_0 = Att4
+        清冊2份 = Att7_Separate
         附件四 = Att4
         附件三 = Att3
         附件七_合併單一檔案 = Att7_Separate

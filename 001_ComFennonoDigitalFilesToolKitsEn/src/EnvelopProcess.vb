@@ -197,6 +197,7 @@ Public Class EnvelopProcess
             If arrFile.Length = 0 Then
                 arrFile = Directory.GetFiles(strFolderPath, "*.pdf")
             End If
+            Array.Sort(arrFile, StringComparer.OrdinalIgnoreCase)
 
             If arrFile.Length <= 0 Then
                 Log.AddLog("文號「" & strDocNO & "」對應的「待封裝電子檔案(路徑：" & strFolderPath & ")」找不到檔案，忽略不處理")
@@ -282,7 +283,7 @@ Public Class EnvelopProcess
             '拷貝檔案到封裝目錄
             For i As Integer = 0 To arrFile.Length - 1
                 Dim fi As FileInfo = New FileInfo(arrFile(i))
-                File.Copy(fi.FullName, u_strEnveFolderPath.TrimEnd("\") & "\" & fi.Name, True)
+                File.Copy(fi.FullName, u_strEnveFolderPath.TrimEnd("\") & "\" & fi.Name.ToUpper, True)
             Next
             Log.AddLog("複製「待封裝電子檔案」到文號「" & strDocNO & "」對應的「電子檔案封裝檔資料夾(路徑：" & u_strEnveFolderPath & ")」完成")
 
@@ -334,7 +335,7 @@ Public Class EnvelopProcess
                     Dim fi As FileInfo = New FileInfo(arrFile(i))
                     Dim readBuffer As Byte() = New Byte(999) {}
                     Dim m_infile As New FileStream(fi.FullName, FileMode.Open)
-                    Dim m_outFile As New FileStream(u_strEnveFolderPath.TrimEnd("\") & "\" & fi.Name, FileMode.Create)
+                    Dim m_outFile As New FileStream(u_strEnveFolderPath.TrimEnd("\") & "\" & fi.Name.ToUpper, FileMode.Create)
                     Dim m_outcs As New CryptoStream(m_infile, tDESkey.CreateEncryptor(), CryptoStreamMode.Read)
                     Dim bytesRead As Integer
                     Try
@@ -523,7 +524,7 @@ Public Class EnvelopProcess
             u_nodelist = xmlDoc.GetElementsByTagName("詮釋資料")
             If Not u_nodelist Is Nothing Then
                 u_nodelist(0).InnerXml = xndCase.OuterXml
-                u_nodelist(0).SelectSingleNode("案件/數量").InnerText = (allMinFileNo + allAttFileNo).ToString
+                If u_nodelist(0).SelectSingleNode("案件/數量") IsNot Nothing Then u_nodelist(0).SelectSingleNode("案件/數量").InnerText = (allMinFileNo + allAttFileNo).ToString
             End If
 
             Dim strWrapHash As String = ""
@@ -783,7 +784,7 @@ Public Class EnvelopProcess
             Dim strSignTimeHash As String = ""
             If Not xmlDoc.DocumentElement.SelectSingleNode("//加簽時間") Is Nothing Then
                 Dim strXML As String = u_Util.GetCanonicalXML(xmlDoc.DocumentElement.SelectSingleNode("//加簽時間").OuterXml)
-                strSignTimeHash = u_Util.GetStrHash(strXML, D_256_Algorithm)
+                strSignTimeHash = u_Util.GetStrHash(strXML, IIf(isSha1, D_Algorithm, D_256_Algorithm))
             End If
 
             xndlist = xmlDoc.GetElementsByTagName("Reference")
@@ -1287,7 +1288,7 @@ Public Class EnvelopProcess
 
             If rsaKey IsNot Nothing Then
                 Try
-                    signature = rsaKey.SignData(byt, HashAlgorithmName.SHA256, RSASignaturePadding.Pkcs1)
+                    signature = rsaKey.SignData(byt, If(isSha1, HashAlgorithmName.SHA1, HashAlgorithmName.SHA256), RSASignaturePadding.Pkcs1)
                 Catch
                     rsaKey.Dispose()
                     rsaKey = Nothing
@@ -1304,14 +1305,14 @@ Public Class EnvelopProcess
                             If rsaGen Is Nothing Then
                                 Return "無法取得憑證的 RSA 私鑰。"
                             End If
-                            signature = rsaGen.SignData(byt, HashAlgorithmName.SHA256, RSASignaturePadding.Pkcs1)
+                            signature = rsaGen.SignData(byt, If(isSha1, HashAlgorithmName.SHA1, HashAlgorithmName.SHA256), RSASignaturePadding.Pkcs1)
                         End Using
                     Else
                         Return "無法取得憑證的 RSA 私鑰。"
                     End If
                 Else
                     rsaCsp.PersistKeyInCsp = False
-                    signature = rsaCsp.SignData(byt, "SHA256")
+                    signature = rsaCsp.SignData(byt, If(isSha1, "SHA1", "SHA256"))
                 End If
             End If
 

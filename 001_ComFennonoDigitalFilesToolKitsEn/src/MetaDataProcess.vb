@@ -142,7 +142,7 @@ Public Class MetaDataProcess
                 Return False
             End Try
             Select Case DTDType
-                Case MetaDataDTDFormat.Att4, MetaDataDTDFormat.Att4_Separate
+                Case MetaDataDTDFormat.Att4, MetaDataDTDFormat.Att4_Separate, MetaDataDTDFormat.Att7_in_1
 
                     ' Descendants matches at any depth. Cases are loaded before documents because
                     ' the document loop looks up its case's start date.

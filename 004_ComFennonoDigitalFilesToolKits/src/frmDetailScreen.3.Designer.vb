@@ -159,7 +159,6 @@ Partial Class frmDetailScreen
         Me.rbSha1.TabIndex = 25
         Me.rbSha1.Text = "sha1"
         Me.rbSha1.UseVisualStyleBackColor = True
-        Me.rbSha1.Visible = False
         '
         'Label101
         '

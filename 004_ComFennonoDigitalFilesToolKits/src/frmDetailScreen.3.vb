@@ -170,7 +170,7 @@ Partial Public Class frmDetailScreen
                     Me.Close()
                 End If
                 Try
-                    Dim _config = New HybridDictionary
+                    Dim _config = New OrderedDictionary
                     Dim configString As String = My.Application.CommandLineArgs(1)
                     If (File.Exists(configString)) Then
 
@@ -198,9 +198,8 @@ Partial Public Class frmDetailScreen
                         End Using
                     End If
                     ' Several cases below read radio buttons that other keys set: the user table
-                    ' path needs rule 3, and the metadata paths need the format choice. Their
-                    ' outcome therefore depends on the order entries come out of this dictionary,
-                    ' not only on the file contents.
+                    ' path needs rule 3, and the metadata paths need the format choice. Entries
+                    ' come out in the order of the file's lines.
                     For Each item In _config
                         Dim mdObject = CType(item, DictionaryEntry)
                         Select Case mdObject.Key

@@ -211,6 +211,17 @@ Partial Public Class frmDetailScreen
     End Sub
 
     Private Sub StartEnvelop()
+        ' The progress panel is shown on this panel while packaging runs, then handed back.
+        pnlSubMenu3_1Content.Controls.Add(panelMessage)
+        panelMessage.BringToFront()
+        Call StartEnvelopSteps()
+        Me.Cursor = Cursors.Default
+        RemoveHandler labelMessage1.LostFocus, AddressOf labelMessage_LostFocus
+        panelMessage.Visible = False
+        GroupBox2.Controls.Add(panelMessage)
+    End Sub
+
+    Private Sub StartEnvelopSteps()
         If CheckBeforeEnvelop() Then
 
             Me.Cursor = Cursors.WaitCursor
@@ -624,9 +635,9 @@ Partial Public Class frmDetailScreen
         End If
 
 
-        ' The smart card is read only when every other check passed and a software certificate is
-        ' not configured. Bad inputs therefore never trigger a card access.
-        If state = "" AndAlso Not AppSettings.useSoftwareCert Then
+        ' The signing certificate (smart card or software certificate, both in CurrentUser\My) is
+        ' chosen only when every other check passed. Bad inputs therefore never trigger a card access.
+        If state = "" Then
             Dim ca As String = Me.CheckCardCer(KeyNumber.Signature, 憑證類型.簽章憑證)
             If ca <> "" Then
                 state = state & "指定「智慧卡」無法讀取憑證，" & ca & vbLf

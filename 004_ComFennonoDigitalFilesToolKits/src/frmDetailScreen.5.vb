@@ -269,7 +269,7 @@ Partial Public Class frmDetailScreen
     ''' </summary>
     Private Sub CopyDTDFile(argDS As System.Data.DataSet)
         Dim tableObject As DataTable
-        tableObject = argDS.Tables("電子檔案詮釋資料檢核完成")
+        tableObject = argDS.Tables("附件四檢核完成")
         Dim strDigitFileFlderPath As String = ""
 
         Try
