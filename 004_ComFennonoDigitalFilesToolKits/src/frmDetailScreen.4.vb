@@ -131,7 +131,8 @@ Partial Public Class frmDetailScreen
             MessageBox.Show("目前無紀錄檔可檢視，請先執行封裝再檢視紀錄檔")
             Exit Sub
         End If
-        System.Diagnostics.Process.Start(log.LogFileName)
+        ' The shell gets a native path (the name is built with "\").
+        System.Diagnostics.Process.Start(log.LogFileName.Replace("\"c, Path.DirectorySeparatorChar))
     End Sub
 
 
