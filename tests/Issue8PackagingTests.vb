@@ -138,12 +138,18 @@ Public Class Issue8PackagingTests
             "待封裝電子檔案路徑>" & digit, "電子檔案封裝檔產出路徑>" & out}) & vbLf
     End Function
 
-    ''' <summary>Starts a fresh install with `3 cfg logdir pwd` under the certificates' HOME.</summary>
-    Private Function StartMode3(cfgText As String, logDir As String) As Process
+    ''' <summary>
+    ''' Runs a fresh install with `3 cfg logdir pwd` under the certificates' HOME, on an X display
+    ''' of its own (xvfb-run), answering its dialogs with the given shell lines (xdotool).
+    ''' </summary>
+    Private Function RunMode3(cfgText As String, Optional dialogAnswers As String = "") As String
         Dim install As String = ProgramRunner.NewInstall()
         Dim cfgFile As String = NewFile("cfg.txt", cfgText)
+        Dim logDir As String = Path.Combine(work, "log")
         Directory.CreateDirectory(logDir)
-        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(install, "ComFennonoDigitalFilesToolKits.exe") & """ 3 """ & cfgFile & """ """ & logDir & """ pw")
+        Dim script As String = NewFile("run.sh", "mono """ & Path.Combine(install, "ComFennonoDigitalFilesToolKits.exe") & """ 3 """ & cfgFile & """ """ & logDir & """ pw &" & vbLf &
+                                       "P=$!" & vbLf & dialogAnswers & vbLf & "wait $P" & vbLf)
+        Dim psi As New ProcessStartInfo("xvfb-run", "-a -s ""-screen 0 1280x1024x24"" bash """ & script & """")
         psi.UseShellExecute = False
         psi.WorkingDirectory = install
         psi.RedirectStandardOutput = True
@@ -151,16 +157,11 @@ Public Class Issue8PackagingTests
         psi.EnvironmentVariables("LANG") = "zh_TW.UTF-8"
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         psi.EnvironmentVariables("HOME") = certs.Home
-        Dim p As Process = Process.Start(psi)
-        p.BeginOutputReadLine()
-        p.BeginErrorReadLine()
-        Return p
-    End Function
-
-    Private Function RunMode3(cfgText As String) As String
-        Dim logDir As String = Path.Combine(work, "log")
-        Dim p As Process = StartMode3(cfgText, logDir)
-        Assert.True(p.WaitForExit(180000), "mode 3 did not finish")
+        Using p As Process = Process.Start(psi)
+            p.BeginOutputReadLine()
+            p.BeginErrorReadLine()
+            Assert.True(p.WaitForExit(180000), "mode 3 did not finish")
+        End Using
         Return logDir
     End Function
 
@@ -270,33 +271,21 @@ Public Class Issue8PackagingTests
         Dim out As String = Path.Combine(work, "out")
         Dim caseXml2 As String = CaseXml.Replace("</ROWSET>", "<案卷><年度號>113</年度號><分類號>0101</分類號><案次號>002</案次號><案名>不一致案卷</案名></案卷></ROWSET>")
         Dim doc3 As String = "<案件><年度號>113</年度號><分類號>0101</分類號><案次號>002</案次號><卷次號>001</卷次號><目次號>001</目次號><案名>不一致</案名><數量>5</數量></案件>"
-        Dim p As Process = StartMode3(Cfg("1", NewFile("case.xml", caseXml2), NewFile("doc.xml", "<ROWSET>" & Doc1 & doc3 & "</ROWSET>"), "1", "2", "", "2", digit, out), Path.Combine(work, "log"))
-        Try
-            For Each target As String In {"bad_case.csv", "bad_doc.csv"}
-                Dim names As List(Of String) = ProgramRunner.WaitForWindow(p, If(target = "bad_case.csv", "附件七(案卷)影像檔數量不相符的資料存檔", "附件七(案件)影像檔數量不相符的資料存檔"), 90)
-                Threading.Thread.Sleep(1000)
-                Xdotool("type --delay 20 """ & Path.Combine(work, target) & """")
-                Xdotool("key Return")
-                Dim until As Date = Date.Now.AddSeconds(20)
-                Do Until File.Exists(Path.Combine(work, target)) OrElse Date.Now > until
-                    Threading.Thread.Sleep(300)
-                Loop
-            Next
-            Assert.True(p.WaitForExit(120000))
-        Finally
-            ProgramRunner.Stop(p)
-        End Try
+        ' Each save dialog (one dialog, retitled; found by its title compared in the shell, xdotool's
+        ' own --name does not match these characters) gets a click into its file name box, the box cleared,
+        ' a name typed and Return (the second in the folder of the first: Mono's name box completes
+        ' a typed path from the files already there).
+        Dim answers As New Text.StringBuilder
+        For Each target As String In {"案卷", "案件"}
+            Dim csv As String = Path.Combine(work, If(target = "案卷", "bad_case.csv", "bad_doc.csv"))
+            answers.Append("for i in $(seq 1 90); do W=$(for w in $(xdotool search --name . 2>/dev/null); do case ""$(xdotool getwindowname $w 2>/dev/null)"" in *" & target & "?影像檔數量不相符*) echo $w;; esac; done | head -1); [ -n ""$W"" ] && break; sleep 1; done" & vbLf &
+                           "sleep 2; xdotool mousemove --window $W 314 336 click 1; sleep 1; xdotool key End; xdotool key --repeat 100 BackSpace; xdotool type --delay 20 """ & If(target = "案卷", csv, Path.GetFileName(csv)) & """; xdotool key Return" & vbLf &
+                           "for i in $(seq 1 40); do [ -f """ & csv & """ ] && break; sleep 0.5; done" & vbLf)
+        Next
+        RunMode3(Cfg("1", NewFile("case.xml", caseXml2), NewFile("doc.xml", "<ROWSET>" & Doc1 & doc3 & "</ROWSET>"), "1", "2", "", "2", digit, out), answers.ToString)
         Assert.Equal({DocNo1 & "O.XML"}, Directory.GetFiles(Volume(out), "*O.XML", SearchOption.AllDirectories).Select(Function(f) Path.GetFileName(f)).ToArray)
         Assert.Contains("'不一致案卷'", File.ReadAllText(Path.Combine(work, "bad_case.csv")))
         Assert.Contains("'不一致'", File.ReadAllText(Path.Combine(work, "bad_doc.csv")))
-    End Sub
-
-    Private Shared Sub Xdotool(args As String)
-        Dim psi As New ProcessStartInfo("xdotool", args)
-        psi.UseShellExecute = False
-        Using x As Process = Process.Start(psi)
-            x.WaitForExit()
-        End Using
     End Sub
 
     ''' <summary>The library steps of StartEnvelop, with the values the form passes.</summary>

@@ -495,7 +495,7 @@ Public Class EnvelopProcess
                         xw.WriteString(alSizeList.Item(k).ToString)
                         xw.WriteEndElement()
                         xw.WriteStartElement("檔案格式")
-                        xw.WriteString("TIF")
+                        xw.WriteString(IO.Path.GetExtension(alNameList.Item(k).ToString).TrimStart("."c))
                         xw.WriteEndElement()
                         xw.WriteEndElement()
                     Next

@@ -470,9 +470,6 @@ Partial Public Class frmDetailScreen
             state = state & "「檔案移出機關名稱」不可為空白" & vbLf
         End If
 
-        If strDigitFilePath = strEnvelopOutputPath AndAlso strDigitFilePath <> "" Then
-            state = state & "「待封裝電子檔案路徑」不可和「電子檔案封裝檔產出路徑」相同" & vbLf
-        End If
         '待封裝電子檔案路徑
         If strDigitFilePath = "" Then
             state = state & "「待封裝電子檔案路徑」不可為空白" & vbLf
