@@ -76,6 +76,7 @@ Public Class Issue8Certificates
                 Next
             End Using
         End If
+        Directory.Delete(Folder, True)
     End Sub
 End Class
 
