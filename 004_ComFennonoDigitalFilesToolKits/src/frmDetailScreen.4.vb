@@ -131,7 +131,8 @@ Partial Public Class frmDetailScreen
             MessageBox.Show("目前無紀錄檔可檢視，請先執行封裝再檢視紀錄檔")
             Exit Sub
         End If
-        System.Diagnostics.Process.Start(log.LogFileName)
+        ' The shell gets a native path (the name is built with "\").
+        System.Diagnostics.Process.Start(log.LogFileName.Replace("\"c, Path.DirectorySeparatorChar))
     End Sub
 
 
@@ -211,6 +212,17 @@ Partial Public Class frmDetailScreen
     End Sub
 
     Private Sub StartEnvelop()
+        ' The progress panel is shown on this panel while packaging runs, then handed back.
+        pnlSubMenu3_1Content.Controls.Add(panelMessage)
+        panelMessage.BringToFront()
+        Call StartEnvelopSteps()
+        Me.Cursor = Cursors.Default
+        RemoveHandler labelMessage1.LostFocus, AddressOf labelMessage_LostFocus
+        panelMessage.Visible = False
+        GroupBox2.Controls.Add(panelMessage)
+    End Sub
+
+    Private Sub StartEnvelopSteps()
         If CheckBeforeEnvelop() Then
 
             Me.Cursor = Cursors.WaitCursor
@@ -458,9 +470,6 @@ Partial Public Class frmDetailScreen
             state = state & "「檔案移出機關名稱」不可為空白" & vbLf
         End If
 
-        If strDigitFilePath = strEnvelopOutputPath AndAlso strDigitFilePath <> "" Then
-            state = state & "「待封裝電子檔案路徑」不可和「電子檔案封裝檔產出路徑」相同" & vbLf
-        End If
         '待封裝電子檔案路徑
         If strDigitFilePath = "" Then
             state = state & "「待封裝電子檔案路徑」不可為空白" & vbLf
@@ -624,9 +633,9 @@ Partial Public Class frmDetailScreen
         End If
 
 
-        ' The smart card is read only when every other check passed and a software certificate is
-        ' not configured. Bad inputs therefore never trigger a card access.
-        If state = "" AndAlso Not AppSettings.useSoftwareCert Then
+        ' The signing certificate (smart card or software certificate, both in CurrentUser\My) is
+        ' chosen only when every other check passed. Bad inputs therefore never trigger a card access.
+        If state = "" Then
             Dim ca As String = Me.CheckCardCer(KeyNumber.Signature, 憑證類型.簽章憑證)
             If ca <> "" Then
                 state = state & "指定「智慧卡」無法讀取憑證，" & ca & vbLf
