@@ -183,13 +183,13 @@ Public Class Issue8PackagingTests
         Return d
     End Function
 
-    ''' <summary>001's checking engine on one envelope: format, signature and referenced-file digests.</summary>
+    ''' <summary>001's checking engine on one envelope: every finding but the signer's CA (the test CA is on no white list here).</summary>
     Private Shared Function CheckFlags(file As String) As XMLFile驗證結果
         XMLFile._xmlResolver = New myXmlResolver(Path.Combine(ProgramRunner.BuildFolder, "DTDS"))
-        XMLFile.settings = New String() {"TIF"}
+        XMLFile.settings = New String() {"DI", "SI", "XML", "PDF", "TIF", "TIFF", "JPG", "PNG"}
         XMLFile.rules = New DataRuleCollection(Path.Combine(ProgramRunner.BuildFolder, "Datas", "rules.xml"))
         Dim x As New XMLFile(file, False, True)
-        Return x.xMLFile驗證結果 And (XMLFile驗證結果.格式錯誤 Or XMLFile驗證結果.簽章錯誤 Or XMLFile驗證結果.外部檔案雜湊值錯誤 Or XMLFile驗證結果.外部檔案遺失)
+        Return x.xMLFile驗證結果 And Not XMLFile驗證結果.憑證錯誤
     End Function
 
     <Fact>
