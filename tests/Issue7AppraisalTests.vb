@@ -44,11 +44,9 @@ Public Class Issue7AppraisalTests
     Private Shared Sub Run(install As String, ParamArray args As String())
         Dim p As Process = ProgramRunner.Start(install, args)
         Dim closed As Boolean = p.WaitForExit(180000)
-        If Not closed Then
-            Dim names As List(Of String) = ProgramRunner.WindowNames(p)
-            ProgramRunner.Stop(p)
-            Assert.Fail("the program did not close; windows: " & String.Join(", ", names))
-        End If
+        Dim names As List(Of String) = If(closed, Nothing, ProgramRunner.WindowNames(p))
+        ProgramRunner.Stop(p)
+        If Not closed Then Assert.Fail("the program did not close; windows: " & String.Join(", ", names))
     End Sub
 
     Private Shared Function Html(folder As String, prefix As String) As XmlDocument
