@@ -132,7 +132,7 @@ Partial Public Class frmDetailScreen
             Exit Sub
         End If
         ' The shell gets a native path (the name is built with "\").
-        System.Diagnostics.Process.Start(log.LogFileName.Replace("\"c, Path.DirectorySeparatorChar))
+        If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", """" & log.LogFileName.Replace("\"c, Path.DirectorySeparatorChar) & """") Else System.Diagnostics.Process.Start(log.LogFileName)
     End Sub
 
 
