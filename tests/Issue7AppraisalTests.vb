@@ -47,6 +47,7 @@ Public Class Issue7AppraisalTests
         Dim names As List(Of String) = If(closed, Nothing, ProgramRunner.WindowNames(p))
         ProgramRunner.Stop(p)
         If Not closed Then Assert.Fail("the program did not close; windows: " & String.Join(", ", names))
+        Assert.Equal(0, p.ExitCode)
     End Sub
 
     Private Shared Function Html(folder As String, prefix As String) As XmlDocument
