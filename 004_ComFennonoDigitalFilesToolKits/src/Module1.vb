@@ -5,6 +5,17 @@
 Public Module Module1
 
     ''' <summary>
+    ''' 以關聯的應用程式開啟文件；Unix(Mono)下Process.Start無法開啟文件，改由xdg-open開啟本機路徑
+    ''' </summary>
+    Public Sub OpenDocument(ByVal filePath As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", """" & filePath.Replace("\"c, IO.Path.DirectorySeparatorChar) & """")
+        Else
+            Process.Start(filePath)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' 顯示一個警告訊息於桌面
     ''' </summary>
     ''' <param name="Msg">訊息內容</param>

@@ -14,7 +14,7 @@ Public Class frmAbount
 
         If System.IO.File.Exists(FILE_NAME) = True Then
             ' Opens the file with the program associated with its type.
-            If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & FILE_NAME & """") Else Process.Start(FILE_NAME)
+            OpenDocument(FILE_NAME)
         Else
             MessageBox.Show("目前無版本資訊檔可檢視")
         End If

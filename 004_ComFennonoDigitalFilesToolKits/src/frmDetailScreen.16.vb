@@ -411,7 +411,7 @@ Partial Public Class frmDetailScreen
         Try
             ' Opens the PDF with the default viewer; any failure to start it is ignored without a
             ' message.
-            If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", """" & Path.Combine(Application.StartupPath, "電子封裝檔工具箱安裝及操作手冊V4_8_9.pdf") & """") Else System.Diagnostics.Process.Start(Application.StartupPath & "\" & "電子封裝檔工具箱安裝及操作手冊V4_8_9.pdf")
+            OpenDocument(Application.StartupPath & "\" & "電子封裝檔工具箱安裝及操作手冊V4_8_9.pdf")
         Catch ex As Exception
 
         End Try

@@ -131,8 +131,7 @@ Partial Public Class frmDetailScreen
             MessageBox.Show("目前無紀錄檔可檢視，請先執行封裝再檢視紀錄檔")
             Exit Sub
         End If
-        ' The shell gets a native path (the name is built with "\").
-        If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", """" & log.LogFileName.Replace("\"c, Path.DirectorySeparatorChar) & """") Else System.Diagnostics.Process.Start(log.LogFileName)
+        OpenDocument(log.LogFileName)
     End Sub
 
 

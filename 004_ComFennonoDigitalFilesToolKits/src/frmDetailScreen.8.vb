@@ -212,7 +212,7 @@ Partial Public Class frmDetailScreen
         fs.Write(bts, 0, bts.Length)
         fs.Close()
 
-        If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & Path.Combine(AppSettings.datasPath.Replace("\"c, Path.DirectorySeparatorChar), "tmp.cer") & """") Else Process.Start(AppSettings.datasPath + "\tmp.cer")
+        OpenDocument(AppSettings.datasPath + "\tmp.cer")
     End Sub
     Private Sub frmDetailScreen_StyleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.StyleChanged
         ' Centres the message panel. "/" gives a Double, which is rounded when stored in the
@@ -275,7 +275,7 @@ Partial Public Class frmDetailScreen
     ''' </summary>
     Private Sub openExtFile(ByVal filePath As String)
         Try
-            If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", """" & filePath.Replace("\"c, Path.DirectorySeparatorChar) & """") Else System.Diagnostics.Process.Start(filePath)
+            OpenDocument(filePath)
         Catch exf As ComponentModel.Win32Exception
             Dim erroMsg As String = "沒有關聯的應用程式"
             If (Not File.Exists(filePath)) Then
