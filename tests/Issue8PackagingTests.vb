@@ -62,8 +62,9 @@ Public Class Issue8Certificates
         If home IsNot Nothing Then psi.EnvironmentVariables("HOME") = home
         Using p As Process = Process.Start(psi)
             p.StandardOutput.ReadToEnd()
-            p.StandardError.ReadToEnd()
+            Dim err As String = p.StandardError.ReadToEnd()
             p.WaitForExit()
+            If p.ExitCode <> 0 Then Throw New Exception(exe & " " & args & ": " & err)
         End Using
     End Sub
 
