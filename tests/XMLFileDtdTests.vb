@@ -23,4 +23,16 @@ Public Class XMLFileDtdTests
         Assert.Equal(0, good.xMLFile驗證結果 And EnumModule.XMLFile驗證結果.格式錯誤)
         Assert.Equal(EnumModule.XMLFile驗證結果.格式錯誤, bad.xMLFile驗證結果 And EnumModule.XMLFile驗證結果.格式錯誤)
     End Sub
+
+    <Fact>
+    Public Sub PageOverlaysAreDeclared()
+        XMLFile._xmlResolver = New myXmlResolver(Path.Combine(ProgramRunner.BuildFolder, "DTDS"))
+        XMLFile.settings = New String() {}
+        XMLFile.rules = New DataRuleCollection(Path.Combine(ProgramRunner.BuildFolder, "Datas", "rules.xml"))
+        Dim overlays As New XMLFile(Envelope("<電子檔案><線上簽核><線上簽核資訊><簽核點定義><Object><簽核資訊><簽核文件夾>" &
+            "<附件 物件識別碼=""A1""><電子檔格式附件 參考附件=""Y"" 會辦附件=""N""/></附件></簽核文件夾>" &
+            "<簽核物件 物件識別碼=""P1"" 頁面顯示=""Y""><物件類型>貼式文字意見</物件類型><位置 X=""1"" Y=""2""/><文字內容>意見</文字內容></簽核物件>" &
+            "</簽核資訊></Object></簽核點定義></線上簽核資訊></線上簽核></電子檔案>"), False, False)
+        Assert.Equal(0, overlays.xMLFile驗證結果 And EnumModule.XMLFile驗證結果.格式錯誤)
+    End Sub
 End Class
