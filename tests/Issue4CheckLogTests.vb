@@ -16,6 +16,8 @@ Public Class Issue4CheckLogTests
     Private Const Good As String = Head & "<電子封裝檔><封裝檔內容><封裝檔資訊>電子影音檔案</封裝檔資訊><電子影音檔案資訊/></封裝檔內容></電子封裝檔>"
     ' 格式錯誤 (an undeclared element) and 外部檔案不符規定 (a file outside the package folder), a value that has an alias.
     Private Const Bad As String = Head & "<電子封裝檔><封裝檔內容><封裝檔資訊>電子影音檔案</封裝檔資訊><電子影音檔案資訊/><未宣告元素><Reference URI=""../外部.pdf""/></未宣告元素></封裝檔內容></電子封裝檔>"
+    ' 外部檔案遺失 alone: a referenced file that is missing.
+    Private Const Lost As String = Head & "<電子封裝檔><封裝檔內容><封裝檔資訊>電子影音檔案</封裝檔資訊><電子影音檔案資訊><Reference URI=""lost.pdf""/></電子影音檔案資訊></封裝檔內容></電子封裝檔>"
 
     Private Shared Function NewFolder() As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), "i4_" & Guid.NewGuid.ToString("N"))
@@ -200,27 +202,34 @@ Public Class Issue4CheckLogTests
         XMLFile.settings = New String() {"PDF"}
         XMLFile.rules = New DataRuleCollection(Path.Combine(ProgramRunner.BuildFolder, "Datas", "rules.xml"))
         Dim xfc As New XMLFileCollection
-        For Each f As String In Envelopes()
+        Dim files As New List(Of String)(Envelopes())
+        ' A missing external file and a missing DTD (其他錯誤) are listed, and both fail.
+        files.Add(Path.Combine(Path.GetDirectoryName(files(0)), "lost.xml"))
+        File.WriteAllText(files(3), Lost)
+        files.Add(Path.Combine(Path.GetDirectoryName(files(0)), "nodtd.xml"))
+        File.WriteAllText(files(4), Good.Replace("104_erencaps_utf8.dtd", "nosuch.dtd"))
+        For Each f As String In files
             xfc.Add(New XMLFile(f, False, False))
         Next
+        Assert.Equal({XMLFile驗證結果.外部檔案遺失, XMLFile驗證結果.其他錯誤}, {xfc(3).xMLFile驗證結果, xfc(4).xMLFile驗證結果})
         Using report As New Report(xfc)
             report.Show()
             Dim list As Microsoft.Reporting.WinForms.ReportViewer = Field(report, "reportViewer1")
             Dim chart As Microsoft.Reporting.WinForms.ReportViewer = Field(report, "reportViewer2")
             Dim shown = Function() CType(list.LocalReport.DataSources.Single.Value, List(Of XMLFile)).Select(Function(x) Path.GetFileName(x.fileName)).ToArray
-            Assert.Equal({"good1.xml", "good2.xml", "bad.xml"}, shown())
+            Assert.Equal({"good1.xml", "good2.xml", "bad.xml", "lost.xml", "nodtd.xml"}, shown())
             Dim filter As ComboBox = Field(report, "comboBoxFilter")
             filter.SelectedIndex = 1
             Assert.Equal({"good1.xml", "good2.xml"}, shown())
             filter.SelectedIndex = 2
-            Assert.Equal({"bad.xml"}, shown())
+            Assert.Equal({"bad.xml", "lost.xml", "nodtd.xml"}, shown())
             Handler(report, "button1_Click")
             Dim statistics As Statistics = CType(chart.LocalReport.DataSources.Single.Value, List(Of Statistics)).Single
             Assert.True(chart.Visible)
-            Assert.Equal({2, 1}, {statistics.Successed, statistics.Failed})
+            Assert.Equal({2, 3}, {statistics.Successed, statistics.Failed})
             Handler(report, "button2_Click")
             Assert.True(list.Visible)
-            Assert.Equal({"bad.xml"}, shown())
+            Assert.Equal({"bad.xml", "lost.xml", "nodtd.xml"}, shown())
         End Using
     End Sub
 

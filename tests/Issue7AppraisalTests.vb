@@ -10,16 +10,16 @@ Imports System.Xml
 <Collection("Issue7 program runs")>
 Public Class Issue7AppraisalTests
 
-    ''' <summary>Writes folder\docNo.xml (annex-3 envelope, 104 DTD) with p1.pdf beside it.</summary>
+    ''' <summary>Writes folder\docNo.xml (annex-3 envelope, 104 DTD) with its page file (p1.pdf) beside it.</summary>
     Private Shared Sub Envelope(folder As String, docNo As String, year As String, cls As String, info As String,
-                                keep As String, signed As Boolean, Optional digest As String = "sha256")
+                                keep As String, signed As Boolean, Optional digest As String = "sha256", Optional page As String = "p1.pdf")
         Directory.CreateDirectory(folder)
         Dim sig As String = ""
         If signed Then
             sig = "<封裝檔電子簽章><Signature><SignedInfo>" &
                   "<CanonicalizationMethod Algorithm=""http://www.w3.org/TR/2001/REC-xml-c14n-20010315""/>" &
                   "<SignatureMethod Algorithm=""http://www.w3.org/2001/04/xmldsig-more#rsa-sha256""/>" &
-                  "<Reference URI=""p1.pdf""><DigestMethod Algorithm=""http://www.w3.org/2001/04/xmlenc#" & digest & """/>" &
+                  "<Reference URI=""" & page & """><DigestMethod Algorithm=""http://www.w3.org/2001/04/xmlenc#" & digest & """/>" &
                   "<DigestValue>AAAA</DigestValue></Reference></SignedInfo><SignatureValue>AAAA</SignatureValue></Signature></封裝檔電子簽章>"
         End If
         File.WriteAllText(Path.Combine(folder, docNo & ".xml"),
@@ -29,9 +29,9 @@ Public Class Issue7AppraisalTests
             "<年度號>" & year & "</年度號><分類號>" & cls & "</分類號><案次號>1</案次號><卷次號>1</卷次號><目次號>1</目次號>" &
             "<收文字號>" & docNo & "</收文字號><案名>測試案名</案名><案由>測試主旨</案由>" &
             "<文件產生日期>" & year & "0315</文件產生日期><保存年限>" & keep & "</保存年限></案件></詮釋資料>" &
-            "<歸檔掃描影像><頁面群組><電子影音檔案資訊><檔案名稱>p1.pdf</檔案名稱></電子影音檔案資訊></頁面群組></歸檔掃描影像>" &
+            "<歸檔掃描影像><頁面群組><電子影音檔案資訊><檔案名稱>" & page & "</檔案名稱></電子影音檔案資訊></頁面群組></歸檔掃描影像>" &
             "</封裝檔內容>" & sig & "</電子封裝檔>", New Text.UTF8Encoding(False))
-        File.WriteAllText(Path.Combine(folder, "p1.pdf"), "%PDF-1.4" & vbLf & "%%EOF" & vbLf)
+        File.WriteAllText(Path.Combine(folder, page), "%PDF-1.4" & vbLf & "%%EOF" & vbLf)
     End Sub
 
     Private Shared Function NewFolder(name As String) As String
@@ -180,6 +180,27 @@ Public Class Issue7AppraisalTests
         Assert.Equal(4, Query(install, "SELECT DocNo FROM DataMate WHERE PlanNo='" & (Date.Now.Year - 1911).ToString & "00001'").Count)
         Assert.Equal(2, Query(install, "SELECT DocNo FROM SamplingData").Count)
         Assert.Equal(2, Query(install, "SELECT DISTINCT DocNo FROM CheckResult").Count)
+    End Sub
+
+    ''' <summary>
+    ''' 電子檔案 in two formats, only the 電子檔案格式 one failing: each sampleResult row counts the errors of its own
+    ''' samples. A page type that no envelope references (ODT) is counted in its year's fileClearStatistics.
+    ''' </summary>
+    <Fact>
+    Public Sub SampleErrorsPerFormatAndUnreferencedFileTypes()
+        Dim install As String = ProgramRunner.NewInstall()
+        ProgramRunner.KeepAgency(install)
+        Dim src As String = NewFolder("src")
+        Envelope(src, "1120000001", "112", "0101", "電子影音檔案", "10", False, page:="report.odt")
+        Envelope(src, "1130000002", "113", "0202", "電子檔案", "10", True)
+        Dim out As String = NewFolder("out")
+        Run(install, "2", src, out)
+        Dim doc As XmlDocument = Html(out, "技術鑑定報告")
+        Dim sample As List(Of String) = Rows(doc, "sampleResult")
+        Assert.Contains("電子檔案|電子影音檔案格式|電子檔案封裝檔(104)|1|1|0", sample)
+        Assert.Contains("電子檔案|電子檔案格式|電子檔案封裝檔(104)|1|1|1", sample)
+        Assert.Contains("合計|2|2|1", sample)
+        Assert.Contains("112|ODT|1", FileYears(doc))
     End Sub
 
     ''' <summary>

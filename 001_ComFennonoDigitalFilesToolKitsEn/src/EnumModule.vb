@@ -21,9 +21,9 @@ Public Module EnumModule
         通過 = 無錯誤
         通過驗證 = 無錯誤
         無驗證結果 = 無錯誤
-        執行功能時錯誤 = 其他錯誤
+        執行功能時錯誤 = 131072
         外部檔案不符合建議檔案格式 = 外部檔案不符規定
-        實體檔案不存在 = 外部檔案遺失
+        實體檔案不存在 = 262144
     End Enum
     Public Structure DocInfo
         Public 年度號, 分類號, 案次號 As String

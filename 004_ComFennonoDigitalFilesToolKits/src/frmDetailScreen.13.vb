@@ -353,11 +353,10 @@ Partial Public Class frmDetailScreen
                 firstNode.SelectSingleNode(".//SPAN[@itemprop='封裝檔版別']").InnerText = dr.Item("ENVE_VER")
                 dr.Item("NUM") = m_Ds.Tables("Att1").Rows(i).Item("CNT")
                 firstNode.SelectSingleNode(".//SPAN[@itemprop='公文數量']").InnerText = dr.Item("NUM")
-                SamplingDT.DefaultView.RowFilter = "EnveFileType='" & IIf(dr.Item("SIGN_TYPE") = "電子檔案", "EnveElecFile", "EnveElecPhoto") & "'"
+                SamplingDT.DefaultView.RowFilter = "EnveFileType='" & IIf(dr.Item("SIGN_TYPE") = "電子檔案", "EnveElecFile", "EnveElecPhoto") & "' and EnveFormatType='" + IIf(dr.Item("ENVE_FORMAT") = "電子檔案格式", "EnveElecFile", "EnveElecPhoto") & "' and EnveVer='" & strVer & "'"
 
                 ' Table.Select ignores the view's RowFilter, so SAM_NUM filters by type, format
-                ' and strVer. The error loop below walks the view, which is filtered only by type,
-                ' and checks the version separately.
+                ' and strVer itself. The error loop below walks the view, filtered the same way.
                 dr.Item("SAM_NUM") = SamplingDT.DefaultView.Table.Select("EnveFileType='" & IIf(dr.Item("SIGN_TYPE") = "電子檔案", "EnveElecFile", "EnveElecPhoto") & "' and EnveFormatType='" + IIf(dr.Item("ENVE_FORMAT") = "電子檔案格式", "EnveElecFile", "EnveElecPhoto") & "' and EnveVer='" & strVer & "'").Count
                 firstNode.SelectSingleNode(".//SPAN[@itemprop='抽樣數']").InnerText = dr.Item("SAM_NUM")
 
@@ -805,8 +804,11 @@ Partial Public Class frmDetailScreen
                 nodeCustom.InnerText = "未使用自訂DTD。"
             End If
 
-            ' Types come from arrNumber5, which was built from arrFileInfo above. A type that
-            ' appears only in arrFileInfoList is not counted in this table.
+            ' Types come from arrNumber5, which was built from arrFileInfo above; the types of
+            ' arrFileInfoList, which this table counts, are added to it.
+            For l = 0 To arrFileInfoList.Count - 1
+                If Not arrNumber5.Contains(DirectCast(arrFileInfoList(l), FileDetail).Type) Then arrNumber5.Add(DirectCast(arrFileInfoList(l), FileDetail).Type)
+            Next
             If arrFileYear.Count > 0 Then
                 dtAtt5 = CreateAtt5DT()
                 For a As Integer = 0 To arrNumber5.Count - 1

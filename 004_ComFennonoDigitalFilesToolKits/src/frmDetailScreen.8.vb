@@ -439,8 +439,8 @@ Partial Public Class frmDetailScreen
 
             gp.Dispose()
 
-            ' DrawImage(image, x, y) sizes by DPI, so this sets the printed size. For example,
-            ' 2480 px at 300 dpi prints 8.27 inches wide.
+            ' pd_PrintPage draws the page at its size at this resolution, so this sets the printed
+            ' size. For example, 2480 px at 300 dpi prints 8.27 inches wide.
             bmp.SetResolution(300, 300)
 
             _currImage = bmp
@@ -532,7 +532,7 @@ Partial Public Class frmDetailScreen
 
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal ev As PrintPageEventArgs)
         If _currImage IsNot Nothing Then
-            ev.Graphics.DrawImage(_currImage, 0, 0)
+            ev.Graphics.DrawImage(_currImage, 0, 0, _currImage.Width * 100 / _currImage.HorizontalResolution, _currImage.Height * 100 / _currImage.VerticalResolution)
 
 
             If _currImageNode Is Nothing Then
@@ -576,8 +576,10 @@ Partial Public Class frmDetailScreen
     Private Sub showThumbnailImage()
 
         If picViewer.Image IsNot Nothing Then
-            ' The old thumbnail is disposed before it is replaced, so its GDI+ memory is freed.
+            ' The old thumbnail is disposed before it is replaced, so its GDI+ memory is freed; the
+            ' viewer keeps no disposed image when no page follows.
             picViewer.Image.Dispose()
+            picViewer.Image = Nothing
         End If
         If _currImage IsNot Nothing Then
             ' For example, 2481 x 3508 px at 25% gives 620.25 x 877, rounded up to 621 x 877.

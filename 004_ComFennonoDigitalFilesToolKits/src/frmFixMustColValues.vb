@@ -210,6 +210,8 @@ Public Class frmFixMustColValues
         If SetupThePrinting() Then
             Dim MyPrintPreviewDialog As New PrintPreviewDialog()
             MyPrintPreviewDialog.Document = MyPrintDocument
+            ' Mono's preview keeps the controller of the last preview on the document, so a later preview would be empty.
+            MyPrintDocument.PrintController = New StandardPrintController()
 
             MyPrintPreviewDialog.ShowDialog()
         End If
