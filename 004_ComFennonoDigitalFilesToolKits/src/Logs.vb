@@ -26,7 +26,8 @@ Public Class Logs
         For Each file As DataRow In files.Rows
             Dim names As New List(Of String)
             For Each err As DataRow In errors.Select("FileID=" & file("FileID").ToString)
-                names.Add([Enum].GetName(GetType(EnumModule.XMLFile驗證結果), CInt(err("CategoryID"))))
+                ' The name that Enum.Format gives, as Files.ErrorMessage has it (Mono lists the zero-valued aliases first).
+                names.Add([Enum].Format(GetType(EnumModule.XMLFile驗證結果), CInt(err("CategoryID")), "g").Split({", "}, StringSplitOptions.None).Last)
             Next
             file("ErrorLog") = String.Join(",", names)
         Next
