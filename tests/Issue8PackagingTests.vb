@@ -26,13 +26,17 @@ Public Class Issue8Certificates
         Directory.CreateDirectory(Folder)
         Home = Path.Combine(Folder, "home")
         Directory.CreateDirectory(Home)
-        Run("openssl", "req -x509 -newkey rsa:2048 -nodes -keyout ca.key -out ca.pem -days 3650 -subj /CN=Issue8CA -addext basicConstraints=critical,CA:TRUE -addext keyUsage=critical,keyCertSign,cRLSign")
-        Run("openssl", "req -newkey rsa:2048 -nodes -keyout s.key -out s.csr -subj /CN=Issue8Signer")
+        ' Fixed keys (Mono loses the private key of some new ones, README); the certificates are made per run.
+        For Each k As String() In {({"ca", "ca"}), ({"signer", "s"}), ({"recipient", "r"})}
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "keys", k(0) & ".key"), Path.Combine(Folder, k(1) & ".key"))
+        Next
+        Run("openssl", "req -x509 -key ca.key -out ca.pem -days 3650 -subj /CN=Issue8CA -addext basicConstraints=critical,CA:TRUE -addext keyUsage=critical,keyCertSign,cRLSign")
+        Run("openssl", "req -new -key s.key -out s.csr -subj /CN=Issue8Signer")
         File.WriteAllText(Path.Combine(Folder, "ext.cnf"), "keyUsage=digitalSignature,nonRepudiation" & vbLf & "basicConstraints=CA:FALSE" & vbLf)
         Run("openssl", "x509 -req -in s.csr -CA ca.pem -CAkey ca.key -CAcreateserial -out s.pem -days 365 -extfile ext.cnf")
         Run("openssl", "pkcs12 -export -in s.pem -inkey s.key -out s.pfx -passout pass:pw -certpbe PBE-SHA1-3DES -keypbe PBE-SHA1-3DES -macalg sha1")
         Run("openssl", "x509 -in ca.pem -outform DER -out ca.cer")
-        Run("openssl", "req -x509 -newkey rsa:2048 -nodes -keyout r.key -out r.pem -days 365 -subj /CN=Issue8Recipient")
+        Run("openssl", "req -x509 -key r.key -out r.pem -days 365 -subj /CN=Issue8Recipient")
         Run("openssl", "x509 -in r.pem -outform DER -out r.cer")
         Run("openssl", "pkcs12 -export -in r.pem -inkey r.key -out r.pfx -passout pass:pw -certpbe PBE-SHA1-3DES -keypbe PBE-SHA1-3DES -macalg sha1")
         Signer = New X509Certificate2(Path.Combine(Folder, "s.pfx"), "pw", X509KeyStorageFlags.Exportable)

@@ -241,10 +241,14 @@ Public Class Issue9MenuThreeTests
     <Fact>
     Public Sub TransferTreeChecksWithRightCountsStopsAndEmptyFolderGivesZero()
         Dim pki As String = TempFolder()
-        Openssl(pki, "req -x509 -newkey rsa:2048 -nodes -keyout ca.key -out ca.pem -days 3650 -subj ""/CN=Issue9 Test CA"" " &
+        ' Fixed keys (Mono loses the private key of some new ones, README); the certificates are made here.
+        Dim keys As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "keys")
+        File.Copy(Path.Combine(keys, "ca.key"), Path.Combine(pki, "ca.key"))
+        File.Copy(Path.Combine(keys, "signer.key"), Path.Combine(pki, "s.key"))
+        Openssl(pki, "req -x509 -key ca.key -out ca.pem -days 3650 -subj ""/CN=Issue9 Test CA"" " &
                 "-addext basicConstraints=critical,CA:TRUE -addext keyUsage=critical,keyCertSign,cRLSign")
         File.WriteAllText(Path.Combine(pki, "s.ext"), "basicConstraints=CA:FALSE" & vbLf & "keyUsage=digitalSignature,nonRepudiation" & vbLf)
-        Openssl(pki, "req -newkey rsa:2048 -nodes -keyout s.key -out s.csr -subj ""/CN=Issue9 Signer""")
+        Openssl(pki, "req -new -key s.key -out s.csr -subj ""/CN=Issue9 Signer""")
         Openssl(pki, "x509 -req -in s.csr -CA ca.pem -CAkey ca.key -CAcreateserial -days 3650 -out s.pem -extfile s.ext")
         Openssl(pki, "pkcs12 -export -inkey s.key -in s.pem -out s.pfx -passout pass:test -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1")
         Dim ca As New X509Certificate2(Path.Combine(pki, "ca.pem"))
