@@ -271,8 +271,9 @@ Public Class Issue5Screen
         Return False
     End Function
 
-    ''' <summary>Clicks the index-th shown control with that text, at (dx, dy) from its top left corner.</summary>
+    ''' <summary>Clicks the index-th shown control with that text, at (dx, dy) from its top left corner, once one is shown.</summary>
     Public Sub Click(name As String, Optional index As Integer = 0, Optional dx As Integer = 5, Optional dy As Integer = 5)
+        Assert.True(WaitFor(name, 30), "no window " & name)
         Dim id As String = Windows().Where(Function(w) w.Value = name).ElementAt(index).Key
         Xdotool("xdotool mousemove --window " & id & " " & dx & " " & dy & " click 1")
         Threading.Thread.Sleep(1000)
@@ -404,7 +405,7 @@ Public Class Issue5EnvelopeCheckTests
             Assert.Equal(2, rows.Count)
             Assert.Equal({good, "無錯誤"}, rows(1))
             screen.Click("檢測結果", dx:=532, dy:=32)
-            Assert.Contains(screen.Windows(), Function(w) w.Value.Contains("狀態 : 未廢止"))
+            Assert.True(Waited(Function() screen.Windows().Any(Function(w) w.Value.Contains("狀態 : 未廢止")), 30))
         End Using
     End Sub
 
