@@ -139,7 +139,7 @@ Public Class Issue10DecryptionTests
 
         Public Sub New()
             ' A fixed key (Mono loses the private key of some new ones, README); each certificate has its own subject and serial.
-            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "keys", "recipient.key"), Path.Combine(Folder, "key.pem"))
+            ProgramRunner.CopyKey("recipient", Path.Combine(Folder, "key.pem"))
             Run("openssl", "req -x509 -key key.pem -out cert.pem -days 30 -subj ""/CN=Issue10 " & Guid.NewGuid.ToString("N") &
                 """ -addext keyUsage=digitalSignature,keyEncipherment", Folder)
             Run("openssl", "x509 -in cert.pem -outform DER -out cert.cer", Folder)

@@ -74,13 +74,8 @@ Public Class Issue5Pki
         End Using
     End Sub
 
-    ''' <summary>Copies a fixed key, data/keys/(key).key, to name.key (fixed keys: Mono loses the private key of some new ones, README).</summary>
-    Private Sub UseKey(key As String, name As String)
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "keys", key & ".key"), Path.Combine(Folder, name & ".key"))
-    End Sub
-
     Private Function MakeCa(name As String, cn As String) As X509Certificate2
-        UseKey(name, name)
+        ProgramRunner.CopyKey(name, Path.Combine(Folder, name & ".key"))
         Openssl("req -x509 -key " & name & ".key -out " & name & ".pem -days 3650 -subj ""/CN=" & cn &
                 """ -addext basicConstraints=critical,CA:TRUE -addext keyUsage=critical,keyCertSign,cRLSign")
         Openssl("x509 -in " & name & ".pem -outform DER -out " & name & ".cer")
@@ -90,7 +85,7 @@ Public Class Issue5Pki
     Private Function MakeSigner(name As String, ca As String, cn As String) As X509Certificate2
         File.WriteAllText(Path.Combine(Folder, name & ".ext"), "basicConstraints=CA:FALSE" & vbLf &
             "keyUsage=digitalSignature,nonRepudiation" & vbLf & "authorityInfoAccess=OCSP;URI:http://127.0.0.1:" & Port & "/" & vbLf)
-        UseKey("signer", name)
+        ProgramRunner.CopyKey("signer", Path.Combine(Folder, name & ".key"))
         Openssl("req -new -key " & name & ".key -out " & name & ".csr -subj ""/CN=" & cn & """")
         Openssl("x509 -req -in " & name & ".csr -CA " & ca & ".pem -CAkey " & ca & ".key -CAcreateserial -days 3650 -out " & name &
                 ".pem -extfile " & name & ".ext")

@@ -28,7 +28,7 @@ Public Class Issue8Certificates
         Directory.CreateDirectory(Home)
         ' Fixed keys (Mono loses the private key of some new ones, README); the certificates are made per run.
         For Each k As String() In {({"ca", "ca"}), ({"signer", "s"}), ({"recipient", "r"})}
-            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "keys", k(0) & ".key"), Path.Combine(Folder, k(1) & ".key"))
+            ProgramRunner.CopyKey(k(0), Path.Combine(Folder, k(1) & ".key"))
         Next
         Run("openssl", "req -x509 -key ca.key -out ca.pem -days 3650 -subj /CN=Issue8CA -addext basicConstraints=critical,CA:TRUE -addext keyUsage=critical,keyCertSign,cRLSign")
         Run("openssl", "req -new -key s.key -out s.csr -subj /CN=Issue8Signer")

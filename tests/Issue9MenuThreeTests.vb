@@ -242,9 +242,8 @@ Public Class Issue9MenuThreeTests
     Public Sub TransferTreeChecksWithRightCountsStopsAndEmptyFolderGivesZero()
         Dim pki As String = TempFolder()
         ' Fixed keys (Mono loses the private key of some new ones, README); the certificates are made here.
-        Dim keys As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "keys")
-        File.Copy(Path.Combine(keys, "ca.key"), Path.Combine(pki, "ca.key"))
-        File.Copy(Path.Combine(keys, "signer.key"), Path.Combine(pki, "s.key"))
+        ProgramRunner.CopyKey("ca", Path.Combine(pki, "ca.key"))
+        ProgramRunner.CopyKey("signer", Path.Combine(pki, "s.key"))
         Openssl(pki, "req -x509 -key ca.key -out ca.pem -days 3650 -subj ""/CN=Issue9 Test CA"" " &
                 "-addext basicConstraints=critical,CA:TRUE -addext keyUsage=critical,keyCertSign,cRLSign")
         File.WriteAllText(Path.Combine(pki, "s.ext"), "basicConstraints=CA:FALSE" & vbLf & "keyUsage=digitalSignature,nonRepudiation" & vbLf)

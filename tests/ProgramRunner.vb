@@ -10,6 +10,11 @@ Public Module ProgramRunner
         End Get
     End Property
 
+    ''' <summary>Copies the fixed test key data/keys/(key).key to target (Mono loses the private key of some new keys, README).</summary>
+    Public Sub CopyKey(key As String, target As String)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "keys", key & ".key"), target)
+    End Sub
+
     ''' <summary>Copies the install folder to a new temporary folder and returns its path.</summary>
     Public Function NewInstall() As String
         Dim target As String = Path.Combine(Path.GetTempPath(), "dftk_" & Guid.NewGuid.ToString("N"))
