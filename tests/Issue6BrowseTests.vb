@@ -93,10 +93,11 @@ Public Class Issue6BrowseTests
             "<簽核點定義><Object>" &
             "<異動資訊><簽核人員><姓名>李大同</姓名></簽核人員><簽章時間>11303061010</簽章時間><簽核意見>如擬</簽核意見></異動資訊>" &
             "<簽核資訊><簽核文件夾>" &
-            "<文稿 原始檔序號=""4""><文稿頁面檔><文稿頁面清單><頁面 原始檔序號=""5""/><頁面 原始檔序號=""6""/></文稿頁面清單></文稿頁面檔></文稿>" &
+            "<文稿 原始檔序號=""4""><文稿頁面檔><文稿頁面清單><頁面 原始檔序號=""5""/><頁面 原始檔序號=""6""/><頁面 原始檔序號=""7""/></文稿頁面清單></文稿頁面檔></文稿>" &
             "<檔案清單><電子檔案資訊 原始檔序號=""4""><檔案名稱>doc.di</檔案名稱></電子檔案資訊>" &
             "<電子檔案資訊 原始檔序號=""5""><檔案名稱>doc.pdf</檔案名稱></電子檔案資訊>" &
-            "<電子檔案資訊 原始檔序號=""6""><檔案名稱>scan.png</檔案名稱></電子檔案資訊></檔案清單>" &
+            "<電子檔案資訊 原始檔序號=""6""><檔案名稱>scan.png</檔案名稱></電子檔案資訊>" &
+            "<電子檔案資訊 原始檔序號=""7""><檔案名稱>page.tif</檔案名稱></電子檔案資訊></檔案清單>" &
             "</簽核文件夾></簽核資訊></Object></簽核點定義>" &
             "</線上簽核資訊></線上簽核></電子檔案></封裝檔內容></電子封裝檔>")
         Return file
@@ -162,7 +163,8 @@ Public Class Issue6BrowseTests
 
     ''' <summary>
     ''' After a page file the document's own pages turn (not the page file's), and after a document's
-    ''' second page a one-page file has no previous page.
+    ''' second page a one-page file has no previous page. 列印 on page 2 of a TIF page file draws that
+    ''' page (its "2" at 200,365) at its size.
     ''' </summary>
     <Fact>
     Public Sub PageTurningFollowsTheShownItem()
@@ -184,6 +186,14 @@ Public Class Issue6BrowseTests
 
             SelectNode(f, png)
             Assert.False(CType(Member(f, "buttonPrevPage"), Button).Enabled)
+
+            SelectNode(f, step2.Nodes.OfType(Of PageTreeNode).First(Function(p) p.imagePath.EndsWith("page.tif")))
+            Run(f, "buttonNextPage_Click", Nothing, EventArgs.Empty)
+            Using sheet As New Bitmap(850, 1100), g As Graphics = Graphics.FromImage(sheet)
+                g.Clear(Color.White)
+                Run(f, "pd_PrintPage", Nothing, New Printing.PrintPageEventArgs(g, New Rectangle(0, 0, 850, 1100), New Rectangle(0, 0, 850, 1100), Nothing))
+                Assert.Equal(Color.Black.ToArgb, sheet.GetPixel(200, 365).ToArgb)
+            End Using
         End Using
     End Sub
 

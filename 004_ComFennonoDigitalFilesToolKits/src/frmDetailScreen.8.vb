@@ -632,6 +632,8 @@ Partial Public Class frmDetailScreen
             ' The stream stays open on success, because an image from FromStream needs its stream
             ' for its whole lifetime.
             returnBuiltImage = Image.FromStream(ms)
+            ' Mono's libgdiplus reads no resolution back from a BMP, so the source's is kept.
+            CType(returnBuiltImage, Bitmap).SetResolution(image.HorizontalResolution, image.VerticalResolution)
             Return returnBuiltImage
         Catch ex As Exception
             ms.Close()
