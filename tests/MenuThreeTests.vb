@@ -11,7 +11,7 @@ Imports Com.Fennono.DigitalFilesToolKits.Entity
 ''' Drives menu 3's panels of the main form in-process: the handlers are the form's own (invoked by name), message
 ''' boxes they show are closed by a timer.
 ''' </summary>
-Public Module Issue9Form
+Public Module MenuThreeForm
     Public Function Ctl(f As Form, name As String) As Control
         Return f.Controls.Find(name, True)(0)
     End Function
@@ -43,7 +43,7 @@ End Module
 ''' Runs 3_4 in an application domain whose base folder is a fresh install (the checking engine reads Datas\ beside
 ''' the program), with the log database, DTD folder, file types and rules set from that install as Form2_Load does.
 ''' </summary>
-Public Class Issue9EnveCheckRunner
+Public Class EnveCheckRunner
     Inherits MarshalByRefObject
 
     Private _form As frmDetailScreen
@@ -59,14 +59,14 @@ Public Class Issue9EnveCheckRunner
         XMLFile.settings = doc.SelectNodes("//副檔名").Cast(Of XmlNode).Select(Function(n) n.InnerText).ToArray
         XMLFile.rules = New DataRuleCollection(AppSettings.rulesFile)
         _form = New frmDetailScreen
-        Issue9Form.Invoke(_form, "lblSubMenu3_4_Click")
+        MenuThreeForm.Invoke(_form, "lblSubMenu3_4_Click")
     End Sub
 
     ''' <summary>Checks the folder with 開始檢測 (after 停止檢測 when stopFirst); returns the three count labels.</summary>
     Public Function Check(folder As String, stopFirst As Boolean) As String()
         Ctl(_form, "TxtEnvePath").Text = folder
-        If stopFirst Then Issue9Form.Invoke(_form, "BtnEnveStopCheck_Click")
-        Issue9Form.Invoke(_form, "BtnEnveStartCheck_Click")
+        If stopFirst Then MenuThreeForm.Invoke(_form, "BtnEnveStopCheck_Click")
+        MenuThreeForm.Invoke(_form, "BtnEnveStartCheck_Click")
         Return {Ctl(_form, "LblTransferEnvelopeCount").Text, Ctl(_form, "LblMediaEnvelopeCount").Text,
                 Ctl(_form, "LblElectronicEnvelopeCount").Text}
     End Function
@@ -78,8 +78,8 @@ Public Class Issue9EnveCheckRunner
     End Function
 End Class
 
-''' <summary>Issue 9: menu 3's 批次加入附註項 (3_2), 批次修改分類號 (3_3) and 檢測移轉(交)封裝檔 (3_4).</summary>
-Public Class Issue9MenuThreeTests
+''' <summary>menu 3's 批次加入附註項 (3_2), 批次修改分類號 (3_3) and 檢測移轉(交)封裝檔 (3_4).</summary>
+Public Class MenuThreeTests
     Private Shared Function TempFolder() As String
         Dim d As String = Path.Combine(Path.GetTempPath(), "i9_" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(d)
@@ -97,15 +97,15 @@ Public Class Issue9MenuThreeTests
         Dim d As String = TempFolder()
         File.WriteAllText(Path.Combine(d, "cat.xml"), Catalogue)
         Using f As New frmDetailScreen
-            Issue9Form.Invoke(f, "lblSubMenu3_2_Click")
+            MenuThreeForm.Invoke(f, "lblSubMenu3_2_Click")
             Ctl(f, "txtAtt7SourcePath").Text = Path.Combine(d, "cat.xml")
             Ctl(f, "txtAtt7SavePath").Text = Path.Combine(d, "new.XML")
             For Each n As String() In {({"檔案徵集註", "徵集數量：100"}), ({"典藏歷史註", "修裱"}), ({"檔案徵集註", "捐贈"})}
                 CType(Ctl(f, "CboNoteType"), ComboBox).SelectedItem = n(0)
                 Ctl(f, "txtNoteContent").Text = n(1)
-                Issue9Form.Invoke(f, "BtnAddNote_Click")
+                MenuThreeForm.Invoke(f, "BtnAddNote_Click")
             Next
-            Assert.Equal(1, Issue9Form.Invoke(f, "BtnStartAddNote_Click"))
+            Assert.Equal(1, MenuThreeForm.Invoke(f, "BtnStartAddNote_Click"))
         End Using
         Dim doc As New XmlDocument With {.XmlResolver = Nothing}
         doc.Load(Path.Combine(d, "new.XML"))
@@ -129,7 +129,7 @@ Public Class Issue9MenuThreeTests
         File.WriteAllText(Path.Combine(d, "class.xml"), "<?xml version=""1.0"" encoding=""utf-8""?>" &
             "<檔案分類><類目><分類號>0101</分類號><類目名稱>總類</類目名稱><類目><分類號>0102</分類號></類目></類目></檔案分類>")
         Using f As New frmDetailScreen
-            Issue9Form.Invoke(f, "lblSubMenu3_3_Click")
+            MenuThreeForm.Invoke(f, "lblSubMenu3_3_Click")
             For Each run As String() In {({"原分類號前", "A", "1"}), ({"原分類號後", "Z", "2"})}
                 CType(Ctl(f, "CboCatFix"), ComboBox).SelectedItem = run(0)
                 Ctl(f, "TxtCatNoToAdd").Text = run(1)
@@ -137,7 +137,7 @@ Public Class Issue9MenuThreeTests
                 Ctl(f, "txtCatAtt8SourcePath").Text = Path.Combine(d, "class.xml")
                 Ctl(f, "txtCatAtt7SavePath").Text = Path.Combine(d, "cat" & run(2) & ".XML")
                 Ctl(f, "txtCatAtt8SavePath").Text = Path.Combine(d, "class" & run(2) & ".XML")
-                Assert.Equal(1, Issue9Form.Invoke(f, "btnCatChangeCatNo_Click"))
+                Assert.Equal(1, MenuThreeForm.Invoke(f, "btnCatChangeCatNo_Click"))
             Next
         End Using
         For Each n As String() In {({"cat1", "A0101 A0102"}), ({"class1", "A0101 A0102"}), ({"cat2", "0101Z 0102Z"}), ({"class2", "0101Z 0102Z"})}
@@ -244,10 +244,10 @@ Public Class Issue9MenuThreeTests
         ' Fixed keys (Mono loses the private key of some new ones, README); the certificates are made here.
         ProgramRunner.CopyKey("ca", Path.Combine(pki, "ca.key"))
         ProgramRunner.CopyKey("signer", Path.Combine(pki, "s.key"))
-        Openssl(pki, "req -x509 -key ca.key -out ca.pem -days 3650 -subj ""/CN=Issue9 Test CA"" " &
+        Openssl(pki, "req -x509 -key ca.key -out ca.pem -days 3650 -subj ""/CN=MenuThree Test CA"" " &
                 "-addext basicConstraints=critical,CA:TRUE -addext keyUsage=critical,keyCertSign,cRLSign")
         File.WriteAllText(Path.Combine(pki, "s.ext"), "basicConstraints=CA:FALSE" & vbLf & "keyUsage=digitalSignature,nonRepudiation" & vbLf)
-        Openssl(pki, "req -new -key s.key -out s.csr -subj ""/CN=Issue9 Signer""")
+        Openssl(pki, "req -new -key s.key -out s.csr -subj ""/CN=MenuThree Signer""")
         Openssl(pki, "x509 -req -in s.csr -CA ca.pem -CAkey ca.key -CAcreateserial -days 3650 -out s.pem -extfile s.ext")
         Openssl(pki, "pkcs12 -export -inkey s.key -in s.pem -out s.pfx -passout pass:test -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1")
         Dim ca As New X509Certificate2(Path.Combine(pki, "ca.pem"))
@@ -276,11 +276,11 @@ Public Class Issue9MenuThreeTests
         store.Add(ca)
         Dim domain As AppDomain = Nothing
         Try
-            File.Copy(GetType(Issue9EnveCheckRunner).Assembly.Location, Path.Combine(install, "Tests.dll"))
-            domain = AppDomain.CreateDomain("issue9", Nothing, New AppDomainSetup With {.ApplicationBase = install,
+            File.Copy(GetType(EnveCheckRunner).Assembly.Location, Path.Combine(install, "Tests.dll"))
+            domain = AppDomain.CreateDomain("menuThree", Nothing, New AppDomainSetup With {.ApplicationBase = install,
                 .ConfigurationFile = Path.Combine(install, "ComFennonoDigitalFilesToolKits.exe.config")})
-            Dim runner As Issue9EnveCheckRunner = CType(domain.CreateInstanceAndUnwrap(GetType(Issue9EnveCheckRunner).Assembly.FullName,
-                                                                                      GetType(Issue9EnveCheckRunner).FullName), Issue9EnveCheckRunner)
+            Dim runner As EnveCheckRunner = CType(domain.CreateInstanceAndUnwrap(GetType(EnveCheckRunner).Assembly.FullName,
+                                                                                      GetType(EnveCheckRunner).FullName), EnveCheckRunner)
             runner.Setup(install)
             ' Each check is recorded: one Files row per envelope (MetaData.XML is not an electronic file envelope).
             Dim goodCounts As String() = runner.Check(good, False)

@@ -12,7 +12,7 @@ Imports Com.Fennono.DigitalFilesToolKits.Entity.EnumModule
 ''' signer in CurrentUser\My (certmgr) and the CA; in-process signing imports the signer into this
 ''' process's CurrentUser\My and removes it afterwards.
 ''' </summary>
-Public Class Issue8Certificates
+Public Class PackagingCertificates
     Implements IDisposable
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "i8cert_" & Guid.NewGuid.ToString("N"))
     Public ReadOnly Home As String
@@ -30,13 +30,13 @@ Public Class Issue8Certificates
         For Each k As String() In {({"ca", "ca"}), ({"signer", "s"}), ({"recipient", "r"})}
             ProgramRunner.CopyKey(k(0), Path.Combine(Folder, k(1) & ".key"))
         Next
-        Run("openssl", "req -x509 -key ca.key -out ca.pem -days 3650 -subj /CN=Issue8CA -addext basicConstraints=critical,CA:TRUE -addext keyUsage=critical,keyCertSign,cRLSign")
-        Run("openssl", "req -new -key s.key -out s.csr -subj /CN=Issue8Signer")
+        Run("openssl", "req -x509 -key ca.key -out ca.pem -days 3650 -subj /CN=PackagingCA -addext basicConstraints=critical,CA:TRUE -addext keyUsage=critical,keyCertSign,cRLSign")
+        Run("openssl", "req -new -key s.key -out s.csr -subj /CN=PackagingSigner")
         File.WriteAllText(Path.Combine(Folder, "ext.cnf"), "keyUsage=digitalSignature,nonRepudiation" & vbLf & "basicConstraints=CA:FALSE" & vbLf)
         Run("openssl", "x509 -req -in s.csr -CA ca.pem -CAkey ca.key -CAcreateserial -out s.pem -days 365 -extfile ext.cnf")
         Run("openssl", "pkcs12 -export -in s.pem -inkey s.key -out s.pfx -passout pass:pw -certpbe PBE-SHA1-3DES -keypbe PBE-SHA1-3DES -macalg sha1")
         Run("openssl", "x509 -in ca.pem -outform DER -out ca.cer")
-        Run("openssl", "req -x509 -key r.key -out r.pem -days 365 -subj /CN=Issue8Recipient")
+        Run("openssl", "req -x509 -key r.key -out r.pem -days 365 -subj /CN=PackagingRecipient")
         Run("openssl", "x509 -in r.pem -outform DER -out r.cer")
         Run("openssl", "pkcs12 -export -in r.pem -inkey r.key -out r.pfx -passout pass:pw -certpbe PBE-SHA1-3DES -keypbe PBE-SHA1-3DES -macalg sha1")
         Signer = New X509Certificate2(Path.Combine(Folder, "s.pfx"), "pw", X509KeyStorageFlags.Exportable)
@@ -87,16 +87,16 @@ End Class
 
 <CollectionDefinition("CurrentUser\My")>
 Public Class CurrentUserMyCollection
-    Implements ICollectionFixture(Of Issue8Certificates)
+    Implements ICollectionFixture(Of PackagingCertificates)
 End Class
 
 ''' <summary>3_1 檔案封裝 (J1, J1a–J1d), mode 3, and the library steps StartEnvelop runs.</summary>
 <Collection("CurrentUser\My")>
-Public Class Issue8PackagingTests
-    Private ReadOnly certs As Issue8Certificates
+Public Class PackagingTests
+    Private ReadOnly certs As PackagingCertificates
     Private ReadOnly work As String = Path.Combine(Path.GetTempPath(), "i8_" & Guid.NewGuid.ToString("N"))
 
-    Public Sub New(c As Issue8Certificates)
+    Public Sub New(c As PackagingCertificates)
         certs = c
         Directory.CreateDirectory(work)
     End Sub

@@ -11,7 +11,7 @@ Imports System.Xml
 ''' `openssl ocsp` responder), and a CA that is not on the white list with its own signer. Envelopes are built
 ''' and signed here the way XmlSignatureNode verifies them.
 ''' </summary>
-Public Class Issue5Pki
+Public Class EnvelopeCheckPki
     Implements IDisposable
 
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "i5pki_" & Guid.NewGuid.ToString("N"))
@@ -25,8 +25,8 @@ Public Class Issue5Pki
         l.Start()
         Port = CType(l.LocalEndpoint, IPEndPoint).Port
         l.Stop()
-        Ca = MakeCa("ca", "Issue5 Test CA")
-        OtherCa = MakeCa("ca2", "Issue5 Other CA")
+        Ca = MakeCa("ca", "Envelope Test CA")
+        OtherCa = MakeCa("ca2", "Envelope Other CA")
         Good = MakeSigner("good", "ca", "Good Signer")
         Revoked = MakeSigner("revoked", "ca", "Revoked Signer")
         Stranger = MakeSigner("stranger", "ca2", "Stranger Signer")
@@ -190,16 +190,16 @@ End Class
 ''' The program of a fresh install on an X display of its own (Xvfb), with the test CAs in its certificate store;
 ''' controls are found by their text (each is an X window named by it) and clicked and typed into with xdotool.
 ''' </summary>
-Public Class Issue5Screen
+Public Class EnvelopeCheckScreen
     Implements IDisposable
 
     Public ReadOnly Install As String = ProgramRunner.NewInstall()
     Private ReadOnly _display As String
     Private ReadOnly _xvfb As Process
-    Private ReadOnly _pki As Issue5Pki
+    Private ReadOnly _pki As EnvelopeCheckPki
     Private _program As Process
 
-    Public Sub New(pki As Issue5Pki)
+    Public Sub New(pki As EnvelopeCheckPki)
         _pki = pki
         Dim x As New ProcessStartInfo("Xvfb", "-displayfd 1 -screen 0 1280x1024x24")
         x.UseShellExecute = False
@@ -292,8 +292,8 @@ Public Class Issue5Screen
     End Sub
 End Class
 
-''' <summary>Issue 5: 檢測封裝檔 (check an envelope or a folder, results, settings, CA white list, OCSP, mode 1).</summary>
-Public Class Issue5EnvelopeCheckTests
+''' <summary>檢測封裝檔 (check an envelope or a folder, results, settings, CA white list, OCSP, mode 1).</summary>
+Public Class EnvelopeCheckTests
     ''' <summary>Rows of the install's log database, in order: file name and ErrorMessage.</summary>
     Private Shared Function Logged(install As String) As List(Of String())
         Dim psi As New ProcessStartInfo("sqlite3", """" & Path.Combine(install, "Datas", "log2.mdb") & """ ""select FileName || '|' || ErrorMessage from Files order by FileID""")
@@ -318,7 +318,7 @@ Public Class Issue5EnvelopeCheckTests
     ''' <summary>Mode 1 over a folder of the envelope and its one-change variants: the result file and the log tell each finding.</summary>
     <Fact>
     Public Sub Mode1WritesTheResultOfEachEnvelope()
-        Using pki As New Issue5Pki, screen As New Issue5Screen(pki)
+        Using pki As New EnvelopeCheckPki, screen As New EnvelopeCheckScreen(pki)
             pki.StartResponder()
             pki.WriteWhiteList(Path.Combine(screen.Install, "Datas"))
             Dim root As String = Path.Combine(pki.Folder, "envs")
@@ -361,7 +361,7 @@ Public Class Issue5EnvelopeCheckTests
     ''' <summary>Mode 1 without the close flag (fourth argument) is refused with a message, and nothing is written.</summary>
     <Fact>
     Public Sub Mode1WithoutCloseFlagIsRefused()
-        Using pki As New Issue5Pki, screen As New Issue5Screen(pki)
+        Using pki As New EnvelopeCheckPki, screen As New EnvelopeCheckScreen(pki)
             Dim list As String = Path.Combine(pki.Folder, "list.txt")
             File.WriteAllText(list, pki.Envelope(Path.Combine(pki.Folder, "good"), pki.Good) & vbLf)
             screen.Start("1", list, pki.Folder, "")
@@ -377,7 +377,7 @@ Public Class Issue5EnvelopeCheckTests
     ''' </summary>
     <Fact>
     Public Sub CheckOneEnvelopeAndRecheckWithOcsp()
-        Using pki As New Issue5Pki, screen As New Issue5Screen(pki)
+        Using pki As New EnvelopeCheckPki, screen As New EnvelopeCheckScreen(pki)
             pki.StartResponder()
             pki.WriteWhiteList(Path.Combine(screen.Install, "Datas"))
             Dim good As String = pki.Envelope(Path.Combine(pki.Folder, "good"), pki.Good)
@@ -410,7 +410,7 @@ Public Class Issue5EnvelopeCheckTests
     ''' </summary>
     <Fact>
     Public Sub SettingsAndWhiteListUpdate()
-        Using pki As New Issue5Pki, screen As New Issue5Screen(pki)
+        Using pki As New EnvelopeCheckPki, screen As New EnvelopeCheckScreen(pki)
             Dim chosen As String = Path.Combine(pki.Folder, "chosen")
             Directory.CreateDirectory(chosen)
             pki.WriteWhiteList(chosen)

@@ -9,7 +9,7 @@ Imports Com.Fennono.DigitalFilesToolKits.Entity
 ''' 檢視檢測紀錄 (Logs), 查詢檢測紀錄 (Query), 產生檢測報表 (Report), the Orgs lookup of 001 and 002's batches.
 ''' </summary>
 <Collection("log database")>
-Public Class Issue4CheckLogTests
+Public Class CheckLogTests
 
     Private Const Head As String = "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbLf & "<!DOCTYPE 電子封裝檔 SYSTEM ""104_erencaps_utf8.dtd"">" & vbLf
     ' Passes every check (無錯誤): a 電子影音檔案 envelope with one 電子影音檔案資訊 and nothing to sign.

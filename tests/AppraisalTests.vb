@@ -7,8 +7,8 @@ Imports System.Xml
 ''' consolidated report (2_6) through its window. Envelopes are written here; those without a signature pass the
 ''' check, those with an unverifiable signature fail it.
 ''' </summary>
-<Collection("Issue7 program runs")>
-Public Class Issue7AppraisalTests
+<Collection("Appraisal program runs")>
+Public Class AppraisalTests
 
     ''' <summary>Writes folder\docNo.xml (annex-3 envelope, 104 DTD) with its page file (p1.pdf) beside it.</summary>
     Private Shared Sub Envelope(folder As String, docNo As String, year As String, cls As String, info As String,
@@ -345,6 +345,6 @@ Public Class Issue7AppraisalTests
 End Class
 
 ''' <summary>The appraisal runs start several programs and an X server: they run alone, after the parallel tests.</summary>
-<CollectionDefinition("Issue7 program runs", DisableParallelization:=True)>
-Public Class Issue7ProgramRuns
+<CollectionDefinition("Appraisal program runs", DisableParallelization:=True)>
+Public Class AppraisalProgramRuns
 End Class

@@ -6,9 +6,9 @@ Imports Com.Fennono.DigitalFilesToolKits.DataAcess
 
 ''' <summary>
 ''' Browsing a checked package in treeViewSignSteps, and 檢測文書本文(訊息)檔, through the main form's own
-''' handlers (issue 6).
+''' handlers.
 ''' </summary>
-Public Class Issue6BrowseTests
+Public Class BrowseTests
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
 
     Private Shared Function Member(f As Object, name As String) As Object
@@ -67,7 +67,7 @@ Public Class Issue6BrowseTests
     Private Shared Function NewPackage() As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), "i6_" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(folder)
-        IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "issue6", "page.tif"), Path.Combine(folder, "page.tif"))
+        IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "browse", "page.tif"), Path.Combine(folder, "page.tif"))
         WritePdf(Path.Combine(folder, "doc.pdf"))
         Using png As New Bitmap(300, 400)
             png.Save(Path.Combine(folder, "scan.png"), Imaging.ImageFormat.Png)

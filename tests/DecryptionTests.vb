@@ -6,11 +6,11 @@ Imports Com.Fennono.DigitalFilesToolKits
 Imports Com.Fennono.DigitalFilesToolKits.Entity
 
 ''' <summary>
-''' Issue 10: 電子檔案解密工具 (menu 4) and the library call DecodeProcess.ExeDecode on a package made with 加密 by the
+''' 電子檔案解密工具 (menu 4) and the library call DecodeProcess.ExeDecode on a package made with 加密 by the
 ''' packaging engine; 關於本程式, 操作手冊 and 離開; 003 SetMdbPermission under Mono.
 ''' </summary>
-<Collection("Issue10")>
-Public Class Issue10DecryptionTests
+<Collection("Decryption")>
+Public Class DecryptionTests
 
     <Fact>
     Public Sub MenuDecryptsPackageIntoOutputFolderKeepingSubfolders()
@@ -140,7 +140,7 @@ Public Class Issue10DecryptionTests
         Public Sub New()
             ' A fixed key (Mono loses the private key of some new ones, README); each certificate has its own subject and serial.
             ProgramRunner.CopyKey("recipient", Path.Combine(Folder, "key.pem"))
-            Run("openssl", "req -x509 -key key.pem -out cert.pem -days 30 -subj ""/CN=Issue10 " & Guid.NewGuid.ToString("N") &
+            Run("openssl", "req -x509 -key key.pem -out cert.pem -days 30 -subj ""/CN=Decryption " & Guid.NewGuid.ToString("N") &
                 """ -addext keyUsage=digitalSignature,keyEncipherment", Folder)
             Run("openssl", "x509 -in cert.pem -outform DER -out cert.cer", Folder)
         End Sub
@@ -334,6 +334,6 @@ End Class
 ''' Runs these tests alone: they put certificates into the shared CurrentUser\My store and click into a program window
 ''' on the shared display, which other tests in the same run would disturb (and be disturbed by).
 ''' </summary>
-<CollectionDefinition("Issue10", DisableParallelization:=True)>
-Public Class Issue10Collection
+<CollectionDefinition("Decryption", DisableParallelization:=True)>
+Public Class DecryptionCollection
 End Class
