@@ -1,7 +1,7 @@
 -- 記錄資料庫 log2.mdb (SQLite)：建置時由 sqlite3 依本檔建立於執行檔下的 Datas\
 -- 欄位為程式SQL所用者。
 
--- 機關：XMLFile.2.vb 取 OrgCode 前10碼比對案編單位代碼；Files.OrgID = AppSettings.OrgID
+-- 機關：XMLFile.Constructor.vb 取 OrgCode 前10碼比對案編單位代碼；Files.OrgID = AppSettings.OrgID
 CREATE TABLE Orgs (OrgID INTEGER PRIMARY KEY, OrgCode TEXT, OrgFullName TEXT);
 
 -- 檢測紀錄：每個檢測的檔案一筆 (CheckDate 為 yyyy/MM/dd)
