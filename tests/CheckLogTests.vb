@@ -6,7 +6,7 @@ Imports Com.Fennono.DigitalFilesToolKits.Entity
 
 ''' <summary>
 ''' The check log: each check recorded (command-line mode 1 of the built program), the agency chosen with ChooseOrg,
-''' 檢視檢測紀錄 (Logs), 查詢檢測紀錄 (Query), 產生檢測報表 (Report), the Orgs lookup of 001 and 002's batches.
+''' 檢視檢測紀錄 (Logs), 查詢檢測紀錄 (Query), 產生檢測報表 (Report), the library's Orgs lookup and the data-access batches.
 ''' </summary>
 <Collection("log database")>
 Public Class CheckLogTests

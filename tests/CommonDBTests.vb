@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Com.Fennono.DigitalFilesToolKits.DataAcess
 
-''' <summary>002's CommonDB on a SQLite log database through ODBC, as the program sets it up.</summary>
+''' <summary>The data-access CommonDB on a SQLite log database through ODBC, as the program sets it up.</summary>
 <Collection("log database")>
 Public Class CommonDBTests
     Private Shared Sub UseNewDatabase()

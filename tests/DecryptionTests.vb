@@ -7,7 +7,7 @@ Imports Com.Fennono.DigitalFilesToolKits.Entity
 
 ''' <summary>
 ''' 電子檔案解密工具 (menu 4) and the library call DecodeProcess.ExeDecode on a package made with 加密 by the
-''' packaging engine; 關於本程式, 操作手冊 and 離開; 003 SetMdbPermission under Mono.
+''' packaging engine; 關於本程式, 操作手冊 and 離開; SetMdbPermission under Mono.
 ''' </summary>
 <Collection("Decryption")>
 Public Class DecryptionTests
@@ -111,7 +111,7 @@ Public Class DecryptionTests
     Public Sub SetMdbPermissionUnderMonoReportsUnsupported()
         Dim install As String = ProgramRunner.NewInstall()
         Dim root As String = Path.GetFullPath(Path.Combine(ProgramRunner.BuildFolder, "..", "..", "..", "..", ".."))
-        File.Copy(Path.Combine(root, "003_SetMdbPermission", "src", "bin", "Debug", "net48", "SetMdbPermission.exe"), Path.Combine(install, "SetMdbPermission.exe"))
+        File.Copy(Path.Combine(root, "SetMdbPermission", "src", "bin", "Debug", "net48", "SetMdbPermission.exe"), Path.Combine(install, "SetMdbPermission.exe"))
         File.WriteAllText(Path.Combine(install, "Datas", "tmp.cer"), "")
         Dim modes As String = Run("stat", "-c %a Datas/log2.mdb Datas/tmp.cer Datas .", install)
 

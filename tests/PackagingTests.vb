@@ -188,7 +188,7 @@ Public Class PackagingTests
         Return d
     End Function
 
-    ''' <summary>001's checking engine on one envelope: every finding but the signer's CA (the test CA is on no white list here).</summary>
+    ''' <summary>The library's checking engine on one envelope: every finding but the signer's CA (the test CA is on no white list here).</summary>
     Private Shared Function CheckFlags(file As String) As XMLFile驗證結果
         XMLFile._xmlResolver = New myXmlResolver(Path.Combine(ProgramRunner.BuildFolder, "DTDS"))
         XMLFile.settings = New String() {"DI", "SI", "XML", "PDF", "TIF", "TIFF", "JPG", "PNG"}

@@ -2,11 +2,11 @@ Imports System.IO
 
 ''' <summary>Starts the built program from a fresh copy of its install folder, as the README's start command does.</summary>
 Public Module ProgramRunner
-    ''' <summary>The folder the 004 build writes: the exe with its run-time files.</summary>
+    ''' <summary>The folder the program's build writes: the exe with its run-time files.</summary>
     Public ReadOnly Property BuildFolder As String
         Get
             Dim root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
-            Return Path.Combine(root, "004_ComFennonoDigitalFilesToolKits", "src", "bin", "Debug", "net48")
+            Return Path.Combine(root, "ComFennonoDigitalFilesToolKits", "src", "bin", "Debug", "net48")
         End Get
     End Property
 

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Com.Fennono.DigitalFilesToolKits.Entity
 
-''' <summary>001's XMLFile validates an envelope against the DTD that myXmlResolver finds in the DTD folder.</summary>
+''' <summary>The library's XMLFile validates an envelope against the DTD that myXmlResolver finds in the DTD folder.</summary>
 Public Class XMLFileDtdTests
     Private Shared Function Envelope(body As String) As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"))
