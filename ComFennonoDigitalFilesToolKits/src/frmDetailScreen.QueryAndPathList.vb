@@ -211,8 +211,8 @@ Partial Public Class frmDetailScreen
                         ' already emitted.
                         Dim arrError As New ArrayList
                         If (_XMLFileCollection.Item(i).xMLFile驗證結果 And Rule.不符合DTD規範) = Rule.不符合DTD規範 Then
-                            Dim xxx As Long = _XMLFileCollection.Item(i).格式錯誤項目.Length
-                            For index As Integer = 0 To xxx - 1
+                            Dim errorCount As Long = _XMLFileCollection.Item(i).格式錯誤項目.Length
+                            For index As Integer = 0 To errorCount - 1
                                 If arrError.Contains(_XMLFileCollection.Item(i).格式錯誤項目(index).ToString) = False Then
                                     Dim xmlElementError As XmlElement = xmlDocument.CreateElement("檢測錯誤")
                                     ' The exception type prefix is stripped so the log shows only

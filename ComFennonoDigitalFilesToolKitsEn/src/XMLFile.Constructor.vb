@@ -119,9 +119,9 @@ Partial Public Class XMLFile
                                         End If
                                     End If
                                     If ps(i).Contains("=") Then
-                                        Dim abc() As String = ps(i).Split("=")
-                                        Dim def() As String = ps(i + 1).Split("=")
-                                        If abc.Length = 3 And def.Length = 5 Then
+                                        Dim caseFolderParts() As String = ps(i).Split("=")
+                                        Dim itemFolderParts() As String = ps(i + 1).Split("=")
+                                        If caseFolderParts.Length = 3 And itemFolderParts.Length = 5 Then
                                             Exit For
                                         Else
                                             Dim file As New System.IO.FileInfo(fileName)
@@ -492,17 +492,17 @@ Partial Public Class XMLFile
                 End If
                 'check ca white list
                 Dim strHash = "SHA1"
-                Dim caHash = System.AppDomain.CurrentDomain.BaseDirectory.ToString() + "\Datas\CAWhiteList.xml"
-                Dim caHash_Hash = System.AppDomain.CurrentDomain.BaseDirectory.ToString() + "\Datas\CA_Hash.txt"
-                If (IO.File.Exists(caHash) = False Or IO.File.Exists(caHash_Hash) = False) Then
+                Dim caWhiteListPath = System.AppDomain.CurrentDomain.BaseDirectory.ToString() + "\Datas\CAWhiteList.xml"
+                Dim caHashPath = System.AppDomain.CurrentDomain.BaseDirectory.ToString() + "\Datas\CA_Hash.txt"
+                If (IO.File.Exists(caWhiteListPath) = False Or IO.File.Exists(caHashPath) = False) Then
                     '如果CA信任白名單不存在，則無法進行判斷，此時認為臨時憑證不是信任的憑證
                     _簽章錯誤元素ID集合.Add("憑證CA信任白名單已被異動，無法檢測")
                     _xMLFile驗證結果 = _xMLFile驗證結果 Or EnumModule.XMLFile驗證結果.憑證錯誤
                     _crs(i).Message = "憑證CA信任白名單已被異動，無法檢測"
                 Else
-                    Dim aaaa = My.Computer.FileSystem.ReadAllText(System.AppDomain.CurrentDomain.BaseDirectory.ToString() + "\Datas\CA_Hash.txt")
+                    Dim savedHash = My.Computer.FileSystem.ReadAllText(System.AppDomain.CurrentDomain.BaseDirectory.ToString() + "\Datas\CA_Hash.txt")
                     Using hasher As HashAlgorithm = HashAlgorithm.Create(strHash)
-                        Using fStream As System.IO.Stream = New System.IO.FileStream(caHash, FileMode.Open)
+                        Using fStream As System.IO.Stream = New System.IO.FileStream(caWhiteListPath, FileMode.Open)
                             Dim hash As Byte() = hasher.ComputeHash(fStream)
 
                             ' 用 StringBuilder 來展開 byte() 的數值
@@ -512,7 +512,7 @@ Partial Public Class XMLFile
                                 ' 這裡具有大小寫的問題在 X2 上，部分系統對不同大小寫的識別會有問題。
                                 sb.AppendFormat("{0:X2}", b)
                             Next
-                            If aaaa = sb.ToString Then
+                            If savedHash = sb.ToString Then
 
                             Else
                                 '如果檔案已經被排進，則無法進行判斷，此時認為臨時憑證不是信任的憑證
