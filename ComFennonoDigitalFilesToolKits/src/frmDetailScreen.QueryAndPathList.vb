@@ -41,9 +41,9 @@ Partial Public Class frmDetailScreen
                 ' Rows are appended to QueryHistoryDT without clearing it, so repeated queries add
                 ' to the list; a plan already listed is not added again. NUM continues from the
                 ' current row count.
-                If DirectCast(QueryHistoryDT.DT, DataTable).Select("HistoryPlanNo='" & HistoryPlanNoDT.Rows(i).Item("PlanNo").ToString.Replace("'", "''") & "'").Length > 0 Then Continue For
-                Dim row As DataRow = DirectCast(QueryHistoryDT.DT, DataTable).NewRow()
-                row("NUM") = DirectCast(QueryHistoryDT.DT, DataTable).Rows.Count + 1
+                If QueryHistoryDT.DT.Select("HistoryPlanNo='" & HistoryPlanNoDT.Rows(i).Item("PlanNo").ToString.Replace("'", "''") & "'").Length > 0 Then Continue For
+                Dim row As DataRow = QueryHistoryDT.DT.NewRow()
+                row("NUM") = QueryHistoryDT.DT.Rows.Count + 1
                 row("HistoryPlanNo") = HistoryPlanNoDT.Rows(i).Item("PlanNo")
                 Dim sArray() As String
                 ' Only the text before the first space of RunDate is kept, which drops any time
@@ -58,7 +58,7 @@ Partial Public Class frmDetailScreen
                 row("HistoryOnLineAmount") = CIntSafe(txtHistoryOnLineAmount.Text.Trim)
                 row("HistoryPaperAmount") = CIntSafe(txtHistoryPaperAmount.Text.Trim)
                 row("CHECK") = True
-                DirectCast(QueryHistoryDT.DT, DataTable).Rows.Add(row)
+                QueryHistoryDT.DT.Rows.Add(row)
 
             Next
 
@@ -97,13 +97,13 @@ Partial Public Class frmDetailScreen
         EnvelopeDT = CreateEnvelopeDT()
 
         ' With no query rows, no report is built and only the 無查詢資料 message is shown.
-        If DirectCast(QueryHistoryDT.DT, DataTable).Rows.Count > 0 Then
+        If QueryHistoryDT.DT.Rows.Count > 0 Then
             checkQueryHistoryDT()
             AllEnvelopDT = New DataTable
-            For Paldi As Integer = 0 To DirectCast(QueryHistoryDT.DT, DataTable).Rows.Count - 1
+            For Paldi As Integer = 0 To QueryHistoryDT.DT.Rows.Count - 1
                 ' The rows for each selected plan number are re-read from DataMate and merged into
                 ' EnvelopeDT. ImportRow copies only the columns whose names match.
-                AllEnvelopDT = CommonDB.ExecuteSelectQuery("Select * FROM DataMate Where PlanNo=" + "'" + Convert.ToString(DirectCast(QueryHistoryDT.DT, DataTable).Rows(Paldi).Item("HistoryPlanNo")).Replace("'", "''") + "'")
+                AllEnvelopDT = CommonDB.ExecuteSelectQuery("Select * FROM DataMate Where PlanNo=" + "'" + Convert.ToString(QueryHistoryDT.DT.Rows(Paldi).Item("HistoryPlanNo")).Replace("'", "''") + "'")
 
                 For i As Integer = 0 To AllEnvelopDT.Rows.Count - 1
                     EnvelopeDT.ImportRow(AllEnvelopDT.Rows(i))
@@ -133,10 +133,10 @@ Partial Public Class frmDetailScreen
 
             ' HistoryDT is filled from HistoryInfo for each plan number before the report is
             ' built. It is not cleared here, so repeated runs add more rows.
-            For s As Integer = 0 To DirectCast(QueryHistoryDT.DT, DataTable).Rows.Count - 1
-                AllEnvelopDT = CommonDB.ExecuteSelectQuery("Select HistoryItem,HistoryDate,HistoryRangeS,HistoryRangeE,HistoryOnLineAmount,HistoryPaperAmount,HistoryPlanNo From HistoryInfo where HistoryPlanNo='" & Convert.ToString(DirectCast(QueryHistoryDT.DT, DataTable).Rows(s).Item("HistoryPlanNo")).Replace("'", "''") & "'")
+            For s As Integer = 0 To QueryHistoryDT.DT.Rows.Count - 1
+                AllEnvelopDT = CommonDB.ExecuteSelectQuery("Select HistoryItem,HistoryDate,HistoryRangeS,HistoryRangeE,HistoryOnLineAmount,HistoryPaperAmount,HistoryPlanNo From HistoryInfo where HistoryPlanNo='" & Convert.ToString(QueryHistoryDT.DT.Rows(s).Item("HistoryPlanNo")).Replace("'", "''") & "'")
                 For Paldi As Integer = 0 To AllEnvelopDT.Rows.Count - 1
-                    DirectCast(HistoryDT.DT, DataTable).ImportRow(AllEnvelopDT.Rows(Paldi))
+                    HistoryDT.DT.ImportRow(AllEnvelopDT.Rows(Paldi))
                 Next
 
             Next

@@ -521,7 +521,7 @@ Partial Public Class frmDetailScreen
 
                     ' This overwrites HistoryDT.xml in the startup folder on every run that
                     ' reaches the report stage.
-                    CType(HistoryDT.DT, DataTable).WriteXml(Application.StartupPath & "\HistoryDT.xml")
+                    HistoryDT.DT.WriteXml(Application.StartupPath & "\HistoryDT.xml")
                     SetPdesYearInfo()
 
                     SaveEnvironment()
