@@ -355,9 +355,9 @@ Partial Public Class frmDetailScreen
                 firstNode.SelectSingleNode(".//SPAN[@itemprop='公文數量']").InnerText = dr.Item("NUM")
                 SamplingDT.DefaultView.RowFilter = "EnveFileType='" & IIf(dr.Item("SIGN_TYPE") = "電子檔案", "EnveElecFile", "EnveElecPhoto") & "' and EnveFormatType='" + IIf(dr.Item("ENVE_FORMAT") = "電子檔案格式", "EnveElecFile", "EnveElecPhoto") & "' and EnveVer='" & strVer & "'"
 
-                ' Table.Select ignores the view's RowFilter, so SAM_NUM filters by type, format
-                ' and strVer itself. The error loop below walks the view, filtered the same way.
-                dr.Item("SAM_NUM") = SamplingDT.DefaultView.Table.Select("EnveFileType='" & IIf(dr.Item("SIGN_TYPE") = "電子檔案", "EnveElecFile", "EnveElecPhoto") & "' and EnveFormatType='" + IIf(dr.Item("ENVE_FORMAT") = "電子檔案格式", "EnveElecFile", "EnveElecPhoto") & "' and EnveVer='" & strVer & "'").Count
+                ' Table.Select ignores the view's RowFilter, so SAM_NUM selects with the same filter of type,
+                ' format and strVer. The error loop below walks the view, filtered the same way.
+                dr.Item("SAM_NUM") = SamplingDT.DefaultView.Table.Select(SamplingDT.DefaultView.RowFilter).Count
                 firstNode.SelectSingleNode(".//SPAN[@itemprop='抽樣數']").InnerText = dr.Item("SAM_NUM")
 
                 iTable4 = 0
