@@ -59,6 +59,8 @@ Public Class DIChecker
     Public Function checkDI(ByVal fileName As String) As DICheckResult
         Dim d As New XmlDocument
         Dim loadErr As Boolean = False
+        _errs = New List(Of String)
+        _schemaErrs = New List(Of XmlSchemaException)
         Dim ret As New DICheckResult(Nothing, Nothing, _errs, Me._schemaErrs)
         Try
             d.XmlResolver = Nothing
