@@ -251,7 +251,7 @@ Public Class ImageDataNode
             Dim fileInfo As New System.IO.FileInfo(fileName)
             Dim isInFolder As Boolean = IsInsideFolder(xmlFile.filePath, fileName)
             If isInFolder AndAlso fileInfo.Extension.ToString.ToLower.Equals(".tif") AndAlso System.IO.File.Exists(fileName) Then
-                Dim img As Image = img.FromFile(fileName)
+                Using img As Image = Image.FromFile(fileName)
                 Dim fd As System.Guid = img.FrameDimensionsList(0)
                 Dim fdm As Drawing.Imaging.FrameDimension = New Drawing.Imaging.FrameDimension(fd)
                 Dim num As Integer = img.GetFrameCount(fdm)
@@ -259,6 +259,7 @@ Public Class ImageDataNode
                     Me._isOneFileOnePage = False
                     Me._oneFileMutiPageCount = num
                 End If
+                End Using
             End If
 
             If isInFolder AndAlso fileInfo.Extension.ToString.ToUpper.Equals(".PDF") Then
@@ -279,11 +280,12 @@ Public Class ImageDataNode
 
     'http://www.codeproject.com/KB/string/how_many_pages_in_document.aspx
     Public Function GetNoOfPagesPDF(ByVal fileName As String) As Integer
-        Dim objFs As New FileStream(fileName, FileMode.Open, FileAccess.Read)
-        Dim objStreamReader As New StreamReader(objFs)
-
         Dim strContent As String
-        strContent = objStreamReader.ReadToEnd()
+        Using objFs As New FileStream(fileName, FileMode.Open, FileAccess.Read)
+            Using objStreamReader As New StreamReader(objFs)
+                strContent = objStreamReader.ReadToEnd()
+            End Using
+        End Using
 
         Dim objRegEx As New System.Text.RegularExpressions.Regex("/Type\s*/Page[^s]")
         Dim objMatches As System.Text.RegularExpressions.MatchCollection = objRegEx.Matches(strContent)
@@ -426,13 +428,14 @@ Public Class PageDataNode
         Me._imagePath = imagePath
         Dim fileInfo As New System.IO.FileInfo(imagePath)
         If fileInfo.Extension.ToString.ToLower.Equals(".tif") Then
-            Dim img As Image = img.FromFile(imagePath)
+            Using img As Image = Image.FromFile(imagePath)
             Dim fd As System.Guid = img.FrameDimensionsList(0)
             Dim fdm As Drawing.Imaging.FrameDimension = New Drawing.Imaging.FrameDimension(fd)
             Dim num As Integer = img.GetFrameCount(fdm)
             If num > 1 Then
                 Me._oneFileMutiPageCount = num
             End If
+            End Using
         End If
 
     End Sub
@@ -501,8 +504,9 @@ Public Class ScanImageDataNode
     End Sub
 
     Public Function pageNumber(ByVal filePath As String) As Integer
-        Dim img As Image = img.FromFile(filePath)
-        Return getPageNumber(img)
+        Using img As Image = Image.FromFile(filePath)
+            Return getPageNumber(img)
+        End Using
     End Function
 
     Public Function pageNumber(ByVal image As Image) As Integer

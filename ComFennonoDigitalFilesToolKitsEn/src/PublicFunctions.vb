@@ -382,7 +382,7 @@ Public Class PageTreeNode
         _imagePath = imagePath
         Dim info As FileInfo = New FileInfo(imagePath)
         If info.Extension.ToString.ToLower.Equals(".tif") Then
-            Dim img As Image = Image.FromFile(imagePath.Replace("\"c, Path.DirectorySeparatorChar))
+            Using img As Image = Image.FromFile(imagePath.Replace("\"c, Path.DirectorySeparatorChar))
             Dim dimensionId As Guid = img.FrameDimensionsList(0)
             Dim fd As FrameDimension = New FrameDimension(dimensionId)
             ' number of pages
@@ -390,6 +390,7 @@ Public Class PageTreeNode
             If (frameNum > 1) Then
                 _oneFileMutiPageCount = frameNum
             End If
+            End Using
         End If
     End Sub
     Private _imagePath As String
@@ -568,8 +569,9 @@ Public Class ScanImageTreeNode
         End If
     End Sub
     Public Function pageNumber(ByVal filePath As String) As Integer
-        Dim img As Image = Image.FromFile(filePath.Replace("\"c, Path.DirectorySeparatorChar))
-        Return getPageNumber(img)
+        Using img As Image = Image.FromFile(filePath.Replace("\"c, Path.DirectorySeparatorChar))
+            Return getPageNumber(img)
+        End Using
     End Function
     Public Function pageNumber(ByVal image As Image) As Integer
         Return getPageNumber(image)
@@ -637,7 +639,7 @@ Public Class ImageTreeNode
 
             Dim info As New FileInfo(filePath)
             If info.Extension.ToString.ToLower.Equals(".tif") AndAlso File.Exists(filePath) Then
-                Dim img As Image = Image.FromFile(filePath.Replace("\"c, Path.DirectorySeparatorChar))
+                Using img As Image = Image.FromFile(filePath.Replace("\"c, Path.DirectorySeparatorChar))
                 Dim dimensionId As Guid = img.FrameDimensionsList(0)
                 Dim fd As FrameDimension = New FrameDimension(dimensionId)
                 ' number of pages
@@ -646,6 +648,7 @@ Public Class ImageTreeNode
                     _isOneFileOnePage = False
                     _oneFileMutiPageCount = frameNum
                 End If
+                End Using
             End If
             If info.Extension.ToString.ToUpper = ".PDF" Then
                 _pageCount = GetNoOfPagesPDF(filePath)
@@ -657,8 +660,10 @@ Public Class ImageTreeNode
     End Sub
 
     Public Function GetNoOfPagesPDF(ByVal fileName As String) As Integer
-        Dim fsSource As FileStream = New FileStream(fileName, FileMode.Open, FileAccess.Read)
-        Dim content As String = New StreamReader(fsSource).ReadToEnd()
+        Dim content As String
+        Using fsSource As FileStream = New FileStream(fileName, FileMode.Open, FileAccess.Read)
+            content = New StreamReader(fsSource).ReadToEnd()
+        End Using
         Dim rx As Regex = New Regex("/Type\s*/Page[^s]")
         Return rx.Matches(content).Count
 
