@@ -277,10 +277,10 @@ Public Class MetaDataProcess
                             m_DataSet.Tables("案件本文檔案").Rows.Add(drDoc)
                             Dim qry3 = From e1 In ele.Descendants() Where e1.Name = "附件紀錄" Select e1
                             If qry3.Count > 0 AndAlso qry3.ToList()(0).HasElements Then
-                                For y As Integer = 0 To qry3.ToList()(0).Elements.ToList.Count - 1
+                                For y As Integer = 0 To qry3.Count - 1
                                     drDoc = m_DataSet.Tables("案件附件檔案").NewRow
                                     drDoc("DocNo") = strDocNo
-                                    Dim qryItem1 = From e1 In qry3.ToList()(0).Descendants Where e1.Name = "附件名稱" Select e1
+                                    Dim qryItem1 = From e1 In qry3.ToList()(y).Descendants Where e1.Name = "附件名稱" Select e1
                                     If qryItem1.Count > 0 Then
                                         If qryItem1.ToList()(0).Value <> "" Then
                                             drDoc("AttFileName") = qryItem1.ToList()(0).Value.ToString
@@ -288,7 +288,7 @@ Public Class MetaDataProcess
                                             drDoc("AttFileName") = ""
                                         End If
                                     End If
-                                    Dim qryItem2 = From e1 In qry3.ToList()(0).Descendants Where e1.Name = "附件數量" Select e1
+                                    Dim qryItem2 = From e1 In qry3.ToList()(y).Descendants Where e1.Name = "附件數量" Select e1
                                     If qryItem2.Count > 0 Then
                                         If qryItem2.ToList()(0).Value <> "" Then
                                             drDoc("AttFileNumber") = qryItem2.ToList()(0).Value.ToString
@@ -694,10 +694,10 @@ Public Class MetaDataProcess
                     drNew("數量") = roll.Count
                     drNew("計量單位") = "卷"
                     drNew("案情摘要") = dv(0)("案名")
-                    If IsDBNull(dtCase.Rows(0)("主題")) Then
+                    If Not dtDoc.Columns.Contains("主題") OrElse IsDBNull(dv(0)("主題")) Then
                         drNew("主題") = "無"
                     Else
-                        drNew("主題") = dtCase.Rows(0)("主題")
+                        drNew("主題") = dv(0)("主題")
                     End If
 
                     drNew("分類號啟用日期") = dv(0)("分類號啟用日期")
@@ -1243,6 +1243,7 @@ Public Class MetaDataProcess
                             ' five fields in the same order.
                             strFullDocNo = newrow("年度號") & newrow("分類號") & newrow("案次號") & newrow("卷次號") & newrow("目次號")
                             m_DataSet.Tables("案件本文檔案").DefaultView.RowFilter = "DocNo='" & strFullDocNo & "'"
+                            intAttPaperFileNumber = 0
                             If m_DataSet.Tables("案件本文檔案").DefaultView.Count > 0 Then
                                 ' Expected image count is the main page count plus every
                                 ' attachment count of the document. Example: 數量 3 with attachments
