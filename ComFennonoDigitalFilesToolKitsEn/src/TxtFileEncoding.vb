@@ -35,7 +35,7 @@ Public Class TxtFileEncoding
         Dim f As FileStream = Nothing
         Dim encodingName As String = ""
         Try
-            f = New FileStream(fileName, FileMode.Open)
+            f = New FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
             encodingName = GetEncoding(f, defaultEncoding)
         Catch ex As Exception
 
@@ -59,7 +59,7 @@ Public Class TxtFileEncoding
             Dim byte2 As Byte = 0
             Dim byte3 As Byte = 0
             Dim byte4 As Byte = 0
-            Dim oldPosition As Long = stream.Seek(0, SeekOrigin.Begin)
+            Dim oldPosition As Long = stream.Position
             stream.Seek(0, SeekOrigin.Begin)
 
             byte1 = Convert.ToByte(stream.ReadByte())
