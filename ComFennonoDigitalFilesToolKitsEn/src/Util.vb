@@ -32,7 +32,7 @@ Public Class Util
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
 
         Return retXml
@@ -219,7 +219,7 @@ Public Class Util
             xDoc.Load(fileName)
             Dim selectedNodes As XmlNodeList
 
-            Dim strDocType As String = xDoc.DocumentType.Name
+            Dim strDocType As String = If(xDoc.DocumentType IsNot Nothing, xDoc.DocumentType.Name, "")
             If strDocType = "電子封裝檔" Then
                 selectedNodes = xDoc.GetElementsByTagName("文件產生日期")
             Else
@@ -576,7 +576,9 @@ Public Class Util
                 Throw ex
             End Try
         Else
-            Return True
+            arrNotPassItems.Add("簽核點簽章")
+            arrNotPassDescs.Add("驗章未通過")
+            Return False
         End If
     End Function
 
@@ -647,13 +649,14 @@ Public Class Util
                     End If
 
                 Else
-                    '其他檢驗結果都OK
-                    Return Nothing
+                    '參照元素不存在或不唯一
+                    Return New String() {strURI, "封裝檔中簽章參照之元素不存在或重複"}
                 End If
                 Return Nothing
 
             Catch ex As Exception
                 MsgBox("EnvelopeClass::ValidRef ex:" + ex.Message)
+                Return New String() {strURI, "封裝檔XML內容驗證失敗:" & ex.Message}
             End Try
         End If
 
