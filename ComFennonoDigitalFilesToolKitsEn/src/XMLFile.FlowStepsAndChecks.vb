@@ -39,7 +39,7 @@ Partial Public Class XMLFile
                         Dim nls = Me._xmlDocument.SelectNodes("//電子來文/附件清單/附件/附件類型")
                         For Each xn As System.Xml.XmlNode In nls
                             If xn.InnerText.ToUpper = "DI" Then
-                                Dim id = xn.ParentNode.SelectSingleNode("//電子檔格式附件").Attributes("原始檔序號").Value
+                                Dim id = xn.ParentNode.SelectSingleNode(".//電子檔格式附件").Attributes("原始檔序號").Value
                                 l.Add(Me._xmlDocument.SelectSingleNode("//電子檔案資訊[@原始檔序號='" & id & "']/檔案名稱").InnerText)
                             End If
                         Next
@@ -51,7 +51,7 @@ Partial Public Class XMLFile
                     Dim nls = Me._xmlDocument.SelectNodes("//簽核文稿清單/文稿/附件清單/附件/附件類型")
                     For Each xn As System.Xml.XmlNode In nls
                         If xn.InnerText.ToUpper = "DI" Then
-                            Dim id = xn.ParentNode.SelectSingleNode("//電子檔格式附件").Attributes("原始檔序號").Value
+                            Dim id = xn.ParentNode.SelectSingleNode(".//電子檔格式附件").Attributes("原始檔序號").Value
                             l.Add(Me._xmlDocument.SelectSingleNode("//電子檔案資訊[@原始檔序號='" & id & "']/檔案名稱").InnerText)
                         End If
                     Next
