@@ -128,6 +128,7 @@ Partial Public Class XMLFile
                         Dim img As Image
                         img = Image.FromFile(sfName)
                         bmp = TryCast(GetSpecificPage(img, pageNumber - 1), Bitmap)
+                        img.Dispose()
                     Else
                         bmp = TryCast(Image.FromStream(_sp.getStream(sfName)), Bitmap)
                     End If

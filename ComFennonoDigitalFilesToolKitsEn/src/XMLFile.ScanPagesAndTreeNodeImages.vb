@@ -111,8 +111,11 @@ Partial Public Class XMLFile
       Dim bist As ScanImageTreeNode = TryCast(imgTreeNode, ScanImageTreeNode)
       If isInsideFolder(_filePath, _filePath & "\" & bist.Text) AndAlso File.Exists(_filePath & "\" & bist.Text) Then
         Try
-          bmp = Image.FromStream(_sp.getStream(_filePath & "\" & bist.Text))
-          bmp = TryCast(GetSpecificPage(bmp, pageNumber - 1), Bitmap)
+          Dim srcStream As Stream = _sp.getStream(_filePath & "\" & bist.Text)
+          Dim srcImage As Image = Image.FromStream(srcStream)
+          bmp = TryCast(GetSpecificPage(srcImage, pageNumber - 1), Bitmap)
+          srcImage.Dispose()
+          srcStream.Close()
         Catch ex As Exception
           imgTreeNode.ErrFileCollection.Add(_filePath & "\" & bist.Text)
           Return Nothing
@@ -238,6 +241,7 @@ Partial Public Class XMLFile
             If Not imgTreeNode.isOneFileOnePage Then
               Dim bggrImage As Image = Image.FromFile(imgPath.Replace("\"c, Path.DirectorySeparatorChar))
               targetbmp = TryCast(GetSpecificPage(bggrImage, pageNumber - 1), Bitmap)
+              bggrImage.Dispose()
             Else
               targetbmp = TryCast(Image.FromStream(_sp.getStream(imgPath)), Bitmap)
             End If
@@ -417,6 +421,8 @@ Partial Public Class XMLFile
                 Else
                   g.DrawString(fo, newfont, brush, fx, fy)
                 End If
+                newfont.Dispose()
+                brush.Dispose()
 
               Case "貼式文字意見"
 
@@ -513,6 +519,7 @@ Partial Public Class XMLFile
                   Dim graph As Graphics = Graphics.FromImage(markPicture)
                   graph.DrawImage(ss01, 0, 0)
                   ss01.Dispose()
+                  strCM.Close()
                   graph.Dispose()
                   Dim cm_02 As New ColorMatrix()
                   ' This matrix sets red to full and leaves green, blue and alpha as they are,
@@ -531,7 +538,10 @@ Partial Public Class XMLFile
                     imgTreeNode.ErrFileCollection.Add(markPicturePath)
                     Continue For
                   End If
-                  markPicture = TryCast(Image.FromStream(strPic), Bitmap)
+                  Dim pic01 As Image = Image.FromStream(strPic)
+                  markPicture = New Bitmap(pic01)
+                  pic01.Dispose()
+                  strPic.Close()
                   markPicture.MakeTransparent(Color.White)
                 End If
 
