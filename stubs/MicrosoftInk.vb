@@ -44,6 +44,10 @@ Namespace Microsoft.Ink
             ink.Load(_data)
             Return ink
         End Function
+
+        Public Sub Dispose()
+            _data = New Byte() {}
+        End Sub
     End Class
 
 End Namespace

@@ -280,6 +280,11 @@ Partial Public Class XMLFile
                                 Else
                                     g.DrawString(文字內容, myFont, drawBrush, X, Y)
                                 End If
+                                drawBrush.Dispose()
+                                myFont.Dispose()
+                                If sf IsNot Nothing Then
+                                    sf.Dispose()
+                                End If
 
                             Case "貼式文字意見"
                                 Dim 文字內容 As String = objList.Item(objIndex).SelectSingleNode(".//文字內容").InnerText
@@ -312,9 +317,15 @@ Partial Public Class XMLFile
                                         End If
                                         Dim inkData As Ink = New Ink()
                                         Dim arr = New Byte(isfstream.Length - 1) {}
-                                        isfstream.Read(arr, 0, isfstream.Length)
-                                        inkData.Load(arr)
-                                        isfstream.Close()
+                                        Try
+                                            isfstream.Read(arr, 0, isfstream.Length)
+                                            inkData.Load(arr)
+                                        Catch
+                                            inkData.Dispose()
+                                            Throw
+                                        Finally
+                                            isfstream.Close()
+                                        End Try
                                         Dim ms As New System.IO.MemoryStream()
                                         Dim metaData As Byte()
                                         metaData = inkData.Save(PersistenceFormat.Gif)
@@ -332,6 +343,7 @@ Partial Public Class XMLFile
                                             strokeBmp.Dispose()
                                         Next
                                         g1.Dispose()
+                                        inkData.Dispose()
                                     Else
                                         If objList.Item(objIndex).SelectSingleNode(".//物件類型").InnerText.Equals("章戳") Then
                                             Try
@@ -415,13 +427,20 @@ Partial Public Class XMLFile
                                         Dim drawBrush As SolidBrush = New SolidBrush(System.Drawing.Color.Black)
                                         g.DrawString(timeString.Substring(0, 4), dayFont, drawBrush, X + imgWidth, Y)
                                         g.DrawString(timeString.Substring(4, 4), dayFont, drawBrush, X + imgWidth, Y + imgHeight \ 2)
+                                        drawBrush.Dispose()
+                                        dayFont.Dispose()
                                     End If
                                     img.Dispose()
                                 End If
                             Case "貼式數位墨水", "貼式掃描意見"
                                 Dim fsNode = objList.Item(objIndex).SelectSingleNode(".//檔案序號")
                                 If fsNode IsNot Nothing Then
-                                    Dim fName = filePath & "\" & objectNode.SelectSingleNode(".//電子檔案資訊[@序號=""" & fsNode.InnerText & """]/檔案名稱").InnerText
+                                    Dim fName = ""
+                                    If objectNode.SelectSingleNode("//電子檔案資訊[@原始檔序號]") IsNot Nothing Then
+                                        fName = filePath & "\" & objectNode.SelectSingleNode(".//電子檔案資訊[@原始檔序號=""" & fsNode.InnerText & """]/檔案名稱").InnerText
+                                    Else
+                                        fName = filePath & "\" & objectNode.SelectSingleNode(".//電子檔案資訊[@序號=""" & fsNode.InnerText & """]/檔案名稱").InnerText
+                                    End If
                                     If File.Exists(fName) Then
                                         Dim X As Integer = 0
                                         Dim Y As Integer = 0

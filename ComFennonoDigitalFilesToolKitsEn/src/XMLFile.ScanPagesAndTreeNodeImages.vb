@@ -582,14 +582,20 @@ Partial Public Class XMLFile
                   ' stamp, one at its top and one at half its height.
                   g.DrawString(newtime.Substring(0, 4), tmp_font, tmp_font_brush, p_range_x + w, p_range_y)
                   g.DrawString(newtime.Substring(4, 4), tmp_font, tmp_font_brush, p_range_x + w, p_range_y + h \ 2)
+                  tmp_font.Dispose()
+                  tmp_font_brush.Dispose()
                 End If
                 markPicture.Dispose()
 
               Case "貼式數位墨水", "貼式掃描意見"
                 Dim fileSEQ_node As XmlNode = objnl(i_object).SelectSingleNode(".//檔案序號")
                 If fileSEQ_node IsNot Nothing Then
-                  ' Pasted ink and scanned notes are matched only on 序號, never on 原始檔序號.
-                  Dim paste_img_path As String = filePath & "\" & node.SelectSingleNode(".//電子檔案資訊[@序號=""" & fileSEQ_node.InnerText & """]/檔案名稱").InnerText
+                  Dim paste_img_path As String = ""
+                  If node.SelectSingleNode("//電子檔案資訊[@原始檔序號]") IsNot Nothing Then
+                    paste_img_path = filePath & "\" & node.SelectSingleNode(".//電子檔案資訊[@原始檔序號=""" & fileSEQ_node.InnerText & """]/檔案名稱").InnerText
+                  Else
+                    paste_img_path = filePath & "\" & node.SelectSingleNode(".//電子檔案資訊[@序號=""" & fileSEQ_node.InnerText & """]/檔案名稱").InnerText
+                  End If
                   If isInsideFolder(filePath, paste_img_path) AndAlso File.Exists(paste_img_path) Then
                     Dim pf_x As Integer = 0
                     Dim pf_y As Integer = 0
