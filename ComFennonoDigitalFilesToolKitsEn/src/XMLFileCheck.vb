@@ -252,8 +252,9 @@ Partial Public Class XMLFile
             Dim nodes As XmlNodeList = xd.SelectNodes("//案卷")
             Try
                 For i As Integer = 0 To nodes.Count - 1
-                    ' If 年度號, 分類號 or 案次號 is missing, InnerText throws and the outer Catch ends
-                    ' the scan of every remaining 案卷, not just this one.
+                Try
+                    ' If 年度號, 分類號 or 案次號 is missing, InnerText throws and the Catch below skips
+                    ' this 案卷 only.
                     Dim year As String = nodes(i).SelectSingleNode(".//年度號").InnerText
                     Dim classno As String = nodes(i).SelectSingleNode(".//分類號").InnerText
                     Dim caseno As String = nodes(i).SelectSingleNode(".//案次號").InnerText
@@ -360,6 +361,9 @@ Partial Public Class XMLFile
                         Next
 
                     Next
+                Catch ex As Exception
+
+                End Try
                 Next
 
             Catch ex As Exception
@@ -370,11 +374,12 @@ Partial Public Class XMLFile
 
             ' This pass covers every 案件 in the document, including those already checked
             ' inside a 案卷 above, so one empty field can be reported twice. A missing key
-            ' element here also ends the whole pass.
+            ' element here skips only that 案件.
             Try
                 Dim ns = xd.SelectNodes("//案件")
                 Dim s As String
                 For i As Integer = 0 To ns.Count - 1
+                Try
                     Dim year As String = ns(i).SelectSingleNode(".//年度號").InnerText
                     Dim classno As String = ns(i).SelectSingleNode(".//分類號").InnerText
                     Dim caseno As String = ns(i).SelectSingleNode(".//案次號").InnerText
@@ -525,7 +530,9 @@ Partial Public Class XMLFile
                             ex.ToString()
                         End Try
                     Next
+                Catch ex As Exception
 
+                End Try
                 Next
 
             Catch ex As Exception
@@ -635,6 +642,7 @@ Partial Public Class XMLFile
                         Dim digestValue As XmlNode = r.SelectSingleNode("DigestValue")
                         Dim hashValue As String
                         If digestValue Is Nothing Then
+                            stream.Close()
                             Me._xMLFile驗證結果 = Me._xMLFile驗證結果 Or EnumModule.XMLFile驗證結果.外部檔案雜湊值錯誤
                             Me._雜湊錯誤外部檔案集合.Add("缺少DigestValue節點")
                         Else
