@@ -351,8 +351,8 @@ Public Class XMLFileProcess
                     ' columns leave no element at all.
                     ContentXML = ContentXML + StrTMP & CStr(IIf(StrTMP.Length > 0, vbCrLf, ""))
                 Next
-                ContentXML = ContentXML & "</案卷>" & vbCrLf
             End If
+            ContentXML = ContentXML & "</案卷>" & vbCrLf
 
             '5.案件
             ContentXML = ContentXML & "<案件>" & vbCrLf
@@ -430,7 +430,7 @@ Public Class XMLFileProcess
 
                 StrTAG = StrTAG & "</" & TagName & ">"
             Case Else
-                StrTAG = vbTab & vbTab & "<" & TagName & ">" & argValue & "</" & TagName & ">"
+                StrTAG = vbTab & vbTab & "<" & TagName & ">" & If(TagName = "主題", argValue, System.Security.SecurityElement.Escape(argValue)) & "</" & TagName & ">"
         End Select
 
         Return StrTAG
@@ -536,6 +536,7 @@ Public Class XMLFileProcess
             xmlText.Close()
         Catch ex As Exception
             StrErrorInfo = ex.Message
+            If xmlText IsNot Nothing Then xmlText.Close()
             Return False
         End Try
 
@@ -657,6 +658,7 @@ Public Class XMLFileProcess
             xmlText.Close()
         Catch ex As Exception
             StrErrorInfo = ex.Message
+            xmlText.Close()
             Return ""
         End Try
 
@@ -750,8 +752,8 @@ Public Class XMLFileProcess
                     StrTMP = CreateAtt7Tag(ColItem.ColumnName, argDr(ColItem.ColumnName).ToString)
                     ContentXML = ContentXML + StrTMP & CStr(IIf(StrTMP.Length > 0, vbCrLf, ""))
                 Next
-                ContentXML = ContentXML & "</" & argTypeName & ">" & vbCrLf
             End If
+            ContentXML = ContentXML & "</" & argTypeName & ">" & vbCrLf
         Catch ex As Exception
             StrErrorInfo = ex.Message
             Return ""
@@ -777,7 +779,7 @@ Public Class XMLFileProcess
                 StrTAG = vbTab & vbTab & "<" & TagName & " NUM = ""1"">" & argValue & "</" & TagName & ">"
             Case "主題"
                 StrTAG = vbTab & vbTab & "<" & TagName & ">" & vbCrLf
-                StrTAG = StrTAG & vbTab & vbTab & vbTab & "<其他>" & argValue & "</其他>" & vbCrLf
+                StrTAG = StrTAG & vbTab & vbTab & vbTab & "<其他>" & System.Security.SecurityElement.Escape(argValue) & "</其他>" & vbCrLf
                 StrTAG = StrTAG & vbTab & vbTab & "</" & TagName & ">"
             Case "文別"
                 StrTAG = vbTab & vbTab & "<" & TagName & ">"
@@ -800,7 +802,7 @@ Public Class XMLFileProcess
                 End If
                 StrTAG = StrTAG & "</" & TagName & ">"
             Case Else
-                StrTAG = vbTab & vbTab & "<" & TagName & ">" & argValue & "</" & TagName & ">"
+                StrTAG = vbTab & vbTab & "<" & TagName & ">" & System.Security.SecurityElement.Escape(argValue) & "</" & TagName & ">"
         End Select
 
         Return StrTAG
