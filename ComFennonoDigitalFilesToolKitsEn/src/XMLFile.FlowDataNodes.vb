@@ -81,7 +81,8 @@ Partial Public Class XMLFile
                     Case "異動資訊"
 
                         comment_URIs.Clear()
-                        comments_count = Nodes.Item(j).SelectNodes("簽核意見").Count
+                        comment_Singature = Nodes.Item(j).SelectNodes("簽核意見")
+                        comments_count = comment_Singature.Count
                         If comments_count > 0 Then
                             For k As Integer = 0 To comments_count - 1 Step 1
 

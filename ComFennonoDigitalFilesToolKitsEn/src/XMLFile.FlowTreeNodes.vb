@@ -74,7 +74,7 @@ Partial Public Class XMLFile
             ' 紙本來文.
             Dim xmlnList As XmlNodeList = tsn.xmlNode.SelectNodes(".//文稿 | .//簽核文稿 | .//附件參照 | .//來文內容 | .//附件 | .//異動資訊 | .//電子來文 | .//紙本來文 | .//紙本來文/頁面  | .//子文簽核文件夾")
             ' Each step must contain a 異動資訊 element, or this line throws and the whole build
-            ' ends. Comment text for every row of the step comes from this first 異動資訊.
+            ' ends. Each 異動資訊 below reloads this list with its own 簽核意見.
             Dim xmlnListComment As XmlNodeList = tsn.xmlNode.SelectSingleNode(".//異動資訊").SelectNodes("簽核意見")
             Dim xmlDocumetList As XmlNodeList = tsn.xmlNode.SelectNodes(".//文稿")
             For i As Integer = 0 To xmlnList.Count - 1
@@ -82,7 +82,8 @@ Partial Public Class XMLFile
                 Select Case xmlnList.Item(i).Name
                     Case "異動資訊"
                         nodeUriList.Clear()
-                        nodeCountLength = xmlnList.Item(i).SelectNodes("簽核意見").Count
+                        xmlnListComment = xmlnList.Item(i).SelectNodes("簽核意見")
+                        nodeCountLength = xmlnListComment.Count
                         If nodeCountLength > 0 Then
 
                             For j As Integer = 0 To nodeCountLength - 1
