@@ -108,6 +108,7 @@ Public Class XmlSignatureReference
                 If svStream IsNot Nothing Then
 
                     Dim myhash As String
+                    Try
 
                     Dim xmlCurrent_DM As System.Xml.XmlNode = xn.SelectSingleNode("DigestMethod")
 
@@ -139,7 +140,9 @@ Public Class XmlSignatureReference
                         _isSha1 = True
                     End If
 
-                    svStream.Close()
+                    Finally
+                        svStream.Close()
+                    End Try
                     _isValid = myhash.Equals(xn.SelectSingleNode("DigestValue").InnerText)
                     If _isValid = True Then
                         _Message = String.Format("Reference URI : {0}  雜湊值正確", xn.Attributes("URI").Value)
