@@ -17,15 +17,18 @@ Public Class XmlValidator
                 New Xml.Schema.ValidationEventHandler(AddressOf _
                 Me.ValidationCallBack)
             ErrorAl.Clear()
-            Dim reader As Xml.XmlReader = Xml.XmlReader.Create(filename, settings)
+            m_success = True
+            Using reader As Xml.XmlReader = Xml.XmlReader.Create(filename, settings)
 
-            Do While reader.Read
-            Loop
+                Do While reader.Read
+                Loop
+            End Using
 
         Catch ex As Exception
             ' The XML file is not valid.
 
             ErrorAl.Add("Validation Error:" & ex.Message)
+            m_success = False
         End Try
     End Sub
 
