@@ -37,7 +37,7 @@ Public Class CommonDB
     Public Shared Function [Select](ByVal DataMember As String, ByVal condition As String, ByVal TableName As String) As DataTable
         Dim SelectString As String = "select " & DataMember
         SelectString &= " from " & TableName
-        If condition.Length > 3 Then
+        If condition.Trim().Length > 0 Then
             SelectString &= " where " & condition
         End If
         Return ExecuteSelectQuery(SelectString)
@@ -104,7 +104,7 @@ Public Class CommonDB
     ''' -------------------------------------------------------------------------------------------------
     Public Shared Function ObjectUpdate(ByVal DataMemberNameValue As String, ByVal condition As String, ByVal TableName As String) As Boolean
         Dim UpdateString As String = "Update " & TableName & " SET " & DataMemberNameValue
-        If condition.Length > 3 Then
+        If condition.Trim().Length > 0 Then
             UpdateString &= " where " & condition
         End If
         Return ExecuteModifyQuery(UpdateString)
@@ -120,7 +120,7 @@ Public Class CommonDB
     ''' -------------------------------------------------------------------------------------------------
     Public Shared Function ObjectDelete(ByVal condition As String, ByVal TableName As String) As Boolean
         Dim delString As String = "Delete from " & TableName
-        If condition.Length > 3 Then
+        If condition.Trim().Length > 0 Then
             delString &= " where " & condition
         Else
             Return False
