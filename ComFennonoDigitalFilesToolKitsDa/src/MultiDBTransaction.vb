@@ -45,7 +45,16 @@ Public Class MultiDBTransaction
     Public Shared Function Execute(ByVal MDBS As MultiDBSetting()) As Boolean
         Dim TransArray As New ArrayList
         For index As Integer = 0 To MDBS.Length - 1
-            Dim myTrans As BaseDBTransaction = IniDBTransaction(MDBS(index).連結字串, MDBS(index).連結方式)
+            Dim myTrans As BaseDBTransaction
+            Try
+                myTrans = IniDBTransaction(MDBS(index).連結字串, MDBS(index).連結方式)
+            Catch
+                '建立失敗時，對前面所有的交易還原為原來狀態
+                For i As Integer = TransArray.Count - 1 To 0 Step -1
+                    CType(TransArray(i), BaseDBTransaction).Rollback()
+                Next
+                Throw
+            End Try
             If myTrans.ExecuteQueries(MDBS(index).Queries) Then
                 TransArray.Add(myTrans)
             Else
@@ -57,9 +66,21 @@ Public Class MultiDBTransaction
             End If
         Next
         '完成時，所有交易確認
-        For index As Integer = 0 To MDBS.Length - 1
-            CType(TransArray(index), BaseDBTransaction).Commit()
-        Next
+        Dim committed As Integer = 0
+        Try
+            For index As Integer = 0 To MDBS.Length - 1
+                CType(TransArray(index), BaseDBTransaction).Commit()
+                committed = index + 1
+            Next
+        Catch
+            For i As Integer = TransArray.Count - 1 To committed Step -1
+                Try
+                    CType(TransArray(i), BaseDBTransaction).Rollback()
+                Catch
+                End Try
+            Next
+            Throw
+        End Try
         '返回成功結果
         Return True
     End Function
@@ -122,8 +143,13 @@ Public Class SQLDBTransaction
         myConnection = New SqlConnection(ConnectionString)
         myCommand = New SqlCommand
         myConnection.Open()
-        myCommand.Connection = myConnection
-        myTrans = myConnection.BeginTransaction()
+        Try
+            myCommand.Connection = myConnection
+            myTrans = myConnection.BeginTransaction()
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
         myCommand.Transaction = myTrans
     End Sub
     ' SqlClient 
@@ -193,8 +219,13 @@ Public Class OLEDB_Transaction
         myConnection = New OleDbConnection(ConnectionString)
         myCommand = New OleDbCommand
         myConnection.Open()
-        myCommand.Connection = myConnection
-        myTrans = myConnection.BeginTransaction()
+        Try
+            myCommand.Connection = myConnection
+            myTrans = myConnection.BeginTransaction()
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
         myCommand.Transaction = myTrans
     End Sub
     ''' -------------------------------------------------------------------------------------------------
@@ -262,8 +293,13 @@ Public Class ODBC_Transaction
         myConnection = New OdbcConnection(ConnectionString)
         myCommand = New OdbcCommand
         myConnection.Open()
-        myCommand.Connection = myConnection
-        myTrans = myConnection.BeginTransaction()
+        Try
+            myCommand.Connection = myConnection
+            myTrans = myConnection.BeginTransaction()
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
         myCommand.Transaction = myTrans
     End Sub
     ''' -------------------------------------------------------------------------------------------------
