@@ -37,6 +37,7 @@ Public Class BatchChangeCatNo
 
         If Not IO.File.Exists(txtCatAtt7SourcePath.Text) Then
             MessageBox.Show("來源檔案不存在")
+            Return
         End If
 
         '讀取檔案目錄
