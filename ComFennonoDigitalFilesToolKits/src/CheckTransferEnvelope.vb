@@ -151,7 +151,7 @@ Public Class CheckTransferEnvelope
             If relativePath(i) = ".." Then navigateUp += 1
         Next
 
-        Dim commonPath As String() = fromDirectory.Split(Path.DirectorySeparatorChar)
+        Dim commonPath As String() = fromDirectory.TrimEnd(Path.DirectorySeparatorChar).Split(Path.DirectorySeparatorChar)
         If commonPath.Length > navigateUp Then Array.Resize(commonPath, commonPath.Length - navigateUp)
 
         Dim preRelativePath As String = ""

@@ -724,7 +724,7 @@ Partial Public Class frmDetailScreen
             If paths(i) = ".." Then parentCount += 1
         Next
 
-        Dim fromPaths As String() = fromDirectory.Split(Path.DirectorySeparatorChar)
+        Dim fromPaths As String() = fromDirectory.TrimEnd(Path.DirectorySeparatorChar).Split(Path.DirectorySeparatorChar)
 
         ' When there are at least as many ".." segments as fromDirectory has segments,
         ' fromDirectory is kept whole.
