@@ -140,6 +140,7 @@ Public Class EnvelopeClass
         Dim r As XmlTextReader = New XmlTextReader(strTempPath)
         'Create a validating reader around the xml reader
         Dim v As XmlValidatingReader = New XmlValidatingReader(r)
+        Try
         ' Specify the validation you want to perform
         v.ValidationType = ValidationType.DTD
         ' Add the event handler for handling validation errors
@@ -148,10 +149,12 @@ Public Class EnvelopeClass
         ' being thrown.
         While (v.Read())
         End While
+        Finally
         v.Close()
         r.Close()
         'Delete the temp file
         File.Delete(strTempPath)
+        End Try
 
         If GetEnveFileType() = Entity.EnumModule.EnumEnveFileType.電子檔案 Then
             '檢查是否每個簽核點的簽章均有效
@@ -176,10 +179,6 @@ Public Class EnvelopeClass
                         arrNotPassItems.Add("簽章資訊不足")
                         arrNotPassDescs.Add("Signature節點下未有SignatureValue")
                     End If
-                End If
-                If objSigNode Is Nothing Then
-                    arrNotPassItems.Add("簽章資訊不足")
-                    arrNotPassDescs.Add("Signature節點不存在")
                 End If
             Next
         End If
