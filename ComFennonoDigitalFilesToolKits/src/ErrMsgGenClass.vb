@@ -49,29 +49,29 @@ Class ErrMsgGenClass
     End Function
 
     ''' <summary>
-    ''' Each listed ErrName member becomes one script variable, with both name and value taken from
-    ''' the member's ToString. Members not listed here are not declared.
+    ''' Each listed ErrName member becomes one script variable, named by the member's ToString and
+    ''' set to the member's integer value. Members not listed here are not declared.
     ''' </summary>
     Public Shared Function GetNameValue() As String
         GetNameValue = "<SCRIPT>"
-        GetNameValue += " var " + EnumModule.ErrName.系統管理者權限不符.ToString + "=" + EnumModule.ErrName.系統管理者權限不符.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.您無權限執行本程式.ToString + "=" + EnumModule.ErrName.您無權限執行本程式.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.選擇欲作業的資料.ToString + "=" + EnumModule.ErrName.選擇欲作業的資料.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.請輸入預約日期.ToString + "=" + EnumModule.ErrName.請輸入預約日期.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.請輸入辦理狀態.ToString + "=" + EnumModule.ErrName.請輸入辦理狀態.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.請輸入受文機關.ToString + "=" + EnumModule.ErrName.請輸入受文機關.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.請輸入部別.ToString + "=" + EnumModule.ErrName.請輸入部別.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.請輸入發文類型.ToString + "=" + EnumModule.ErrName.請輸入發文類型.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.請輸入業務類別.ToString + "=" + EnumModule.ErrName.請輸入業務類別.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.請輸入限辦日期.ToString + "=" + EnumModule.ErrName.請輸入限辦日期.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.請輸入發文時間.ToString + "=" + EnumModule.ErrName.請輸入發文時間.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.請輸入來文機關.ToString + "=" + EnumModule.ErrName.請輸入來文機關.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.請輸入來文字號.ToString + "=" + EnumModule.ErrName.請輸入來文字號.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.請輸入至少擇一資料.ToString + "=" + EnumModule.ErrName.請輸入至少擇一資料.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.資料格式不正確.ToString + "=" + EnumModule.ErrName.資料格式不正確.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.請輸入公文狀態.ToString + "=" + EnumModule.ErrName.請輸入公文狀態.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.請輸入公文種類.ToString + "=" + EnumModule.ErrName.請輸入公文種類.ToString + ";"
-        GetNameValue += " var " + EnumModule.ErrName.請輸入敏感性.ToString + "=" + EnumModule.ErrName.請輸入敏感性.ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.系統管理者權限不符.ToString + "=" + CInt(EnumModule.ErrName.系統管理者權限不符).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.您無權限執行本程式.ToString + "=" + CInt(EnumModule.ErrName.您無權限執行本程式).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.選擇欲作業的資料.ToString + "=" + CInt(EnumModule.ErrName.選擇欲作業的資料).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.請輸入預約日期.ToString + "=" + CInt(EnumModule.ErrName.請輸入預約日期).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.請輸入辦理狀態.ToString + "=" + CInt(EnumModule.ErrName.請輸入辦理狀態).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.請輸入受文機關.ToString + "=" + CInt(EnumModule.ErrName.請輸入受文機關).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.請輸入部別.ToString + "=" + CInt(EnumModule.ErrName.請輸入部別).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.請輸入發文類型.ToString + "=" + CInt(EnumModule.ErrName.請輸入發文類型).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.請輸入業務類別.ToString + "=" + CInt(EnumModule.ErrName.請輸入業務類別).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.請輸入限辦日期.ToString + "=" + CInt(EnumModule.ErrName.請輸入限辦日期).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.請輸入發文時間.ToString + "=" + CInt(EnumModule.ErrName.請輸入發文時間).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.請輸入來文機關.ToString + "=" + CInt(EnumModule.ErrName.請輸入來文機關).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.請輸入來文字號.ToString + "=" + CInt(EnumModule.ErrName.請輸入來文字號).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.請輸入至少擇一資料.ToString + "=" + CInt(EnumModule.ErrName.請輸入至少擇一資料).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.資料格式不正確.ToString + "=" + CInt(EnumModule.ErrName.資料格式不正確).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.請輸入公文狀態.ToString + "=" + CInt(EnumModule.ErrName.請輸入公文狀態).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.請輸入公文種類.ToString + "=" + CInt(EnumModule.ErrName.請輸入公文種類).ToString + ";"
+        GetNameValue += " var " + EnumModule.ErrName.請輸入敏感性.ToString + "=" + CInt(EnumModule.ErrName.請輸入敏感性).ToString + ";"
 
         GetNameValue += "</Script>"
     End Function
