@@ -72,6 +72,7 @@ Public Class MediaClass
         'DTD Verify
         Dim r As System.Xml.XmlTextReader = New System.Xml.XmlTextReader(strFileName)
         Dim validator As System.Xml.XmlValidatingReader = New System.Xml.XmlValidatingReader(r)
+        Try
         validator.ValidationType = Xml.ValidationType.DTD
         'Set the validation event handler
         AddHandler validator.ValidationEventHandler, AddressOf ValidationHandler
@@ -79,13 +80,14 @@ Public Class MediaClass
         'Read XML data
         While validator.Read()
         End While
-
+        Finally
         ' Close the reader.
         validator.Close()
         r.Close()
 
         ' Delete File
         IO.File.Delete(strFileName)
+        End Try
 
         ' The lists were cleared before this check, so this count holds only DTD errors here.
         If arrNotPassItems.Count = 0 Then
