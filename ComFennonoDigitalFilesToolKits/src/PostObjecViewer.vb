@@ -37,10 +37,9 @@ Public Class PostObjecViewer
                     Dim ms As New IO.MemoryStream
                     Dim data() As Byte = ink2.Save(PersistenceFormat.Gif)
                     ms.Write(data, 0, data.Length)
+                    ms.Position = 0
                     Dim m As Bitmap = Nothing
                     m = TryCast(Image.FromStream(ms), Bitmap)
-                    ms.Close()
-                    ms.Dispose()
 
                     ' The image is copied into a separate 32bpp ARGB bitmap so the displayed image
                     ' no longer depends on m.
@@ -49,6 +48,8 @@ Public Class PostObjecViewer
                     g.DrawImage(m, 0, 0)
                     m.Dispose()
                     g.Dispose()
+                    ms.Close()
+                    ms.Dispose()
                 Else
                     tmp = TryCast(Image.FromFile(t.imageFile.Replace("\"c, IO.Path.DirectorySeparatorChar)), Bitmap)
                     ' White becomes transparent only for ordinary image files, not for converted

@@ -330,6 +330,7 @@ Partial Public Class XMLFile
                                         Dim metaData As Byte()
                                         metaData = inkData.Save(PersistenceFormat.Gif)
                                         ms.Write(metaData, 0, metaData.Length)
+                                        ms.Position = 0
                                         Dim inkBmp As Bitmap = TryCast(Image.FromStream(ms), Bitmap)
                                         ms.Close()
                                         ms.Dispose()

@@ -480,6 +480,7 @@ Partial Public Class XMLFile
                   Dim memstr As New MemoryStream()
                   Dim v_ink() As Byte = inkObj.Save(Microsoft.Ink.PersistenceFormat.Gif)
                   memstr.Write(v_ink, 0, v_ink.Length)
+                  memstr.Position = 0
                   Dim tmp_bmp As Bitmap = TryCast(Image.FromStream(memstr), Bitmap)
                   memstr.Close()
                   memstr.Dispose()
