@@ -62,6 +62,8 @@ Public Class Report
     ''' Each change rebuilds from the full collection, so filters never stack.
     ''' </summary>
     Private Sub comboBoxFilter_SelectedIndexChanged(sender As Object, e As EventArgs) Handles comboBoxFilter.SelectedIndexChanged
+        button2.Enabled = False
+        button1.Enabled = True
         makeReport(1)
     End Sub
 
