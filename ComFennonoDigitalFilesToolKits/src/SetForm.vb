@@ -33,6 +33,11 @@ Public Class SetForm
         InitDdl()
     End Sub
     Private Sub btSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSave.Click
+        If doc.DocumentElement Is Nothing Then
+            ShowWarnMsg("無法儲存-請確認設定檔是否存在" & vbCrLf & Application.StartupPath & "\ddlSet.xml")
+            Me.Close()
+            Exit Sub
+        End If
         doc.Save(Application.StartupPath & "\ddlSet.xml")
         Me.Close()
     End Sub
