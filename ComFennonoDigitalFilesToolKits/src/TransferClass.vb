@@ -74,16 +74,18 @@ Public Class TransferClass
         'Set the validation event handler
         AddHandler validator.ValidationEventHandler, AddressOf ValidationHandler
 
-        'Read XML data
-        While validator.Read()
-        End While
+        Try
+            'Read XML data
+            While validator.Read()
+            End While
+        Finally
+            ' Close the reader.
+            validator.Close()
+            r.Close()
 
-        ' Close the reader.
-        validator.Close()
-        r.Close()
-
-        ' Delete File
-        IO.File.Delete(strFileName)
+            ' Delete File
+            IO.File.Delete(strFileName)
+        End Try
 
         ' The lists were cleared before this check, so this count holds only DTD errors here.
         If arrNotPassItems.Count = 0 Then
