@@ -10,6 +10,7 @@ Public Class VerifyEnveLib
         frmDetailScreen.writeLog("", objXML)
 
         Dim RetValue As New RET_VERIFY
+        RetValue.RtnBool = True
 
         RetValue.bPassVerify = objXML.xMLFile驗證結果 = Entity.EnumModule.XMLFile驗證結果.通過
 
@@ -93,15 +94,16 @@ Public Class VerifyEnveLib
         '製作錯誤
         If objXML.DI錯誤集合.Count > 0 Then
             For Each kvp As KeyValuePair(Of String, DIChecker.DICheckResult) In objXML.DI錯誤集合
-                arrList.Add("文書本文檔錯誤")
                 If kvp.Value.SchemaErrs.Count > 0 Then
                     For j As Integer = 0 To kvp.Value.SchemaErrs.Count - 1
+                        arrList.Add("文書本文檔錯誤")
                         arrMSGList.Add(kvp.Value.SchemaErrs(j).Message)
                     Next
                 End If
 
                 If kvp.Value.Errs.Count > 0 Then
                     For j As Integer = 0 To kvp.Value.Errs.Count - 1
+                        arrList.Add("文書本文檔錯誤")
                         arrMSGList.Add(kvp.Value.Errs(j))
                     Next
                 End If
