@@ -38,7 +38,7 @@ Partial Public Class frmDetailScreen
     Private Sub createXMLPathList()
         ' For example, "C:\out\" becomes "C:\out\待鑑定電子檔案封裝檔路徑清冊" plus the GetNowDateTime(2) text
         ' plus ".xml".
-        Dim targetFile As String = txXMLPathList.Text.Trim("\") + "\" + "待鑑定電子檔案封裝檔路徑清冊" + GetNowDateTime(2) + ".xml"
+        Dim targetFile As String = txXMLPathList.Text.TrimEnd("\") + "\" + "待鑑定電子檔案封裝檔路徑清冊" + GetNowDateTime(2) + ".xml"
         If My.Application.CommandLineArgs.Count > 0 Then
             If My.Application.CommandLineArgs(0) = "2AB" Then '強制檢查
                 txInXMLPath.Text = targetFile
