@@ -554,8 +554,8 @@ Partial Public Class frmDetailScreen
         pnlSubMenu3_4Content.Visible = False
         PictureBox1.Image = My.Resources.banner_01
         Menu1_Init()
-        ' The path of the currently selected grid row is taken from SamplingDT by that index.
-        txtCheckXMLPath.Text = SamplingDT.Rows(dgSample.CurrentRowIndex)("FilePath")
+        ' The path of the currently selected grid row is taken from SamplingDT's default view by that index.
+        txtCheckXMLPath.Text = SamplingDT.DefaultView(dgSample.CurrentRowIndex)("FilePath")
 
         checkFile(txtCheckXMLPath.Text)
 
@@ -564,8 +564,8 @@ Partial Public Class frmDetailScreen
 #Region "建立鑑定報告"
     Private Function btCreateReportProc(ByVal outPath As String) As Boolean
 
-        ' Backslashes are trimmed from both ends: "D:\out\" becomes "D:\out".
-        Return GetHtmlDate(outPath.Trim(New Char() {"\"c}))
+        ' Trailing backslashes are trimmed: "D:\out\" becomes "D:\out".
+        Return GetHtmlDate(outPath.TrimEnd(New Char() {"\"c}))
 
     End Function
 
