@@ -23,7 +23,7 @@ Partial Class frmDetailScreen
         Me.Label114.ForeColor = System.Drawing.Color.Black
         Me.Label114.Location = New System.Drawing.Point(28, 104)
         Me.Label114.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
-        Me.Label114.Name = "Label113"
+        Me.Label114.Name = "Label114"
         Me.Label114.Size = New System.Drawing.Size(78, 18)
         Me.Label114.TabIndex = 9
         Me.Label114.Text = "解密後檔案存放路徑"
