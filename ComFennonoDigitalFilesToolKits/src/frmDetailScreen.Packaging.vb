@@ -243,7 +243,7 @@ Partial Public Class frmDetailScreen
                 MetaData.MappingResult = UserDefined_MappingResult
             End If
 
-            If File.Exists(Application.StartupPath & "\" & My.Settings.DTDSchemaFile) Then
+            If File.Exists(Application.StartupPath & "\" & My.Settings("DTDSchemaFile_99")) Then
                 ' All work runs on the UI thread. DoEvents and panelMessage.Update let the new
                 ' step text paint before the next long call blocks.
                 Windows.Forms.Application.DoEvents()
@@ -262,7 +262,7 @@ Partial Public Class frmDetailScreen
 
             Else
                 Me.Cursor = Cursors.Default
-                ShowInfoMsg(My.Settings.DTDSchemaFile & "檔案不存在，無法進行封裝！")
+                ShowInfoMsg(My.Settings("DTDSchemaFile_99") & "檔案不存在，無法進行封裝！")
 
                 Exit Sub
             End If
@@ -557,6 +557,7 @@ Partial Public Class frmDetailScreen
                         End If
 
                         '+++++++++檢查XML檔案內 案卷必須要有的欄位+++++++++++++++++++++++++++++++++++++++++++++++
+                        If validator.Success Then
                         Dim MetaDataDoc As System.Xml.XmlDocument = New System.Xml.XmlDocument()
                         ' With no resolver, Load does not fetch external DTDs or entities that the
                         ' file references.
@@ -569,6 +570,7 @@ Partial Public Class frmDetailScreen
                             For i As Integer = 0 To requestNullCol.Count - 1
                                 state = state & requestNullCol(i) & "欄位未輸入" & vbLf
                             Next
+                        End If
                         End If
                     End If
                 End If
@@ -591,6 +593,7 @@ Partial Public Class frmDetailScreen
                         End If
 
                         '+++++++++檢查XML檔案內 案件必須要有的欄位+++++++++++++++++++++++++++++++++++++++++++++++
+                        If validator.Success Then
                         Dim MetaDataDoc As System.Xml.XmlDocument = New System.Xml.XmlDocument()
                         MetaDataDoc.XmlResolver = Nothing
                         MetaDataDoc.Load(strMetaDataDocPath)
@@ -600,6 +603,7 @@ Partial Public Class frmDetailScreen
                             For i As Integer = 0 To requestNullCol.Count - 1
                                 state = state & requestNullCol(i) & "欄位未輸入" & vbLf
                             Next
+                        End If
                         End If
 
                     End If
