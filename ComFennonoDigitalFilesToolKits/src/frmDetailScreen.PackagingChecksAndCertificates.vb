@@ -52,12 +52,10 @@ Partial Public Class frmDetailScreen
                 Dim caseNode As XmlNodeList = xd.SelectNodes("//案卷")
                 Try
                     For i As Integer = 0 To caseNode.Count - 1
-                        ' A 案卷 missing 年度號, 分類號 or 案次號 makes InnerText throw. The Try at the top
-                        ' then ends the scan of every remaining 案卷 and returns only what was found
-                        ' so far.
-                        tempBoxName = caseNode.Item(i).SelectSingleNode(".//年度號").InnerText
-                        tempFolderName = caseNode.Item(i).SelectSingleNode(".//分類號").InnerText
-                        tempCaseName = caseNode.Item(i).SelectSingleNode(".//案次號").InnerText
+                        ' A 案卷 missing 年度號, 分類號 or 案次號 leaves that part of its code empty.
+                        tempBoxName = GetNumberFieldText(caseNode.Item(i), "年度號")
+                        tempFolderName = GetNumberFieldText(caseNode.Item(i), "分類號")
+                        tempCaseName = GetNumberFieldText(caseNode.Item(i), "案次號")
                         ' Example: 年度號 110, 分類號 A1 and 案次號 3 give "110=A1=3".
                         caseCode = tempBoxName + "=" + tempFolderName + "=" + tempCaseName
                         For j As Integer = 0 To canNullFielName.Count - 1
@@ -110,9 +108,9 @@ Partial Public Class frmDetailScreen
                         Dim reqNodeList As XmlNodeList = caseNode.Item(i).SelectNodes(".//案件資訊 | .//案件")
                         For j As Integer = 0 To reqNodeList.Count - 1
                             ' The first three numbers come from the enclosing 案卷. A missing 卷次號 or
-                            ' 目次號 throws and ends the whole 案卷 scan, not just this item.
-                            tempVolumeNumber = reqNodeList.Item(j).SelectSingleNode(".//卷次號").InnerText
-                            tempObjectNumber = reqNodeList.Item(j).SelectSingleNode(".//目次號").InnerText
+                            ' 目次號 leaves that part of the code empty.
+                            tempVolumeNumber = GetNumberFieldText(reqNodeList.Item(j), "卷次號")
+                            tempObjectNumber = GetNumberFieldText(reqNodeList.Item(j), "目次號")
                             ' Example: "110=A1=3" plus 卷次號 1 and 目次號 5 gives "110=A1=3=1=5".
                             caseCode = tempBoxName + "=" + tempFolderName + "=" + tempCaseName + "=" + tempVolumeNumber + "=" + tempObjectNumber
                             For k As Integer = 0 To canHaveNullMeta.Count - 1
@@ -162,15 +160,15 @@ Partial Public Class frmDetailScreen
                 End Try
             Else
                 Try
-                    ' Each 案件 must hold all five numbers itself. If one is missing, the outer
-                    ' Catch ends the scan of all remaining 案件.
+                    ' Each 案件 holds all five numbers itself. A missing one leaves that part of
+                    ' its code empty.
                     Dim caseNode As XmlNodeList = xd.SelectNodes("//案件")
                     For i As Integer = 0 To caseNode.Count - 1
-                        tempBoxName = caseNode.Item(i).SelectSingleNode(".//年度號").InnerText
-                        tempFolderName = caseNode.Item(i).SelectSingleNode(".//分類號").InnerText
-                        tempCaseName = caseNode.Item(i).SelectSingleNode(".//案次號").InnerText
-                        tempVolumeNumber = caseNode.Item(i).SelectSingleNode(".//卷次號").InnerText
-                        tempObjectNumber = caseNode.Item(i).SelectSingleNode(".//目次號").InnerText
+                        tempBoxName = GetNumberFieldText(caseNode.Item(i), "年度號")
+                        tempFolderName = GetNumberFieldText(caseNode.Item(i), "分類號")
+                        tempCaseName = GetNumberFieldText(caseNode.Item(i), "案次號")
+                        tempVolumeNumber = GetNumberFieldText(caseNode.Item(i), "卷次號")
+                        tempObjectNumber = GetNumberFieldText(caseNode.Item(i), "目次號")
                         caseCode = tempBoxName + "=" + tempFolderName + "=" + tempCaseName + "=" + tempVolumeNumber + "=" + tempObjectNumber
                         For k As Integer = 0 To canHaveNullMeta.Count - 1
                             ' 執行 Xpath，在密等注意前後的空白，命名可以跑回圈改
@@ -214,6 +212,12 @@ Partial Public Class frmDetailScreen
         Return lstValues
     End Function
 
+    Private Function GetNumberFieldText(parent As XmlNode, name As String) As String
+        Dim n As XmlNode = parent.SelectSingleNode(".//" + name)
+        If n Is Nothing Then Return ""
+        Return n.InnerText
+    End Function
+
     ''' <summary>
     ''' Maps the first field of each line to the second, reading the file in the system ANSI code
     ''' page. The first line only sets the expected field count and is never stored. A missing file
@@ -226,7 +230,9 @@ Partial Public Class frmDetailScreen
             Using reader As New StreamReader(argFilePath, System.Text.Encoding.Default)
 
                 ' 逐行讀取
-                Dim fieldNumber As Integer = reader.ReadLine.Split(",").Length '第一行作為參照長度
+                Dim firstLine As String = reader.ReadLine()
+                If firstLine Is Nothing Then Return lstData
+                Dim fieldNumber As Integer = firstLine.Split(",").Length '第一行作為參照長度
                 While (reader.Peek() >= 0)
                     Try
                         Dim data() As String = reader.ReadLine().Split(",")
@@ -282,21 +288,25 @@ Partial Public Class frmDetailScreen
                 ' without the file.
                 If File.Exists(Application.StartupPath + "\DTDS\" + My.Settings.Att4DTDFile) Then
                     '如果原檔案存在，則先刪除複製的檔案，之後再複製。因為複製的檔案是唯讀檔，沒辦法直接複製並覆蓋
+                    If File.Exists(strDigitFileFlderPath & "\" & My.Settings.Att4DTDFile) Then File.SetAttributes(strDigitFileFlderPath & "\" & My.Settings.Att4DTDFile, FileAttributes.Normal)
                     File.Delete(strDigitFileFlderPath & "\" & My.Settings.Att4DTDFile)
                     File.Copy(Application.StartupPath + "\DTDS\" + My.Settings.Att4DTDFile, strDigitFileFlderPath & "\" & My.Settings.Att4DTDFile)
                 End If
                 If File.Exists(Application.StartupPath + "\DTDS\" + My.Settings.FileBasicTagFile) Then
                     '如果原檔案存在，則先刪除複製的檔案，之後再複製。因為複製的檔案是唯讀檔，沒辦法直接複製並覆蓋
+                    If File.Exists(strDigitFileFlderPath & "\" & My.Settings.FileBasicTagFile) Then File.SetAttributes(strDigitFileFlderPath & "\" & My.Settings.FileBasicTagFile, FileAttributes.Normal)
                     File.Delete(strDigitFileFlderPath & "\" & My.Settings.FileBasicTagFile)
                     File.Copy(Application.StartupPath + "\DTDS\" + My.Settings.FileBasicTagFile, strDigitFileFlderPath & "\" & My.Settings.FileBasicTagFile)
                 End If
                 If File.Exists(Application.StartupPath + "\DTDS\" + My.Settings.FileInternalTagFile) Then
                     '如果原檔案存在，則先刪除複製的檔案，之後再複製。因為複製的檔案是唯讀檔，沒辦法直接複製並覆蓋
+                    If File.Exists(strDigitFileFlderPath & "\" & My.Settings.FileInternalTagFile) Then File.SetAttributes(strDigitFileFlderPath & "\" & My.Settings.FileInternalTagFile, FileAttributes.Normal)
                     File.Delete(strDigitFileFlderPath & "\" & My.Settings.FileInternalTagFile)
                     File.Copy(Application.StartupPath + "\DTDS\" + My.Settings.FileInternalTagFile, strDigitFileFlderPath & "\" & My.Settings.FileInternalTagFile)
                 End If
                 If File.Exists(Application.StartupPath + "\DTDS\" + My.Settings.FileTransferTagFile) Then
                     '如果原檔案存在，則先刪除複製的檔案，之後再複製。因為複製的檔案是唯讀檔，沒辦法直接複製並覆蓋
+                    If File.Exists(strDigitFileFlderPath & "\" & My.Settings.FileTransferTagFile) Then File.SetAttributes(strDigitFileFlderPath & "\" & My.Settings.FileTransferTagFile, FileAttributes.Normal)
                     File.Delete(strDigitFileFlderPath & "\" & My.Settings.FileTransferTagFile)
                     File.Copy(Application.StartupPath + "\DTDS\" + My.Settings.FileTransferTagFile, strDigitFileFlderPath & "\" & My.Settings.FileTransferTagFile)
                 End If
