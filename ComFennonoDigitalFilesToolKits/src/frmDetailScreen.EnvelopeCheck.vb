@@ -241,10 +241,12 @@ Partial Public Class frmDetailScreen
             ' Attached only for the duration of the directory scan and removed afterwards, so the
             ' label keeps the focus while the scan runs.
             AddHandler labelMessage1.LostFocus, AddressOf Me.labelMessage_LostFocus
+            Try
             buttonBreak.Visible = True
             ' Reset before every scan because checkMediaXML only adds keys. Hashtable.Add throws
             ' on a duplicate key.
             XMLFile.mediaEnveFiles = New Hashtable
+            _break = False
             Me.checkMediaXML(txtCheckXMLPath.Text) '檢查加密檔案
             ' checkMediaXML sets _break to stop its own recursion once it finds an envelope. It
             ' must be cleared here, or checkDirectory would stop after its first file.
@@ -253,11 +255,13 @@ Partial Public Class frmDetailScreen
                 MessageBox.Show("可至工具箱進行解密後執行檢測")
             End If
             Me.checkDirectory(txtCheckXMLPath.Text, treeViewFiles.Nodes)
+            Finally
             _break = False
             RemoveHandler labelMessage1.LostFocus, AddressOf Me.labelMessage_LostFocus
             panelMessage.Visible = False
             lblCount.Visible = False
             lblCountLabel.Visible = False
+            End Try
             ' Selects the deepest node along the first-child chain of the first root.
             If treeViewFiles.Nodes.Count > 0 Then
                 Dim nextNode As System.Windows.Forms.TreeNode = treeViewFiles.Nodes(0)
@@ -485,7 +489,7 @@ Partial Public Class frmDetailScreen
         End If
         Dim oHashAlgorithm As HashAlgorithm = HashAlgorithm.Create("SHA1")
         Using oHashAlgorithm
-            Using objFileStream As Stream = New FileStream(CAXML, FileMode.Open)
+            Using objFileStream As Stream = New FileStream(CAXML, FileMode.Open, FileAccess.Read, FileShare.Read)
                 Dim oArrayBytes() As Byte = oHashAlgorithm.ComputeHash(objFileStream)
                 Dim oStringBuilder As New StringBuilder(oArrayBytes.Length)
 
@@ -495,8 +499,8 @@ Partial Public Class frmDetailScreen
                 ' Writes the hash in the same uppercase-hex form, with no newline, that
                 ' btnCheckXML compares against. The hash is taken from the chosen file before it
                 ' is copied, so both files describe the same content.
-                My.Computer.FileSystem.WriteAllText(System.AppDomain.CurrentDomain.BaseDirectory + "\Datas\CA_Hash.txt", oStringBuilder.ToString(), False)
                 My.Computer.FileSystem.CopyFile(txtCAPath.Text, System.AppDomain.CurrentDomain.BaseDirectory + "\Datas\CAWhiteList.xml", True)
+                My.Computer.FileSystem.WriteAllText(System.AppDomain.CurrentDomain.BaseDirectory + "\Datas\CA_Hash.txt", oStringBuilder.ToString(), False)
             End Using
         End Using
         ShowWarnMsg("更新成功")
@@ -529,12 +533,12 @@ Partial Public Class frmDetailScreen
         '====== 1. 載入 XML ======
         Dim doc As New XmlDocument()
         doc.XmlResolver = Nothing
-        ' A missing or malformed media file throws here, before the Try.
-        doc.Load(filePath)
         Dim cert As X509Certificate2 = Nothing
         Dim transferCert As X509Certificate2 = Nothing
 
         Try
+            ' A missing or malformed media file throws here and is reported by the general Catch.
+            doc.Load(filePath)
             ' The first CipherValue in the document is taken as the encrypted symmetric key. A
             ' missing node throws and is reported by the general Catch.
             Dim encryptedNode = doc.DocumentElement.SelectSingleNode("//CipherValue")
@@ -624,6 +628,9 @@ Partial Public Class frmDetailScreen
                                 FileIO.SearchOption.SearchAllSubDirectories)
 
             For Each filepath2 In allFiles
+                If _break = True Then
+                    Exit For
+                End If
                 ' Every file below the top level is decrypted, whether or not a Reference lists
                 ' it.
                 If Not firstLevelFiles.Contains(filepath2) Then
@@ -645,7 +652,7 @@ Partial Public Class frmDetailScreen
                     End If
                 End If
             Next
-            ShowWarnMsg("解密成功")
+            If Not _break Then ShowWarnMsg("解密成功")
         Catch ex As CryptographicException
             ShowWarnMsg("解密失敗（密碼學錯誤）：" & ex.Message & "。可能是PIN碼錯誤或憑證問題。")
         Catch ex As Exception

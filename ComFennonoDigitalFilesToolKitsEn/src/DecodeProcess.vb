@@ -9,8 +9,8 @@ Public Class DecodeProcess
         Dim myCipherValue As Byte() = Nothing
         Dim myDoc As New System.Xml.XmlDocument
         myDoc.XmlResolver = Nothing
-        myDoc.Load(mediaFile)
         Try
+            myDoc.Load(mediaFile)
             Dim cipherValueNode As System.Xml.XmlNode = myDoc.DocumentElement.SelectSingleNode("//CipherValue")
             Dim certNode As System.Xml.XmlNode = myDoc.DocumentElement.SelectSingleNode("//EncryptedKey/KeyInfo/X509Data/X509Certificate")
             myCipherValue = Convert.FromBase64String(cipherValueNode.InnerText)
