@@ -27,8 +27,8 @@ Partial Class frmDetailScreen
             Return False
         End If
         For Each ext As X509Extension In cert.Extensions
-            If TypeOf ext Is X509KeyUsageExtension AndAlso (DirectCast(ext, X509KeyUsageExtension).KeyUsages And X509KeyUsageFlags.KeyEncipherment) = X509KeyUsageFlags.KeyEncipherment Then
-                Return True
+            If TypeOf ext Is X509KeyUsageExtension Then
+                Return (DirectCast(ext, X509KeyUsageExtension).KeyUsages And X509KeyUsageFlags.KeyEncipherment) = X509KeyUsageFlags.KeyEncipherment
             End If
         Next
         Return True
