@@ -79,12 +79,14 @@ Partial Public Class frmDetailScreen
     Private Sub buttonPageFit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonPageFit.Click
         ' _currRatio is a zoom percent that fits the page height with a 10-pixel margin. For
         ' example, a viewer 810 high and an image 1600 high give (800 * 100) / 1600 = 50.
+        If _currImage Is Nothing Then Exit Sub
         _currRatio = CInt(((picViewer.Height - 10) * 100) / _currImage.Height)
         Me.showThumbnailImage()
     End Sub
 
     Private Sub buttonPageHalf_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonPageHalf.Click
         ' This uses twice the fit factor, so the same 810 and 1600 give 100.
+        If _currImage Is Nothing Then Exit Sub
         _currRatio = CInt(((picViewer.Height - 10) * 200) / _currImage.Height)
         Me.showThumbnailImage()
     End Sub
