@@ -162,6 +162,30 @@ Public Class BrowseTests
     End Sub
 
     ''' <summary>
+    ''' A step with a second 異動資訊 holding more comments than the first lists each signer's own
+    ''' comments; a pasted scan note whose file is named by 原始檔序號 is placed on its page.
+    ''' </summary>
+    <Fact>
+    Public Sub LaterSignerCommentsAndPastedScanNote()
+        NewSetup()
+        Dim package As String = NewPackage()
+        IO.File.WriteAllText(package, IO.File.ReadAllText(package).
+            Replace("<簽核意見>擬准</簽核意見></異動資訊>", "<簽核意見>擬准</簽核意見></異動資訊><異動資訊><簽核人員><姓名>張三</姓名></簽核人員><簽章時間>11303051110</簽章時間><簽核意見>同意</簽核意見><簽核意見>請核示</簽核意見></異動資訊>").
+            Replace("<簽核資訊><簽核文件夾><文稿 原始檔序號=""1""", "<簽核物件 物件識別碼=""PG1"" 頁面顯示=""Y""><物件類型>貼式掃描意見</物件類型><檔案序號>3</檔案序號><位置 X=""40"" Y=""40""/></簽核物件><簽核資訊><簽核文件夾><文稿 原始檔序號=""1"""))
+        Using f As New Com.Fennono.DigitalFilesToolKits.frmDetailScreen
+            Dim step1 As TreeNode = Browse(f, package).Nodes(0)
+            SelectNode(f, step1)
+            SelectNode(f, Child(step1, "簽核意見"))
+            Dim rows As DataTable = CType(CType(Member(f, "DataGridView1"), DataGridView).DataSource, DataTable)
+            Assert.Equal({"擬准", "同意", "請核示"}, rows.Rows.Cast(Of DataRow).Select(Function(r) r("簽核意見").ToString).ToArray)
+
+            Dim doc As ImageTreeNode = CType(Child(step1, "文稿"), ImageTreeNode)
+            doc.xmlFile.makeImage(doc, 1).Dispose()
+            Assert.Equal(1, doc.貼式物件集合.OfType(Of 貼式影像).Count)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' After a page file the document's own pages turn (not the page file's), and after a document's
     ''' second page a one-page file has no previous page. 列印 on page 2 of a TIF page file draws that
     ''' page (its "2" at 200,365) at its size.

@@ -21,4 +21,18 @@ Public Class CommonDBTests
         Assert.True(CommonDB.ObjectDelete("OrgID=1", "Orgs"))
         Assert.Equal(0, CommonDB.Select("*", "", "Orgs").Rows.Count)
     End Sub
+
+    ''' <summary>A condition of three characters filters select, update and delete as a longer one does.</summary>
+    <Fact>
+    Public Sub ShortConditionsTouchOnlyTheirRow()
+        UseNewDatabase()
+        Assert.True(CommonDB.ExecuteModifyQuery("CREATE TABLE T (a INTEGER, b TEXT)"))
+        Assert.True(CommonDB.ObjectInsert("a=1,b='x'", "T"))
+        Assert.True(CommonDB.ObjectInsert("a=2,b='x'", "T"))
+        Assert.True(CommonDB.ObjectUpdate("b='y'", "a=1", "T"))
+        Assert.Equal(1, CommonDB.Select("*", "a=1", "T").Rows.Count)
+        Assert.Equal("x", CommonDB.Select("b", "a=2", "T").Rows(0)("b").ToString)
+        Assert.True(CommonDB.ObjectDelete("a=1", "T"))
+        Assert.Equal(1, CommonDB.Select("*", "", "T").Rows.Count)
+    End Sub
 End Class

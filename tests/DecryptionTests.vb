@@ -65,10 +65,21 @@ Public Class DecryptionTests
             Dim decPath As String = Path.Combine(root, "dec")
             Directory.CreateDirectory(decPath)
 
-            RunMenuDecrypt(media, decPath, True)
+            Dim messages As List(Of String) = RunMenuDecrypt(media, decPath, True)
             Dim docDir As String = Path.Combine(decPath, Path.GetFileName(Path.GetDirectoryName(media)), "A123456789", "113=01=1", "113=01=1=1=1", "DOC1")
             Assert.True(Not Directory.Exists(docDir) OrElse Directory.GetFiles(docDir).Length < 3)
+            Assert.DoesNotContain("解密成功", messages)
         End Using
+    End Sub
+
+    ''' <summary>A media file that does not exist is reported as a failed decryption by the menu and the library.</summary>
+    <Fact>
+    Public Sub MissingMediaFileIsReportedByMenuAndLibrary()
+        Dim root As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(root)
+        Dim media As String = Path.Combine(root, "missing.xml")
+        Assert.StartsWith("解密失敗：", RunMenuDecrypt(media, root, False).Single)
+        Assert.StartsWith("解密失敗，原因：", New DecodeProcess().ExeDecode(media, root))
     End Sub
 
     ''' <summary>

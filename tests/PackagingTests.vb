@@ -294,6 +294,35 @@ Public Class PackagingTests
         Assert.Contains("'不一致'", File.ReadAllText(Path.Combine(work, "bad_doc.csv")))
     End Sub
 
+    ''' <summary>
+    ''' The metadata readers behind packaging: a document whose case is not in the case file gets a
+    ''' built case with 主題 無, not another case's; an 附表三 row's one 附件紀錄 is one attachment row.
+    ''' </summary>
+    <Fact>
+    Public Sub MetaDataReadersBuildMissingCaseAndCountAttachments()
+        Dim digit As String = Images(DocNo1, Nothing)
+        Dim doc3 As String = Doc2.Replace("<案次號>001</案次號>", "<案次號>002</案次號>")
+        Dim separate = ReadSeparate(NewFile("case.xml", CaseXml), NewFile("doc.xml", "<ROWSET>" & Doc1 & doc3 & "</ROWSET>"), digit)
+        Assert.Equal("無", separate.Item2.Tables("附件七_案卷").Select("案次號='002'").Single()("主題"))
+
+        Dim att3 As New MetaDataProcess("A000000000", "測試機關", "", MetaDataFileFormat.XML格式, MetaDataDTDFormat.Att3, DigitFileFolderMappingRule.使用案件編號, digit, "1", "", "")
+        att3.Log = New WriteLogFile(work)
+        Assert.True(att3.CreateDtdDS(Path.Combine(ProgramRunner.BuildFolder, "99niangDTD.xsd")))
+        Assert.True(att3.ReadXmlMetaDataToDS1(NewFile("att3.xml", "<?xml version=""1.0"" encoding=""utf-8""?><ROWSET><ROW><年度號>113</年度號><分類號>0101</分類號><案次號>001</案次號><卷次號>001</卷次號><目次號>001</目次號><案名>測試</案名><數量>2</數量>" &
+            "<附件紀錄><附件名稱>附件1</附件名稱><附件數量>1</附件數量></附件紀錄></ROW></ROWSET>"), ""))
+        Assert.Equal(1, att3.GetMetaDataDS.Tables("案件附件檔案").Rows.Count)
+    End Sub
+
+    ''' <summary>The metadata file check before packaging: a file that is not well-formed fails, and the next well-formed one passes.</summary>
+    <Fact>
+    Public Sub MetaDataValidatorFailsMalformedFileOnly()
+        Dim validator As New XmlValidator
+        validator.Validate(NewFile("bad.xml", "<ROWSET><案卷>"), ValidationType.None)
+        Assert.False(validator.Success)
+        validator.Validate(NewFile("case.xml", CaseXml), ValidationType.None)
+        Assert.True(validator.Success)
+    End Sub
+
     ''' <summary>The library steps of StartEnvelop, with the values the form passes.</summary>
     Private Function ReadSeparate(caseFile As String, docFile As String, digit As String) As Tuple(Of MetaDataProcess, DataSet)
         Dim md As New MetaDataProcess("A000000000", "測試機關", "", MetaDataFileFormat.XML格式, MetaDataDTDFormat.清冊2份, DigitFileFolderMappingRule.使用案件編號, digit, "1", "", "")
