@@ -301,12 +301,7 @@ Partial Public Class XMLFile
                                     Continue For
                                 End If
                                 Dim img As Bitmap = Nothing
-                                Dim fName = ""
-                                If objectNode.SelectSingleNode("//電子檔案資訊[@原始檔序號]") IsNot Nothing Then
-                                    fName = filePath & "\" & objectNode.SelectSingleNode(".//電子檔案資訊[@原始檔序號=""" & fsNode.InnerText & """]/檔案名稱").InnerText
-                                Else
-                                    fName = filePath & "\" & objectNode.SelectSingleNode(".//電子檔案資訊[@序號=""" & fsNode.InnerText & """]/檔案名稱").InnerText
-                                End If
+                                Dim fName = filePath & "\" & objectFileName(objectNode, fsNode.InnerText)
 
                                 If File.Exists(fName) Then
                                     If Path.GetExtension(fName).ToUpper.Equals(".ISF") Then
@@ -436,12 +431,7 @@ Partial Public Class XMLFile
                             Case "貼式數位墨水", "貼式掃描意見"
                                 Dim fsNode = objList.Item(objIndex).SelectSingleNode(".//檔案序號")
                                 If fsNode IsNot Nothing Then
-                                    Dim fName = ""
-                                    If objectNode.SelectSingleNode("//電子檔案資訊[@原始檔序號]") IsNot Nothing Then
-                                        fName = filePath & "\" & objectNode.SelectSingleNode(".//電子檔案資訊[@原始檔序號=""" & fsNode.InnerText & """]/檔案名稱").InnerText
-                                    Else
-                                        fName = filePath & "\" & objectNode.SelectSingleNode(".//電子檔案資訊[@序號=""" & fsNode.InnerText & """]/檔案名稱").InnerText
-                                    End If
+                                    Dim fName = filePath & "\" & objectFileName(objectNode, fsNode.InnerText)
                                     If File.Exists(fName) Then
                                         Dim X As Integer = 0
                                         Dim Y As Integer = 0

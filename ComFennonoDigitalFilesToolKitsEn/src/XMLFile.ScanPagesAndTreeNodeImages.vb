@@ -72,6 +72,17 @@ Partial Public Class XMLFile
   End Function
 
   ''' <summary>
+  ''' The 檔案名稱 of the 電子檔案資訊 that an object's 檔案序號 names: matched on 原始檔序號 when the
+  ''' document uses that attribute, else on 序號. A missing entry throws.
+  ''' </summary>
+  Private Function objectFileName(ByVal node As XmlNode, ByVal fileSeq As String) As String
+    If node.SelectSingleNode("//電子檔案資訊[@原始檔序號]") IsNot Nothing Then
+      Return node.SelectSingleNode(".//電子檔案資訊[@原始檔序號=""" & fileSeq & """]/檔案名稱").InnerText
+    End If
+    Return node.SelectSingleNode(".//電子檔案資訊[@序號=""" & fileSeq & """]/檔案名稱").InnerText
+  End Function
+
+  ''' <summary>
   ''' pageNumber is zero-based and counts frames in the image's first frame dimension. On failure
   ''' the stream is closed and the exception rethrown.
   ''' </summary>
@@ -441,13 +452,7 @@ Partial Public Class XMLFile
                 Dim objfileSEQ As XmlNode = objnl(i_object).SelectSingleNode(".//檔案序號")
                 If objfileSEQ Is Nothing Then Continue For
                 Dim markPicture As Bitmap = Nothing
-                Dim markPicturePath As String = ""
-                If node.SelectSingleNode("//電子檔案資訊[@原始檔序號]") IsNot Nothing Then
-                  markPicturePath = filePath & "\" & node.SelectSingleNode(".//電子檔案資訊[@原始檔序號=""" & objfileSEQ.InnerText & """]/檔案名稱").InnerText
-
-                Else
-                  markPicturePath = filePath & "\" & node.SelectSingleNode(".//電子檔案資訊[@序號=""" & objfileSEQ.InnerText & """]/檔案名稱").InnerText
-                End If
+                Dim markPicturePath As String = filePath & "\" & objectFileName(node, objfileSEQ.InnerText)
 
                 ' A missing or outside mark file is skipped without being recorded. A null
                 ' stream from the provider is recorded.
@@ -591,12 +596,7 @@ Partial Public Class XMLFile
               Case "貼式數位墨水", "貼式掃描意見"
                 Dim fileSEQ_node As XmlNode = objnl(i_object).SelectSingleNode(".//檔案序號")
                 If fileSEQ_node IsNot Nothing Then
-                  Dim paste_img_path As String = ""
-                  If node.SelectSingleNode("//電子檔案資訊[@原始檔序號]") IsNot Nothing Then
-                    paste_img_path = filePath & "\" & node.SelectSingleNode(".//電子檔案資訊[@原始檔序號=""" & fileSEQ_node.InnerText & """]/檔案名稱").InnerText
-                  Else
-                    paste_img_path = filePath & "\" & node.SelectSingleNode(".//電子檔案資訊[@序號=""" & fileSEQ_node.InnerText & """]/檔案名稱").InnerText
-                  End If
+                  Dim paste_img_path As String = filePath & "\" & objectFileName(node, fileSEQ_node.InnerText)
                   If isInsideFolder(filePath, paste_img_path) AndAlso File.Exists(paste_img_path) Then
                     Dim pf_x As Integer = 0
                     Dim pf_y As Integer = 0
