@@ -205,7 +205,7 @@ Public Class AppraisalTests
 
     ''' <summary>
     ''' 系統軟硬體環境: the drop-downs come from ddlSet.xml (the element names SetForm and AddList edit), the values
-    ''' from Environment.ini; the report shows them with each selection's suggestion text. Run as 2B over a path list.
+    ''' from Environment.ini; the report shows them with each selection's suggestion text. Run as 2B over a path list, then over a hidden source folder.
     ''' </summary>
     <Fact>
     Public Sub EnvironmentFromDdlSetAndEnvironmentIniInTheReport()
@@ -229,6 +229,13 @@ Public Class AppraisalTests
         Assert.Equal("1、更新作業系統" & vbCrLf & "2、備份資料庫", Text(doc, "//SPAN[@ID='資料庫伺服機']//SPAN[@itemprop='建議事項']"))
         Assert.StartsWith("此次鑑定報告中清查的封裝檔共有1個，1個正常、0個異常。", Text(doc, "//SPAN[@itemprop='說明文字']"))
         Assert.Contains("App2=IIS 11", File.ReadAllText(Path.Combine(install, "Environment.ini")))
+
+        ' 2B over a source folder with another attribute besides Directory (hidden here) reports it too.
+        Dim hidden As String = Path.Combine(NewFolder("src"), ".more")
+        Envelope(hidden, "1120000002", "112", "0101", "電子影音檔案", "10", False)
+        Dim out2 As String = NewFolder("out")
+        Run(install, "2B", hidden, out2)
+        Assert.StartsWith("此次鑑定報告中清查的封裝檔共有1個", Text(Html(out2, "技術鑑定報告"), "//SPAN[@itemprop='說明文字']"))
     End Sub
 
     ''' <summary>More than five algorithms make a second fileSafe table: it stays in fileSafe, with no empty row. Run as 2AB.</summary>

@@ -242,7 +242,7 @@ Public Class BrowseTests
         End Using
     End Sub
 
-    ''' <summary>1_2: a DI checked against its DTD, previewed as PDF and recorded; a DTD error listed with its line.</summary>
+    ''' <summary>1_2: a DI checked against its DTD, previewed as PDF and recorded; a DTD error listed with its line and no 無錯誤 row recorded.</summary>
     <Fact>
     Public Sub CheckDiPreviewAndDtdError()
         Dim install As String = NewSetup()
@@ -264,6 +264,7 @@ Public Class BrowseTests
             Run(f, "Button6_Click", Nothing, EventArgs.Empty)
             Assert.Contains(";行:4", CType(Member(f, "labelDTDErrorDetailDI"), Label).Text)
             Assert.Equal("<未宣告>x</未宣告>", CType(Member(f, "RichTextBox2"), RichTextBox).SelectedText)
+            Assert.Equal(1, CommonDB.Select("FileName", "", "Files").Rows.Count)
         End Using
     End Sub
 End Class

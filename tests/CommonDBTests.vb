@@ -20,6 +20,8 @@ Public Class CommonDBTests
         Assert.Equal("國家發展委員會", dt.Rows(0)("OrgName").ToString)
         Assert.True(CommonDB.ObjectDelete("OrgID=1", "Orgs"))
         Assert.Equal(0, CommonDB.Select("*", "", "Orgs").Rows.Count)
+        Assert.True(CommonDB.ObjectInsert("OrgID=2,OrgName='檔案,管理=局'", "Orgs"))
+        Assert.Equal("檔案,管理=局", CommonDB.Select("OrgName", "OrgID=2", "Orgs").Rows(0)("OrgName").ToString)
     End Sub
 
     ''' <summary>A condition of three characters filters select, update and delete as a longer one does.</summary>

@@ -148,9 +148,9 @@ Public Class DecryptionTests
         Public ReadOnly CerFile As String = Path.Combine(Folder, "cert.cer")
         Private ReadOnly added As New List(Of String)
 
-        Public Sub New()
+        Public Sub New(Optional key As String = "recipient")
             ' A fixed key (Mono loses the private key of some new ones, README); each certificate has its own subject and serial.
-            ProgramRunner.CopyKey("recipient", Path.Combine(Folder, "key.pem"))
+            ProgramRunner.CopyKey(key, Path.Combine(Folder, "key.pem"))
             Run("openssl", "req -x509 -key key.pem -out cert.pem -days 30 -subj ""/CN=Decryption " & Guid.NewGuid.ToString("N") &
                 """ -addext keyUsage=digitalSignature,keyEncipherment", Folder)
             Run("openssl", "x509 -in cert.pem -outform DER -out cert.cer", Folder)
@@ -222,7 +222,12 @@ Public Class DecryptionTests
         envelop.S_256_Algorithm = "http://www.w3.org/2001/04/xmldsig-more#rsa-sha256"
         Dim panel As New Panel
         panel.Controls.Add(New Label With {.Name = "labelMessage1"})
-        Assert.Empty(WithMessageBoxes(Sub() envelop.ExeEnvelop(panel)))
+        ' Signed, as 執行封裝 signs, with a certificate of CurrentUser\My that has its private key.
+        Using signer As New TestCert("signer")
+            signer.Import()
+            envelop.strCardCert = Convert.ToBase64String(File.ReadAllBytes(signer.CerFile))
+            Assert.Empty(WithMessageBoxes(Sub() envelop.ExeEnvelop(panel)))
+        End Using
         Return Directory.GetFiles(outDir, "MEDIA_ENVE.XML", SearchOption.AllDirectories).Single
     End Function
 

@@ -331,9 +331,11 @@ Public Class EnvelopeCheckTests
             Dim at As Integer = x.IndexOf("<SignatureValue>") + "<SignatureValue>".Length
             File.WriteAllText(badsig, x.Substring(0, at) & If(x(at) = "A"c, "B", "A") & x.Substring(at + 1))
             pki.Envelope(Path.Combine(root, "untrusted"), pki.Stranger)
-            pki.Envelope(Path.Combine(root, "revoked"), pki.Revoked)
+            ' A listed folder with another attribute besides Directory (hidden here) is checked too.
+            Dim hidden As String = Path.Combine(pki.Folder, ".more")
+            pki.Envelope(Path.Combine(hidden, "revoked"), pki.Revoked)
             Dim list As String = Path.Combine(pki.Folder, "list.txt")
-            File.WriteAllText(list, root & vbLf)
+            File.WriteAllText(list, root & vbLf & hidden & vbLf)
             Dim outDir As String = Path.Combine(pki.Folder, "out")
             Directory.CreateDirectory(outDir)
 

@@ -120,9 +120,9 @@ Partial Public Class frmDetailScreen
             labelDTDErrorCountDI.Visible = False
         End If
 
-        ' An empty Report_pdf means the preview succeeded, so a "無錯誤" row is written; a failed
+        ' A "無錯誤" row is written only when the DTD check passed and no preview failed; a failed
         ' preview has already been logged above.
-        If Report_pdf = "" Then
+        If Report_pdf = "" And checkResult.SchemaErrs.Count = 0 Then
             '記錄錯誤
             diFileErrorRecord(filename, Report_pdf)
         End If

@@ -46,10 +46,10 @@ Partial Public Class frmDetailScreen
                             If line.Length > 0 Then
 
                                 Dim mfInfo = New FileInfo(line)
-                                ' Compares the whole attribute value. Only an entry whose
-                                ' attributes equal Directory exactly takes the folder branch;
-                                ' every other entry goes through the file branch.
-                                If mfInfo.Attributes = FileAttributes.Directory Then
+                                ' An entry with the Directory attribute, whatever other
+                                ' attributes it has, takes the folder branch; a file goes through
+                                ' the file branch.
+                                If (mfInfo.Attributes And FileAttributes.Directory) = FileAttributes.Directory Then
                                     ' Paths that do not exist are skipped without a message.
                                     If (pathVeried(line, False)) Then
                                         checkDirectory(line, treeViewFiles.Nodes)
@@ -370,7 +370,7 @@ Partial Public Class frmDetailScreen
                         ' A folder argument selects folder input. A file argument selects
                         ' single-XML input and must end in .XML. The flag then makes pathVeried
                         ' check a folder or a file to match.
-                        If myFileInfo.Attributes = FileAttributes.Directory Then
+                        If Directory.Exists(sPackageFile) Then
                             flag = False
                             ' These boxes are filled even if a later check fails; the form closes
                             ' afterwards in that case.

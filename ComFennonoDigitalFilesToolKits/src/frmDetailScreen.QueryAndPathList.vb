@@ -402,11 +402,11 @@ Partial Public Class frmDetailScreen
                 xmlDocument.DocumentElement.AppendChild(xmlElementFile)
 
             Next
-            ' Any exception while building the log is swallowed, and in that case nothing is saved
-            ' to logFilePath.
+            ' An exception while building or saving the log is shown, and in that case nothing is
+            ' saved to logFilePath.
             xmlDocument.Save(logFilePath)
         Catch ex As Exception
-
+            ShowErrMsg("產生檢測結果時發生異常-" & ex.Message)
         End Try
 
 

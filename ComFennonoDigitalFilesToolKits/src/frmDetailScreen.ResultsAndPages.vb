@@ -380,10 +380,10 @@ Partial Public Class frmDetailScreen
 
             If xmlDi.FirstChild.NodeType = XmlNodeType.XmlDeclaration Then
                 ' The DOCTYPE must come before the root element, so it goes right after the XML
-                ' declaration.
+                ' declaration, or first when there is none.
                 xmlDi.InsertAfter(newnodeDocTypes, xmlDi.FirstChild)
             Else
-                xmlDi.AppendChild(newnodeDocTypes)
+                xmlDi.PrependChild(newnodeDocTypes)
             End If
         Else
             ' An existing DOCTYPE keeps its name and ids, and only its internal subset is

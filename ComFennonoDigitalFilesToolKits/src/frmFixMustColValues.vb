@@ -13,12 +13,9 @@ Public Class frmFixMustColValues
     Private Sub frmFixMustColValues_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         '此程式僅有一般案卷及一般案件兩種表單
         Try
-            ' Clears any row filter set elsewhere so the grids list every error row.
-            dsMetaData.Tables("附件七_案卷_錯誤").DefaultView.RowFilter = ""
-            dsMetaData.Tables("附件七_案件_錯誤").DefaultView.RowFilter = ""
-
-
             If dsMetaData.Tables.Contains("附件七_案卷_錯誤") Then
+                ' Clears any row filter set elsewhere so the grids list every error row.
+                dsMetaData.Tables("附件七_案卷_錯誤").DefaultView.RowFilter = ""
                 dtErrorCase = dsMetaData.Tables("附件七_案卷_錯誤")
             Else
                 dtErrorCase = Nothing
@@ -49,6 +46,7 @@ Public Class frmFixMustColValues
             End If
 
             If dsMetaData.Tables.Contains("附件七_案件_錯誤") Then
+                dsMetaData.Tables("附件七_案件_錯誤").DefaultView.RowFilter = ""
                 dtErrorDoc = dsMetaData.Tables("附件七_案件_錯誤")
             Else
                 dtErrorDoc = Nothing

@@ -139,8 +139,10 @@ Public Class CommonDB
     Public Shared Function ObjectInsert(ByVal DataMemberNameValue As String, ByVal TableName As String) As Boolean
         Dim FieldNames As String = ""
         Dim FieldValues As String = ""
-        For Each strs As String In DataMemberNameValue.Split(","c)
-            Dim tmparr As Array = strs.Split("="c)
+        ' Pairs split at commas outside quotes, and each pair at its first "=", so a quoted value
+        ' may hold both.
+        For Each strs As String In Text.RegularExpressions.Regex.Split(DataMemberNameValue, ",(?=(?:[^']*'[^']*')*[^']*$)")
+            Dim tmparr As Array = strs.Split(New Char() {"="c}, 2)
             FieldNames &= tmparr.GetValue(0).ToString & ","
             FieldValues &= tmparr.GetValue(1).ToString & ","
         Next

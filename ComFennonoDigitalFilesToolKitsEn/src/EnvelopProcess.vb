@@ -346,6 +346,7 @@ Public Class EnvelopProcess
                             End If
                         Loop While bytesRead > 0
                     Catch ex As Exception
+                        Throw
                     Finally
                         m_outcs.Close()
                         m_infile.Close()
@@ -844,7 +845,7 @@ Public Class EnvelopProcess
                 End If
             Loop While bytesRead > 0
         Catch ex As Exception
-
+            Throw
         Finally
             m_outcs.Close()
             m_infile.Close()
@@ -1229,7 +1230,7 @@ Public Class EnvelopProcess
             Dim byt As Byte() = System.Text.Encoding.UTF8.GetBytes(strXML)
 
             If String.IsNullOrEmpty(u_strCardCert) Then
-                Return "尚未設定 u_strCardCert，請先執行測試簽章挑選憑證。"
+                Throw New Exception("尚未設定 u_strCardCert，請先執行測試簽章挑選憑證。")
             End If
 
             ' Decode base64 certificate -> X509Certificate2
@@ -1241,7 +1242,7 @@ Public Class EnvelopProcess
             thumb = thumb.Replace(" ", "").ToUpperInvariant()
 
             If String.IsNullOrEmpty(thumb) Then
-                Return "無法從 u_strCardCert 解析憑證指紋（Thumbprint）。"
+                Throw New Exception("無法從 u_strCardCert 解析憑證指紋（Thumbprint）。")
             End If
 
             Dim foundCert As X509Certificate2 = Nothing
@@ -1267,12 +1268,12 @@ Public Class EnvelopProcess
             End If
 
             If foundCert Is Nothing Then
-                Return "找不到與 u_strCardCert 相同指紋的憑證。請確認卡片仍插入且憑證仍在個人憑證存放區。"
+                Throw New Exception("找不到與 u_strCardCert 相同指紋的憑證。請確認卡片仍插入且憑證仍在個人憑證存放區。")
             End If
 
             ' Ensure private key is accessible
             If Not foundCert.HasPrivateKey Then
-                Return "找到的憑證沒有私鑰，無法簽章。請確認卡片/驅動程式與憑證安裝是否正確。"
+                Throw New Exception("找到的憑證沒有私鑰，無法簽章。請確認卡片/驅動程式與憑證安裝是否正確。")
             End If
 
             ' Preferred approach: use RSACertificateExtensions.GetRSAPrivateKey (works for CNG keys too).
@@ -1303,12 +1304,12 @@ Public Class EnvelopProcess
                     If TypeOf foundCert.PrivateKey Is RSACng Then
                         Using rsaGen As RSA = foundCert.GetRSAPrivateKey()
                             If rsaGen Is Nothing Then
-                                Return "無法取得憑證的 RSA 私鑰。"
+                                Throw New Exception("無法取得憑證的 RSA 私鑰。")
                             End If
                             signature = rsaGen.SignData(byt, If(isSha1, HashAlgorithmName.SHA1, HashAlgorithmName.SHA256), RSASignaturePadding.Pkcs1)
                         End Using
                     Else
-                        Return "無法取得憑證的 RSA 私鑰。"
+                        Throw New Exception("無法取得憑證的 RSA 私鑰。")
                     End If
                 Else
                     rsaCsp.PersistKeyInCsp = False
@@ -1319,11 +1320,11 @@ Public Class EnvelopProcess
             Return Convert.ToBase64String(signature)
         Catch ex As System.Security.Cryptography.CryptographicException
             If ex.Message IsNot Nothing AndAlso ex.Message.StartsWith("指定的演算法") Then
-                Return "指定的演算法無效，1：若作業為Windows XP，請確認是否有安裝 .NET Framework 3.5 SP1。2：請確認HiCOS卡片管理工具是否為最新版本。"
+                Throw New Exception("指定的演算法無效，1：若作業為Windows XP，請確認是否有安裝 .NET Framework 3.5 SP1。2：請確認HiCOS卡片管理工具是否為最新版本。")
             End If
-            Return "簽章失敗：" & ex.Message
+            Throw New Exception("簽章失敗：" & ex.Message)
         Catch ex As Exception
-            Return ex.Message
+            Throw
         End Try
     End Function
     ' Old_GetSignatureValue

@@ -201,6 +201,7 @@ Public Class EncryptedStreamProvider
                     Array.Reverse(encrypted_key)
                     Dim _tmp_key_inv As Byte() = New Byte(127) {}
                     Array.Copy(encrypted_key, _tmp_key_inv, 128)
+                    _key = key.Decrypt(_tmp_key_inv, False)
                 Else
                     Try
                         _key = key.Decrypt(encrypted_key, False)
@@ -261,7 +262,7 @@ Public Class EncryptedStreamProvider
             Else
                 alg = New Security.Cryptography.TripleDESCryptoServiceProvider()
             End If
-            Dim IV As Byte() = New Byte(7) {}
+            Dim IV As Byte() = New Byte(alg.BlockSize \ 8 - 1) {}
             Dim fs As Stream = New FileStream(fileName, FileMode.Open)
             Dim cs As Stream = New Security.Cryptography.CryptoStream(fs, alg.CreateDecryptor(_key, IV), Security.Cryptography.CryptoStreamMode.Read)
             Dim ms As MemoryStream = New MemoryStream()

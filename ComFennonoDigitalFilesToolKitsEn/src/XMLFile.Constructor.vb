@@ -393,6 +393,8 @@ Partial Public Class XMLFile
                         _xmlDocument.Load(xr)
                     Catch ex As System.IO.FileNotFoundException
                         _xMLFile驗證結果 = _xMLFile驗證結果 Or EnumModule.XMLFile驗證結果.其他錯誤
+                    Catch ex As XmlException
+                        _xMLFile驗證結果 = _xMLFile驗證結果 Or EnumModule.XMLFile驗證結果.其他錯誤
                     Finally
                         xr.Close()
                     End Try
