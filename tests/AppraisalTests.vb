@@ -119,6 +119,11 @@ Public Class AppraisalTests
         list.Load(Directory.GetFiles(out, "待鑑定電子檔案封裝檔路徑清冊*.xml").Single)
         Dim paths As String() = list.SelectNodes("/ROWSET/電子檔案封裝檔路徑").Cast(Of XmlNode).Select(Function(n) Path.GetFileName(n.InnerText)).OrderBy(Function(s) s).ToArray
         Assert.Equal({"1120000001.xml", "1120000003.xml", "1130000002.xml", "1130000004.xml"}, paths)
+        ' From the window, 列出清單 on a folder that can't be read reports the error.
+        Using f As New frmDetailScreen
+            Ctl(f, "txXMLPath").Text = Path.Combine(src, "missing")
+            Assert.Equal(1, MenuThreeForm.Invoke(f, "bnlist_Click"))
+        End Using
     End Sub
 
     ''' <summary>年度號=分類號: both parts must match (the last part alone decided).</summary>

@@ -285,9 +285,15 @@ Public Class EnvelopeCheckScreen
         Threading.Thread.Sleep(1000)
     End Sub
 
+    ''' <summary>Sets (+i) or clears (-i) the immutable attribute of Datas\CAWhiteList.xml: set, not even root may open it for writing, as in an install folder the user may only read.</summary>
+    Public Sub WhiteListAttribute(flag As String)
+        Process.Start(New ProcessStartInfo("chattr", flag & " """ & Path.Combine(Install, "Datas", "CAWhiteList.xml") & """") With {.UseShellExecute = False}).WaitForExit()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         [Stop]()
         If Not _xvfb.HasExited Then _xvfb.Kill()
+        WhiteListAttribute("-i")
         Directory.Delete(Install, True)
     End Sub
 End Class
@@ -373,7 +379,7 @@ Public Class EnvelopeCheckTests
     End Sub
 
     ''' <summary>
-    ''' From the window: 執行檢測 on one envelope typed into the path box gives a green (無錯誤) result; the OCSP
+    ''' From the window: 執行檢測 on one envelope typed into the path box, with a white list the user may not write, gives a green (無錯誤) result; the OCSP
     ''' option turned on in 設定, after 電子檔案檢測與瀏覽工具 was opened again, re-checks that file once and shows
     ''' its certificates as 未廢止.
     ''' </summary>
@@ -382,6 +388,8 @@ Public Class EnvelopeCheckTests
         Using pki As New EnvelopeCheckPki, screen As New EnvelopeCheckScreen(pki)
             pki.StartResponder()
             pki.WriteWhiteList(Path.Combine(screen.Install, "Datas"))
+            ' The white list is only read, so the check runs where the user may not write it.
+            screen.WhiteListAttribute("+i")
             Dim good As String = pki.Envelope(Path.Combine(pki.Folder, "good"), pki.Good)
             screen.Start()
             Assert.True(screen.WaitFor("執行檢測", 90))

@@ -698,7 +698,7 @@ Partial Public Class frmDetailScreen
         End If
 
         If msg Then
-            lblSubMenu2_3.Enabled = True
+            lblSubMenu2_3.Enabled = False
             Call SetPdesYearInfo()
             If VerifyDocValidation(EnvelopeDT, VerifyEnveLib) Then
                 lblSubMenu2_3.Enabled = True

@@ -197,7 +197,7 @@ Partial Public Class frmDetailScreen
             ' exact string comparison reports tampering.
             Dim oHashAlgorithm As HashAlgorithm = HashAlgorithm.Create(hashName)
             Using oHashAlgorithm
-                Using objFileStream As Stream = New FileStream(whitelistPath, FileMode.Open)
+                Using objFileStream As Stream = New FileStream(whitelistPath, FileMode.Open, FileAccess.Read)
                     Dim oArrayBytes() As Byte = oHashAlgorithm.ComputeHash(objFileStream)
                     Dim oStringBuilder As New StringBuilder(oArrayBytes.Length)
                     For Each b As Byte In oArrayBytes

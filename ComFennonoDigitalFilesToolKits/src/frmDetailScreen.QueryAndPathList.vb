@@ -495,7 +495,9 @@ Partial Public Class frmDetailScreen
                 RemoveHandler labelMessage1.LostFocus, AddressOf labelMessage_LostFocus
                 panelMessage.Visible = False
             Catch ex As Exception
-
+                RemoveHandler labelMessage1.LostFocus, AddressOf labelMessage_LostFocus
+                panelMessage.Visible = False
+                ShowErrMsg("產生清單時發生異常-" & ex.Message)
             End Try
         End If
     End Sub

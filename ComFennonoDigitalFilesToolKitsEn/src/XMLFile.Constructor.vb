@@ -504,7 +504,7 @@ Partial Public Class XMLFile
                 Else
                     Dim savedHash = My.Computer.FileSystem.ReadAllText(System.AppDomain.CurrentDomain.BaseDirectory.ToString() + "\Datas\CA_Hash.txt")
                     Using hasher As HashAlgorithm = HashAlgorithm.Create(strHash)
-                        Using fStream As System.IO.Stream = New System.IO.FileStream(caWhiteListPath, FileMode.Open)
+                        Using fStream As System.IO.Stream = New System.IO.FileStream(caWhiteListPath, FileMode.Open, FileAccess.Read)
                             Dim hash As Byte() = hasher.ComputeHash(fStream)
 
                             ' 用 StringBuilder 來展開 byte() 的數值
